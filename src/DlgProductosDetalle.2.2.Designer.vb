@@ -1,0 +1,4 @@
+Partial Class DlgProductosDetalle
+    Inherits System.Windows.Forms.Form
+
+End Class

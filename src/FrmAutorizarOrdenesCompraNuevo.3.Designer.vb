@@ -1,0 +1,4 @@
+Partial Class FrmAutorizarOrdenesCompraNuevo
+    Inherits System.Windows.Forms.Form
+
+End Class

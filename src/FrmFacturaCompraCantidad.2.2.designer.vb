@@ -1,0 +1,4 @@
+Partial Class FrmFacturaCompraCantidad
+    Inherits System.Windows.Forms.Form
+
+End Class

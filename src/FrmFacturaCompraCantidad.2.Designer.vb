@@ -1,0 +1,56 @@
+Partial Class FrmFacturaCompraCantidad
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents cbxIvaGasto As ComboBox
+    Friend WithEvents lblIvaGasto As Label
+    Friend WithEvents btnCancelarGasto As Button
+    Friend WithEvents pnlRemito As Panel
+    Friend WithEvents btnBuscarRemito As Button
+    Friend WithEvents txtServicio As TextBox
+    Friend WithEvents txtGasto As TextBox
+    Friend WithEvents txtBonifProd As TextBox
+    Friend WithEvents lblTitCostoProd As Label
+    Friend WithEvents txtCostoProducto As TextBox
+    Friend WithEvents Label8 As Label
+    Friend WithEvents Label19 As Label
+    Friend WithEvents cmsFacturaImpuesto As ContextMenuStrip
+    Friend WithEvents btnAgregarImpuesto As ToolStripMenuItem
+    Friend WithEvents btnModificarImpuesto As ToolStripMenuItem
+    Friend WithEvents btnQuitarImpuesto As ToolStripMenuItem
+    Friend WithEvents lblTotalFactura As Label
+    Friend WithEvents Label22 As Label
+    Friend WithEvents GroupBox4 As GroupBox
+    Friend WithEvents TableLayoutPanel6 As TableLayoutPanel
+    Friend WithEvents Label23 As Label
+    Friend WithEvents lblTotalBruto As Label
+    Friend WithEvents lblTitCostoConc As Label
+    Friend WithEvents txtCostoConcepto As TextBox
+    Friend WithEvents lblTitCostoGasto As Label
+    Friend WithEvents txtCostoGasto As TextBox
+    Friend WithEvents tabOpciones As TabControl
+    Friend WithEvents tabProducto As TabPage
+    Friend WithEvents tabServicio As TabPage
+    Friend WithEvents tabGasto As TabPage
+    Friend WithEvents tabRemito As TabPage
+    Friend WithEvents tabCheque As TabPage
+    Friend WithEvents dgvLineas As DataGridView
+    Friend WithEvents lblTotIva As Label
+    Friend WithEvents label234 As Label
+    Friend WithEvents cbxBonif As ComboBox
+    Friend WithEvents txtCodigoProducto As TextBox
+    Friend WithEvents Label21 As Label
+    Friend WithEvents lblTotImpuestos As Label
+    Friend WithEvents txtNroRemito2 As TextBox
+    Friend WithEvents txtNroRemito1 As TextBox
+    Friend WithEvents lblNroRemito As Label
+    Friend WithEvents StatusStrip1 As StatusStrip
+    Friend WithEvents ToolStripStatusLabel1 As ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabel2 As ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabel4 As ToolStripStatusLabel
+    Friend WithEvents chkActualizarCosto As CheckBox
+    Friend WithEvents cbxCentroCosto As ComboBox
+    Friend WithEvents btnModificarPrecio As ToolStripMenuItem
+    Friend WithEvents txtSubTotal As TextBox
+    Friend WithEvents chkConIva As CheckBox
+    Friend WithEvents spcUtilDesc As SplitContainer
+End Class

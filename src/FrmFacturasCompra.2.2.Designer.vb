@@ -1,0 +1,4 @@
+Partial Class FrmFacturasCompra
+    Inherits System.Windows.Forms.Form
+
+End Class

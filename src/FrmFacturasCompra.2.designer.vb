@@ -1,0 +1,53 @@
+Partial Class FrmFacturasCompra
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents splPrincipal As System.Windows.Forms.SplitContainer
+    Friend WithEvents gbxRangoDesdeHasta As System.Windows.Forms.GroupBox
+    Friend WithEvents tbcFacturas As TabControl
+    Friend WithEvents dgvFacturas As DataGridView
+    Friend WithEvents gbxComprobantes As GroupBox
+    Friend WithEvents lblFechaHasta As Label
+    Friend WithEvents dtpHasta As DateTimePicker
+    Friend WithEvents dtpDesde As DateTimePicker
+    Friend WithEvents lblFechaDesde As Label
+    Friend WithEvents btnBuscarFacturas As Button
+    Public WithEvents tbpFacturasCompra As TabPage
+    Friend WithEvents btnNuevaFactura As ToolStripMenuItem
+    Friend WithEvents gbxLineaFactura As GroupBox
+    Friend WithEvents dgvFacturaLinea As DataGridView
+    Friend WithEvents btnNuevaNotaCredito As ToolStripMenuItem
+    Friend WithEvents btnNuevaNotaDebito As ToolStripMenuItem
+    Friend WithEvents cmsFactura As ContextMenuStrip
+    Friend WithEvents btnGenerarRemitoIngr As ToolStripMenuItem
+    Friend WithEvents btnAnularFactura As ToolStripMenuItem
+    Friend WithEvents btnEliminarFactura As ToolStripMenuItem
+    Friend WithEvents btnNuevaFactuarPrueba As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As ToolStripSeparator
+    Friend WithEvents btnNuevaNotaCreditoPrueba As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As ToolStripSeparator
+    Friend WithEvents btnNuevaNotaDebitoPrueba As ToolStripMenuItem
+    Friend WithEvents cmsFacturaLinea As ContextMenuStrip
+    Friend WithEvents btnModificarConcepto As ToolStripMenuItem
+    Friend WithEvents btnModificarCentroCosto As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator4 As ToolStripSeparator
+    Friend WithEvents btnCajaChica As ToolStripMenuItem
+    Friend WithEvents btnCajaChicaPrueba As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As ToolStripSeparator
+    Friend WithEvents cbxSucursales As ComboBox
+    Friend WithEvents btnMarcar As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator6 As ToolStripSeparator
+    Friend WithEvents btnDevolverCheques As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator3 As ToolStripSeparator
+    Friend WithEvents btnConciliarFactura As ToolStripMenuItem
+    Friend WithEvents btnFacturaAzul As ToolStripMenuItem
+    Friend WithEvents btnModificarFactura As ToolStripMenuItem
+    Friend WithEvents btnNotaCreditoFcCompra As ToolStripMenuItem
+    Public WithEvents ToolStripUno As ToolStrip
+    Friend WithEvents tsddBtnAgregar As ToolStripDropDownButton
+    Public WithEvents pnlBuscar As Panel
+    Public WithEvents GridFinder1 As modTesoreria.GridFinder
+    Friend WithEvents txtNumero As TextBox
+    Friend WithEvents lblNumero As Label
+    Friend WithEvents ToolTip1 As ToolTip
+    Friend WithEvents spcDcha As SplitContainer
+End Class

@@ -1,0 +1,4 @@
+Partial Public Class FrmOrdenCompra
+    Inherits System.Windows.Forms.Form
+
+End Class

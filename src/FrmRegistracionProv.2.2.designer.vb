@@ -1,0 +1,4 @@
+Partial Class FrmRegistracionProv
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,4 @@
+Partial Class FrmRegistracionProv_2015
+    Inherits System.Windows.Forms.Form
+
+End Class

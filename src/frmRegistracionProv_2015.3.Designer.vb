@@ -1,0 +1,55 @@
+Partial Class FrmRegistracionProv_2015
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents cbxIvaGasto As System.Windows.Forms.ComboBox
+    Friend WithEvents lblIvaGasto As System.Windows.Forms.Label
+    Friend WithEvents btnCancelarGasto As System.Windows.Forms.Button
+    Friend WithEvents btnBuscarRemito As System.Windows.Forms.Button
+    Friend WithEvents btnBuscarCheque As System.Windows.Forms.Button
+    Friend WithEvents txtNroCompostura As System.Windows.Forms.TextBox
+    Friend WithEvents btnBuscarCompostura As System.Windows.Forms.Button
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents lklDetallarPago As System.Windows.Forms.LinkLabel
+    Friend WithEvents pnlRojo As System.Windows.Forms.Panel
+    Friend WithEvents pnlAzul As System.Windows.Forms.Panel
+    Friend WithEvents pnlVerde As System.Windows.Forms.Panel
+    Friend WithEvents dgvLineas As System.Windows.Forms.DataGridView
+    Friend WithEvents btnAceptar As System.Windows.Forms.Button
+    Friend WithEvents btnCancelar As System.Windows.Forms.Button
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents TableLayoutPanel6 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents lblTotalBruto As System.Windows.Forms.Label
+    Friend WithEvents lblTotalBonif2 As System.Windows.Forms.Label
+    Friend WithEvents lblTotIva As System.Windows.Forms.Label
+    Friend WithEvents gbxFacturaImpuesto As System.Windows.Forms.GroupBox
+    Friend WithEvents btnFacturaImpuesto As System.Windows.Forms.Button
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents dgvFacturaImpuesto As Windows.Forms.DataGridView
+    Friend WithEvents colImpuestoImporte As Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents gbxFacturaExtra As System.Windows.Forms.GroupBox
+    Friend WithEvents chkSinDeuda As System.Windows.Forms.CheckBox
+    Friend WithEvents btnFacturaExtra As System.Windows.Forms.Button
+    Friend WithEvents dgvFacturaExtra As Windows.Forms.DataGridView
+    Friend WithEvents colExtraMoneda As Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colExtraImporte As Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Label45 As System.Windows.Forms.Label
+    Friend WithEvents lklBuscarGasto As System.Windows.Forms.LinkLabel
+    Friend WithEvents cbxFormaPago As System.Windows.Forms.ComboBox
+    Friend WithEvents cmsFacturaExtra As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents btnAgregarExtra As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnModificarExtra As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnQuitarExtra As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ErrorProvider1 As System.Windows.Forms.ErrorProvider
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents erpAdvertencia As System.Windows.Forms.ErrorProvider
+    Friend WithEvents cmsLineas As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents btnModificarLinea As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnQuitarLinea As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnModificarImporte As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmsFacturaImpuesto As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents btnAgregarImpuesto As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnModificarImpuesto As System.Windows.Forms.ToolStripMenuItem
+End Class
