@@ -89,29 +89,23 @@ Partial Public Class FrmActualizacionPreciosProd
     Friend WithEvents cmsExportarCSV As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents btnExportarFormatoCSV As System.Windows.Forms.ToolStripMenuItem
 
-    Private Cls As ClsProducto
-    Private bgsProducto As System.Windows.Forms.BindingSource
     ''' <summary>
     ''' Also starts at 0 until assigned.
     ''' </summary>
     Private distancia As Integer
-    Private frmE As FrmEtiquetas
 
     ''' <summary>
     ''' Color is a structure and starts as Color.Empty until assigned; code that paints with it
     ''' before assignment gets an empty color rather than an error.
     ''' </summary>
-    Private colorPrecioVtaMenor As System.Drawing.Color
 
     ''' <summary>
     ''' Protected, so derived forms can read and set it; renaming or changing its type affects any
     ''' subclass, not only this form.
     ''' </summary>
-    Protected flag_calcular As Boolean
     ''' <summary>
     ''' Starts False, so searching is enabled by default until this is set.
     ''' </summary>
-    Private deshabilitarBusqueda As Boolean
 
     ''' <summary>
     ''' Declared WithEvents so methods with a Handles clause on this field attach automatically.
@@ -119,7 +113,6 @@ Partial Public Class FrmActualizacionPreciosProd
     ''' </summary>
     Friend WithEvents frmAdmActPrecioProg As FrmAdmActPreciosProgramados
 
-    Private ProgramarActualizacion As Boolean
     ''' <summary>
     ''' Date is a value type, so FechaAActualizar holds Date.MinValue, never Nothing, until
     ''' something assigns it. Checks for "no date" must compare against that value.

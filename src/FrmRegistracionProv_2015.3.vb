@@ -8,8 +8,6 @@ Imports modEstilos.ClsEstilo
 Partial Public Class FrmRegistracionProv_2015
     Inherits System.Windows.Forms.Form
 
-    Private min As Integer = 26
-    Private max As Integer = 110
 
     Public Sub New(ByVal factura As factura, Optional ByVal persistir As Boolean = True,
                    Optional ByVal permitirCambiarColor As Boolean = False, Optional ByVal duplicarFactura As Boolean = False)

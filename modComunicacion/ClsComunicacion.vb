@@ -1,0 +1,3 @@
+Public Class ClsComunicacion
+
+End Class

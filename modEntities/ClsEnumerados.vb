@@ -1,0 +1,7 @@
+Public Class ClsEnumerados
+
+    Public Enum MotivoRefresh
+        NINGUNO
+    End Enum
+
+End Class

@@ -1,0 +1,31 @@
+''' <summary>
+''' Base of the job classes (Cls*): the session's connection and transaction, and the server's date.
+''' </summary>
+Public Class ClsMain
+
+    Public Function getConn() As MySqlConnection
+        Return ClsVariablesSesion.Instancia.getConn
+    End Function
+
+    Public Function getTrn() As MySqlTransaction
+        Return ClsVariablesSesion.Instancia.getTrn
+    End Function
+
+    Public Function IniciarTrn() As MySqlTransaction
+        Return ClsVariablesSesion.Instancia.IniciarTrn
+    End Function
+
+    ''' <summary>The database server's date and time.</summary>
+    Public Shared Function FechaHora() As Date
+        Using cmd As New MySqlCommand("SELECT NOW()", ClsVariablesSesion.Instancia.getConn)
+            cmd.Transaction = ClsVariablesSesion.Instancia.getTrn
+            Return CDate(cmd.ExecuteScalar())
+        End Using
+    End Function
+
+    ''' <summary>The database server's date, without the time.</summary>
+    Public Shared Function FechaHoy() As Date
+        Return FechaHora.Date
+    End Function
+
+End Class

@@ -1,0 +1,73 @@
+''' <summary>
+''' The session of the program: where the database is, the branch, user and company that are
+''' working, and the connection and transaction that a job shares.
+''' </summary>
+Public Class ClsVariablesSesion
+
+    Public Shared DbDomain As String
+    Public Shared Db As String
+    Public Shared DbUser As String
+    Public Shared DbPass As String
+
+    Private Shared _instancia As ClsVariablesSesion
+    Public Shared ReadOnly Property Instancia As ClsVariablesSesion
+        Get
+            If _instancia Is Nothing Then _instancia = New ClsVariablesSesion
+            Return _instancia
+        End Get
+    End Property
+
+    Public Property Sucursal As New sucursal
+    Public Property Usuario As New usuario
+    Public Property Empresa As New empresa
+
+    Private _conn As MySqlConnection
+    Private _trn As MySqlTransaction
+
+    Private Shared Function CadenaConexion() As String
+        Dim cs As New MySqlConnectionStringBuilder
+        cs.Server = DbDomain
+        cs.Database = Db
+        cs.UserID = DbUser
+        cs.Password = DbPass
+        cs.ConvertZeroDateTime = True
+        cs.AllowUserVariables = True
+        cs.SslMode = MySqlSslMode.Disabled
+        cs.CharacterSet = "utf8mb4"
+        Return cs.ConnectionString
+    End Function
+
+    ''' <summary>The shared connection, opened on the session's settings.</summary>
+    Public Function getConn() As MySqlConnection
+        Dim cs = CadenaConexion()
+        If _conn Is Nothing OrElse _conn.ConnectionString <> New MySqlConnection(cs).ConnectionString Then
+            If _conn IsNot Nothing Then _conn.Dispose()
+            _conn = New MySqlConnection(cs)
+        End If
+        If _conn.State <> ConnectionState.Open Then
+            _trn = Nothing
+            _conn.Open()
+        End If
+        Return _conn
+    End Function
+
+    ''' <summary>The transaction under way on the shared connection, Nothing when none is.</summary>
+    Public Function getTrn() As MySqlTransaction
+        If _trn IsNot Nothing AndAlso _trn.Connection Is Nothing Then _trn = Nothing
+        Return _trn
+    End Function
+
+    Public Function IniciarTrn() As MySqlTransaction
+        _trn = getConn.BeginTransaction()
+        Return _trn
+    End Function
+
+    Public Function FechaHora() As Date
+        Return ClsMain.FechaHora
+    End Function
+
+    Public Function FechaHoy() As Date
+        Return ClsMain.FechaHoy
+    End Function
+
+End Class

@@ -1,0 +1,4 @@
+Public Class afip_tablas
+    Inherits EntidadBase
+
+End Class

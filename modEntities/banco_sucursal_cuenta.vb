@@ -1,0 +1,4 @@
+Public Class banco_sucursal_cuenta
+    Inherits EntidadBase
+
+End Class

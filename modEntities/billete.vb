@@ -1,0 +1,4 @@
+Public Class billete
+    Inherits EntidadBase
+
+End Class

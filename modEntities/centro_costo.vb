@@ -1,0 +1,4 @@
+Public Class centro_costo
+    Inherits EntidadBase
+
+End Class

@@ -1,0 +1,4 @@
+Public Class cheque
+    Inherits EntidadBase
+
+End Class

@@ -1,0 +1,4 @@
+Public Class cliente_sucursal
+    Inherits EntidadBase
+
+End Class

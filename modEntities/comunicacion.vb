@@ -1,0 +1,4 @@
+Public Class comunicacion
+    Inherits EntidadBase
+
+End Class

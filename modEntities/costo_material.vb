@@ -1,0 +1,4 @@
+Public Class costo_material
+    Inherits EntidadBase
+
+End Class

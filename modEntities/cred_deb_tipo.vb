@@ -1,0 +1,4 @@
+Public Class cred_deb_tipo
+    Inherits EntidadBase
+
+End Class

@@ -1,0 +1,4 @@
+Public Class cuenta
+    Inherits EntidadBase
+
+End Class

@@ -1,0 +1,4 @@
+Public Class entidad
+    Inherits EntidadBase
+
+End Class

@@ -1,0 +1,4 @@
+Public Class factura
+    Inherits EntidadBase
+
+End Class

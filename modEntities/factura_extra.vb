@@ -1,0 +1,4 @@
+Public Class factura_extra
+    Inherits EntidadBase
+
+End Class

@@ -1,0 +1,4 @@
+Public Class factura_impuesto
+    Inherits EntidadBase
+
+End Class

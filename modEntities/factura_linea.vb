@@ -1,0 +1,4 @@
+Public Class factura_linea
+    Inherits EntidadBase
+
+End Class

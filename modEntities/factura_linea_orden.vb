@@ -1,0 +1,4 @@
+Public Class factura_linea_orden
+    Inherits EntidadBase
+
+End Class

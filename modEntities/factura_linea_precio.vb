@@ -1,0 +1,4 @@
+Public Class factura_linea_precio
+    Inherits EntidadBase
+
+End Class

@@ -1,0 +1,4 @@
+Public Class fiscal
+    Inherits EntidadBase
+
+End Class

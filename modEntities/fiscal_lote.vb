@@ -1,0 +1,4 @@
+Public Class fiscal_lote
+    Inherits EntidadBase
+
+End Class

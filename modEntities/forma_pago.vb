@@ -1,0 +1,4 @@
+Public Class forma_pago
+    Inherits EntidadBase
+
+End Class

@@ -1,0 +1,4 @@
+Public Class formulario_configuracion
+    Inherits EntidadBase
+
+End Class

@@ -1,0 +1,4 @@
+Public Class gasto
+    Inherits EntidadBase
+
+End Class

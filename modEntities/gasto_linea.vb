@@ -1,0 +1,4 @@
+Public Class gasto_linea
+    Inherits EntidadBase
+
+End Class

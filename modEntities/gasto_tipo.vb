@@ -1,0 +1,4 @@
+Public Class gasto_tipo
+    Inherits EntidadBase
+
+End Class

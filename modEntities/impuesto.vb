@@ -1,0 +1,4 @@
+Public Class impuesto
+    Inherits EntidadBase
+
+End Class

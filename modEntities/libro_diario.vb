@@ -1,0 +1,4 @@
+Public Class libro_diario
+    Inherits EntidadBase
+
+End Class

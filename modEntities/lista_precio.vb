@@ -1,0 +1,4 @@
+Public Class lista_precio
+    Inherits EntidadBase
+
+End Class

@@ -1,0 +1,4 @@
+Public Class marca
+    Inherits EntidadBase
+
+End Class

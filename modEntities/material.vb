@@ -1,0 +1,4 @@
+Public Class material
+    Inherits EntidadBase
+
+End Class

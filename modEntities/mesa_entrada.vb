@@ -1,0 +1,4 @@
+Public Class mesa_entrada
+    Inherits EntidadBase
+
+End Class

@@ -1,0 +1,4 @@
+Public Class mesa_entrada_linea
+    Inherits EntidadBase
+
+End Class

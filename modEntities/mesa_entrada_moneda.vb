@@ -1,0 +1,4 @@
+Public Class mesa_entrada_moneda
+    Inherits EntidadBase
+
+End Class

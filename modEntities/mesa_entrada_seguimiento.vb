@@ -1,0 +1,4 @@
+Public Class mesa_entrada_seguimiento
+    Inherits EntidadBase
+
+End Class

@@ -1,0 +1,4 @@
+Public Class moneda
+    Inherits EntidadBase
+
+End Class

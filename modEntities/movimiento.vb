@@ -1,0 +1,4 @@
+Public Class movimiento
+    Inherits EntidadBase
+
+End Class

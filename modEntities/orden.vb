@@ -1,0 +1,4 @@
+Public Class orden
+    Inherits EntidadBase
+
+End Class

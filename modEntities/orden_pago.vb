@@ -1,0 +1,4 @@
+Public Class orden_pago
+    Inherits EntidadBase
+
+End Class

@@ -1,0 +1,4 @@
+Public Class orden_pago_linea
+    Inherits EntidadBase
+
+End Class

@@ -1,0 +1,4 @@
+Public Class orden_pago_retencion
+    Inherits EntidadBase
+
+End Class

@@ -1,0 +1,4 @@
+Public Class ordencompra
+    Inherits EntidadBase
+
+End Class

@@ -1,0 +1,4 @@
+Public Class ordencompra_linea
+    Inherits EntidadBase
+
+End Class

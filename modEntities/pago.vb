@@ -1,0 +1,4 @@
+Public Class pago
+    Inherits EntidadBase
+
+End Class

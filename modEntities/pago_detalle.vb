@@ -1,0 +1,4 @@
+Public Class pago_detalle
+    Inherits EntidadBase
+
+End Class

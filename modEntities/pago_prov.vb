@@ -1,0 +1,4 @@
+Public Class pago_prov
+    Inherits EntidadBase
+
+End Class

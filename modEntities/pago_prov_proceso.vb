@@ -1,0 +1,4 @@
+Public Class pago_prov_proceso
+    Inherits EntidadBase
+
+End Class

@@ -1,0 +1,4 @@
+Public Class pago_prov_tarjeta
+    Inherits EntidadBase
+
+End Class

@@ -1,0 +1,4 @@
+Public Class percepcion
+    Inherits EntidadBase
+
+End Class

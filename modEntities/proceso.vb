@@ -1,0 +1,4 @@
+Public Class proceso
+    Inherits EntidadBase
+
+End Class

@@ -1,0 +1,4 @@
+Public Class producto
+    Inherits EntidadBase
+
+End Class

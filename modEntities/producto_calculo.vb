@@ -1,0 +1,4 @@
+Public Class producto_calculo
+    Inherits EntidadBase
+
+End Class

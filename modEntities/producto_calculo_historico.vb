@@ -1,0 +1,4 @@
+Public Class producto_calculo_historico
+    Inherits EntidadBase
+
+End Class

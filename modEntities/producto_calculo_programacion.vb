@@ -1,0 +1,4 @@
+Public Class producto_calculo_programacion
+    Inherits EntidadBase
+
+End Class

@@ -1,0 +1,4 @@
+Public Class producto_cantidad
+    Inherits EntidadBase
+
+End Class

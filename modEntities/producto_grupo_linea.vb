@@ -1,0 +1,4 @@
+Public Class producto_grupo_linea
+    Inherits EntidadBase
+
+End Class

@@ -1,0 +1,4 @@
+Public Class producto_stk
+    Inherits EntidadBase
+
+End Class

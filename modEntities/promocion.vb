@@ -1,0 +1,4 @@
+Public Class promocion
+    Inherits EntidadBase
+
+End Class

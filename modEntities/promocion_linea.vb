@@ -1,0 +1,4 @@
+Public Class promocion_linea
+    Inherits EntidadBase
+
+End Class

@@ -1,0 +1,4 @@
+Public Class proveedor
+    Inherits EntidadBase
+
+End Class

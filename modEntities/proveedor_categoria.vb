@@ -1,0 +1,4 @@
+Public Class proveedor_categoria
+    Inherits EntidadBase
+
+End Class

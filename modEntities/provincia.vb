@@ -1,0 +1,4 @@
+Public Class provincia
+    Inherits EntidadBase
+
+End Class

@@ -1,0 +1,9 @@
+Public Class remito
+    Inherits EntidadBase
+
+    Public Enum EnumTipoRemito
+        INGRESO
+        EGRESO
+    End Enum
+
+End Class

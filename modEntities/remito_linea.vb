@@ -1,0 +1,4 @@
+Public Class remito_linea
+    Inherits EntidadBase
+
+End Class

@@ -1,0 +1,4 @@
+Public Class retencion
+    Inherits EntidadBase
+
+End Class

@@ -1,0 +1,4 @@
+Public Class rubro
+    Inherits EntidadBase
+
+End Class

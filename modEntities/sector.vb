@@ -1,0 +1,4 @@
+Public Class sector
+    Inherits EntidadBase
+
+End Class

@@ -1,0 +1,4 @@
+Public Class tipo_producto_calculo
+    Inherits EntidadBase
+
+End Class

@@ -1,0 +1,4 @@
+Public Class trabajo_precio
+    Inherits EntidadBase
+
+End Class

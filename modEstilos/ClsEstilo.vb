@@ -1,0 +1,3 @@
+Public Class ClsEstilo
+
+End Class

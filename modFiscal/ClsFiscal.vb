@@ -1,0 +1,3 @@
+Public Class ClsFiscal
+
+End Class

@@ -1,0 +1,6 @@
+Public Class FuncUtiles
+
+    Public Class datoCadena
+    End Class
+
+End Class

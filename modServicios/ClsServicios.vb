@@ -1,0 +1,3 @@
+Public Class ClsServicios
+
+End Class

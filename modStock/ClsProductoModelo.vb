@@ -1,0 +1,3 @@
+Public Class ClsProductoModelo
+
+End Class

@@ -1,0 +1,3 @@
+Public Class ClsBanco
+
+End Class

@@ -1,0 +1,3 @@
+Public Class GridFinder
+
+End Class

@@ -1,0 +1,3 @@
+Public Class ClsDisRegInfCompVtas
+
+End Class

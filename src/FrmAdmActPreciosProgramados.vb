@@ -1,0 +1,4 @@
+Public Class FrmAdmActPreciosProgramados
+    Inherits System.Windows.Forms.Form
+
+End Class

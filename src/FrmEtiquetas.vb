@@ -1,0 +1,4 @@
+Public Class FrmEtiquetas
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,4 @@
+Public Class FrmOrdenesDePago
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,3 @@
+Public Class remitoLineaViewModel
+
+End Class
