@@ -28,4 +28,16 @@ Public Class ClsMain
         Return FechaHora.Date
     End Function
 
+    ''' <summary>First day of the month of <paramref name="fecha"/> (of today when none is given).</summary>
+    Public Function FirstDay(Optional fecha As Date = Nothing) As Date
+        If fecha = Date.MinValue Then fecha = FechaHoy()
+        Return New Date(fecha.Year, fecha.Month, 1)
+    End Function
+
+    ''' <summary>Last day of the month of <paramref name="fecha"/> (of today when none is given).</summary>
+    Public Function LastDay(Optional fecha As Date = Nothing) As Date
+        If fecha = Date.MinValue Then fecha = FechaHoy()
+        Return New Date(fecha.Year, fecha.Month, Date.DaysInMonth(fecha.Year, fecha.Month))
+    End Function
+
 End Class

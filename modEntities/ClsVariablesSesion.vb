@@ -10,18 +10,25 @@ Public Class ClsVariablesSesion
     Public Shared DbPass As String
 
     Private Shared _instancia As ClsVariablesSesion
-    Public Shared ReadOnly Property Instancia As ClsVariablesSesion
+    Public Shared Property Instancia As ClsVariablesSesion
         Get
             If _instancia Is Nothing Then _instancia = New ClsVariablesSesion
             Return _instancia
         End Get
+        Set(value As ClsVariablesSesion)
+            _instancia = value
+        End Set
     End Property
 
     Public Property Sucursal As New sucursal
     Public Property Usuario As New usuario
     Public Property Empresa As New empresa
 
+    ''' <summary>The system's configuration as the session reads it.</summary>
+    Public Property cfg As New cfg_Configuracion
+
     Private _conn As MySqlConnection
+    Private _cs As String
     Private _trn As MySqlTransaction
 
     Private Shared Function CadenaConexion() As String
@@ -40,9 +47,10 @@ Public Class ClsVariablesSesion
     ''' <summary>The shared connection, opened on the session's settings.</summary>
     Public Function getConn() As MySqlConnection
         Dim cs = CadenaConexion()
-        If _conn Is Nothing OrElse _conn.ConnectionString <> New MySqlConnection(cs).ConnectionString Then
+        If _conn Is Nothing OrElse _cs <> cs Then
             If _conn IsNot Nothing Then _conn.Dispose()
             _conn = New MySqlConnection(cs)
+            _cs = cs
         End If
         If _conn.State <> ConnectionState.Open Then
             _trn = Nothing

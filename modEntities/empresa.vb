@@ -10,4 +10,15 @@ Public Class empresa
         Return Cargar(id, conn)
     End Function
 
+    Private _lstSucursal As List(Of sucursal)
+    ''' <summary>The company's branches.</summary>
+    Public Property lstSucursal As List(Of sucursal)
+        Get
+            Return Adic.Hijos(_lstSucursal, "empresa_id", id)
+        End Get
+        Set(value As List(Of sucursal))
+            _lstSucursal = value
+        End Set
+    End Property
+
 End Class

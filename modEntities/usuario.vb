@@ -1,16 +1,10 @@
+''' <summary>A user of the system; a user is an entity (its id is the entity's).</summary>
 Public Class usuario
-    Inherits EntidadBase
+    Inherits entidad
 
-    Public Property id As Integer
-    Public Property nombre As String
-    Public Property apellido As String
-
-    ''' <summary>Surname and name, as lists show a user.</summary>
-    Public ReadOnly Property AyN As String
-        Get
-            Return Trim(apellido & " " & nombre)
-        End Get
-    End Property
+    Public Property login As String
+    Public Property rol_id As Integer
+    Public Property sucursal_id As Integer
 
     Public Function FillByUsuario(id As Integer, conn As MySqlConnection) As Boolean
         Return Cargar(id, conn)

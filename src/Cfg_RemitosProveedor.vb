@@ -58,6 +58,7 @@ Public Class Cfg_RemitosProveedor
     Public Enum cfg_generarFacturaAPartirDeRemito
         SI
         NO
+        Permitir = SI
     End Enum
     Private _generarFacturaAPartirDeRemito As cfg_generarFacturaAPartirDeRemito
     Public Property generarFacturaAPartirDeRemito() As cfg_generarFacturaAPartirDeRemito

@@ -18,7 +18,7 @@ Partial Public Class ClsLiquidacionProv
         ' Only a fallback. Every payment overwrites it with its own date, and the cheque, transfer
         ' and card cases below replace it again.
         Dim Vencimiento As DateTime = OrdenPago.confirmado
-        For Each PagoProv In OrdenPago.lst_PagoProv
+        For Each PagoProv As modEntities.pago_prov In OrdenPago.lst_PagoProv
             Vencimiento = PagoProv.fecha
             NroCuenta = PagoProv.Forma_pago.cuenta_id
             Dim lstLdGP As New List(Of modEntities.libro_diario)

@@ -55,7 +55,7 @@ Partial Public Class ClsLiquidacionProv : Inherits ClsMain
                                                                                     .GroupBy(Function(opr As modEntities.orden_pago_retencion) opr.proceso_id, Function(proceso_id, a) New With {.proceso_id = proceso_id, .Group = a}) _
                                                                                     .Select(Function(o) o.Group.First).ToList()
 
-            For Each x In ret.Proceso.lst_libro_diario
+            For Each x As libro_diario In ret.Proceso.lst_libro_diario
                 Dim ld As libro_diario = x.Clone
                 ' Swapping debe and haber makes the reversing entry: debe 100 / haber 0 becomes
                 ' debe 0 / haber 100, filed under the cancellation process.
@@ -67,7 +67,7 @@ Partial Public Class ClsLiquidacionProv : Inherits ClsMain
             Next
         Next
         'Agrego libro diario
-        For Each x In OrdenPago.Proceso.lst_libro_diario
+        For Each x As libro_diario In OrdenPago.Proceso.lst_libro_diario
             Dim ld As libro_diario = x.Clone
             ' A cheque paid out by this entry gets a new movement marking it as returned to stock
             ' by the cancellation. It copies the cheque, entity and payment from the old movement.
@@ -90,7 +90,7 @@ Partial Public Class ClsLiquidacionProv : Inherits ClsMain
             lstLibroDiario.Add(ld)
         Next 'libro_diario y cheque_movimiento
 
-        For Each x In OrdenPago.Proceso.lstBilleteMovimiento
+        For Each x As billete_movimiento In OrdenPago.Proceso.lstBilleteMovimiento
             Dim bm As New billete_movimiento()
             bm.tipo = "INGRESO"
             bm.billete_id = x.billete_id
@@ -105,7 +105,7 @@ Partial Public Class ClsLiquidacionProv : Inherits ClsMain
         ' the id of the posted entry.
         libro_diario.AsientoContable(lstLibroDiario, getConn, gettrn)
 
-        For Each x In lstLibroDiario.Where(Function(l) l.ChequeMovimiento.cheque_id > 0).ToList
+        For Each x As libro_diario In lstLibroDiario.Where(Function(l) l.ChequeMovimiento.cheque_id > 0).ToList
             x.ChequeMovimiento.libro_diario_id = x.id
             x.ChequeMovimiento.Insert(getConn, gettrn)
         Next
@@ -126,7 +126,7 @@ Partial Public Class ClsLiquidacionProv : Inherits ClsMain
         ' to CargarAnticipos.
         Dim fp = ClsEnumerados.Instancia.Formas_Pago.Find(Function(x) x.tipo = "ANTICIPO" And x.aplicable.ToUpper.Contains("PROVEEDOR"))
         If fp IsNot Nothing Then cta = fp.Cuenta
-        ClsAnticipos.CargarAnticipos(cta)
+        ClsAnticipos.CargarAnticipos(cta, True)
         Dim lstLD As New List(Of libro_diario)
         lstLD.AddRange(ClsAnticipos.lst_LibroDiario)
         ClsAnticipos.CargarAnticipos(cta, False)
@@ -138,7 +138,7 @@ Partial Public Class ClsLiquidacionProv : Inherits ClsMain
                                 Function(a, b) New With {a.proceso_id, a.comprobante, a.cuenta_id, a.conciliado, a.reg_real, a.cuota, .Group = b}) _
             .Where(Function(a) a.Group.Sum(Function(x) x.v_Importe) > 0).OrderBy(Function(x) x.Group.First.vencimiento).ToList
 
-        For Each x In lst
+        For Each x_ In lst : Dim x = x_
             Dim imp As Decimal = x.Group.Sum(Function(z) z.v_Importe)
 
             PagoProv = New pago_prov

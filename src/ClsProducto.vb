@@ -1901,4 +1901,25 @@ Public Class ClsProducto
 	End Function
 
 
+	''' <summary>
+	''' Tipos de calculo (tipo_producto_calculo.tipo) cuyo importe en el producto difiere del de algun otro producto de su grupo
+	''' de componentes de costo. Se comparan los componentes de la lista de precios indicada (todas si es Nothing); el codigo de
+	''' proveedor y el precio de venta no cuentan, ya que son propios de cada producto.
+	''' </summary>
+	Public Shared Function BuscarDiferenciasEnCostoEnGrupoProd(ByVal producto As producto, ByVal lstProdDelGrupo As List(Of producto), ByVal listaPrecio As lista_precio) As List(Of String)
+		Dim lstDiferencias As New List(Of String)
+		Dim esComponente = Function(pc As producto_calculo) pc.Tipo_producto_calculo.vIdentificador <> "CODIGO PROV" AndAlso pc.Tipo_producto_calculo.tipo <> "PRECIO VENTA" AndAlso
+								(listaPrecio Is Nothing OrElse pc.lista_precio_id = listaPrecio.id)
+		For Each pc In producto.lstProductoCalculo.FindAll(Function(x) esComponente(x))
+			For Each otro In lstProdDelGrupo.FindAll(Function(x) x.id <> producto.id)
+				Dim pcOtro = otro.lstProductoCalculo.Find(Function(x) esComponente(x) AndAlso x.tipo_producto_calculo_id = pc.tipo_producto_calculo_id)
+				Dim importeOtro As Decimal = If(pcOtro Is Nothing, 0D, pcOtro.importe)
+				If importeOtro <> pc.importe AndAlso Not lstDiferencias.Contains(pc.Tipo_producto_calculo.tipo) Then
+					lstDiferencias.Add(pc.Tipo_producto_calculo.tipo)
+				End If
+			Next
+		Next
+		Return lstDiferencias
+	End Function
+
 End Class

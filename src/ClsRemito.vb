@@ -520,4 +520,18 @@ Public Class ClsRemito
 
     End Sub
 
+    ''' <summary>
+    ''' The look DlgRemito gives its grids: read only, one whole row selected at a time.
+    ''' </summary>
+    Public Sub SetDgvStyle(dgv As DataGridView)
+        With dgv
+            .AllowUserToAddRows = False
+            .AllowUserToDeleteRows = False
+            .ReadOnly = True
+            .RowHeadersVisible = False
+            .SelectionMode = DataGridViewSelectionMode.FullRowSelect
+            .MultiSelect = False
+        End With
+    End Sub
+
 End Class

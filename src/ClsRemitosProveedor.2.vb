@@ -49,10 +49,10 @@ Public Class ClsRemitosProveedor
                                 sucursal_id As Integer, numero As String, agruparRemitoLineas As Boolean, Optional provCatalogo As proveedor = Nothing)
         ' Received and sent notes pass sucursal_id and the supplier's entidad_id in swapped
         ' argument positions. Keep both calls in step with FillListByParameters.
-        If tipo = remito.EnumTipoRemito.RECIBIDO Then
+        If tipo = remito.EnumTipoRemito.INGRESO Then
             ' codigos que sirve para la de compras
             lstRemitos = remito.FillListByParameters(True, desde, hasta, True, sucursal_id, -1, -1, Proveedor.entidad_id, remito.EnumFactura.Todas, remito.EstadoFacturacion.TODOS, remito.tipo_producto.TODOS, numero)
-        ElseIf tipo = remito.EnumTipoRemito.ENTREGADO Then
+        ElseIf tipo = remito.EnumTipoRemito.EGRESO Then
             ' codigos de venats
             lstRemitos = remito.FillListByParameters(True, desde, hasta, True, -1, sucursal_id, Proveedor.entidad_id, -1, remito.EnumFactura.Todas, remito.EstadoFacturacion.TODOS, remito.tipo_producto.TODOS, numero)
         End If

@@ -165,7 +165,7 @@ Public Class Form1
     End Sub
 
     Private Sub btnAutorizarOC_Click(sender As Object, e As EventArgs) Handles btnAutorizarOC.Click
-        Dim frm As New FrmAutorizarOrdenesCompra
+        Dim frm As New FrmAutorizarOrdenesCompraNuevo
         frm.Show()
     End Sub
 

@@ -337,11 +337,11 @@ Partial Public Class FrmActualizacionPreciosProd
             ConfigurarComboLista(True)
         End If
     End Sub
-    Private Sub cbxTipoCalculo_SelectionChangeCommitted(sender As Object, e As EventArgs)
+    Private Sub cbxTipoCalculo_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles cbxTipoCalculo.SelectionChangeCommitted
         ConfigurarPantalla()
     End Sub
 
-    Private Sub cbxTipo_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cbxTipo_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbxOperacion.SelectedIndexChanged
         ConfigurarPantalla()
 
         If ((cbxOperacion.Text.ToUpper = "INCREMENTAR" Or cbxOperacion.Text.ToUpper = "DISMINUIR") And rbtnPromocion.Checked) _

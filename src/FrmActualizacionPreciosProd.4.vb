@@ -12,7 +12,7 @@ Imports modServicios
 Partial Public Class FrmActualizacionPreciosProd
     Inherits Form
 
-    Private Sub txtImporte_KeyPress(sender As Object, e As KeyPressEventArgs)
+    Private Sub txtImporte_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtImporte.KeyPress
 
         Dim TipoCalculoSelect As New tipo_producto_calculo
         TipoCalculoSelect = cbxTipoCalculo.SelectedItem
@@ -27,7 +27,7 @@ Partial Public Class FrmActualizacionPreciosProd
 
     End Sub
 
-    Private Sub cmsProductos_Opening(sender As Object, e As CancelEventArgs)
+    Private Sub cmsProductos_Opening(sender As Object, e As CancelEventArgs) Handles cmsProductos.Opening
         If dgvProductos.SelectedRows.Count > 0 Then
             btnBuscarDescripcion.Enabled = True
             btnModificarProducto.Enabled = True
@@ -51,7 +51,7 @@ Partial Public Class FrmActualizacionPreciosProd
         End If
     End Sub
 
-    Private Sub dgvProductos_SelectionChanged(sender As Object, e As EventArgs)
+    Private Sub dgvProductos_SelectionChanged(sender As Object, e As EventArgs) Handles dgvProductos.SelectionChanged
         'cuando cambia la seleccion se modifica la cantidad de productos q se va a modificar
         lblCantidadProdSeleccionados.Text = "Seleccionados " & vbNewLine & "# " & CStr(dgvProductos.SelectedRows.Count)
         flpModificarPrecios.Text = "Modificar Precios de " & CStr(dgvProductos.SelectedRows.Count) & " Productos "
@@ -88,7 +88,7 @@ Partial Public Class FrmActualizacionPreciosProd
 
     End Sub
 
-    Private Sub dgvProductos_DataBindingComplete(sender As Object, e As DataGridViewBindingCompleteEventArgs)
+    Private Sub dgvProductos_DataBindingComplete(sender As Object, e As DataGridViewBindingCompleteEventArgs) Handles dgvProductos.DataBindingComplete
 
         Me.lblCantidadProductos.Text = "Productos" & vbNewLine & "# " & CStr(dgvProductos.RowCount)
 
@@ -219,7 +219,7 @@ Partial Public Class FrmActualizacionPreciosProd
     ''' <summary>
     ''' The form stays disabled until loading ends and is re-enabled further down.
     ''' </summary>
-    Private Sub btnBuscar_Click(sender As Object, e As EventArgs, Optional ByRef lstProductosActualizados As List(Of producto) = Nothing)
+    Private Sub btnBuscar_Click(sender As Object, e As EventArgs, Optional ByRef lstProductosActualizados As List(Of producto) = Nothing) Handles btnBuscar.Click
         'MASTER CARGA
         Me.Enabled = False
 
@@ -260,7 +260,7 @@ Partial Public Class FrmActualizacionPreciosProd
         Me.BringToFront()
     End Sub
 
-    Private Sub txtDetalleTxtCodigo_KeyPress(sender As Object, e As KeyPressEventArgs)
+    Private Sub txtDetalleTxtCodigo_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtBuscar.KeyPress
 
         'valida que se ingrese la tecla enter
         If e.KeyChar = ChrW(Keys.Enter) Then
@@ -269,14 +269,14 @@ Partial Public Class FrmActualizacionPreciosProd
 
     End Sub
 
-    Private Sub btnBuscarDescripcion_Click(sender As Object, e As EventArgs)
+    Private Sub btnBuscarDescripcion_Click(sender As Object, e As EventArgs) Handles btnBuscarDescripcion.Click
         ' CurrentRow is used, not the whole selection. The context menu disables this option when
         ' no row is selected.
         txtBuscar.Text = CStr(dgvProductos.CurrentRow.Cells("descripcion").Value)
         btnBuscar_Click(Nothing, Nothing)
     End Sub
 
-    Private Sub btnModificarProducto_Click(sender As Object, e As EventArgs)
+    Private Sub btnModificarProducto_Click(sender As Object, e As EventArgs) Handles btnModificarProducto.Click
 
         ' The product is taken from the in-memory list, so the form edits that same object. The
         ' grid reloads only when the dialog returns OK.
@@ -290,12 +290,12 @@ Partial Public Class FrmActualizacionPreciosProd
         End If
     End Sub
 
-    Private Sub btnCopiarCod_Click(sender As Object, e As EventArgs)
+    Private Sub btnCopiarCod_Click(sender As Object, e As EventArgs) Handles btnCopiarCod.Click
         Clipboard.SetDataObject(dgvProductos.CurrentRow.Cells("cod_bar").Value)
     End Sub
 
 
-    Private Sub btnBuscarRubro_Click(sender As Object, e As EventArgs)
+    Private Sub btnBuscarRubro_Click(sender As Object, e As EventArgs) Handles btnBuscarRubro.Click
         Dim frm As New DlgRubro(modEntities.ClsVariablesSesion.Instancia, modEntities.ClsEnumerados.Instancia.TreeRubros, "", False)
         If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
             ' The dialog can return OK with a rubro of id 0, which leaves the current selection
@@ -307,7 +307,7 @@ Partial Public Class FrmActualizacionPreciosProd
 
     End Sub
 
-    Private Sub btnExportar_Click(sender As Object, e As EventArgs)
+    Private Sub btnExportar_Click(sender As Object, e As EventArgs) Handles btnExportar.Click
 
         If dgvProductos.RowCount > 0 Then
 
@@ -347,7 +347,7 @@ Partial Public Class FrmActualizacionPreciosProd
 
     End Sub
 
-    Private Sub btnExportarFormato_Click(sender As Object, e As EventArgs)
+    Private Sub btnExportarFormato_Click(sender As Object, e As EventArgs) Handles btnExportarFormatoCSV.Click
         Dim dgvFormatoExcel As New DataGridView
 
         ' The template grid is exported only when it has columns.
@@ -393,7 +393,7 @@ Partial Public Class FrmActualizacionPreciosProd
 
     End Sub
 
-    Private Sub cbxTipoCalculo_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cbxTipoCalculo_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbxTipoCalculo.SelectedIndexChanged
         'Tarea 749 - Modificar visualización de cbxImporte según cbxTipoCalculo
         'Tarea 1049 - Si cbxTipoCalculo es IVA, ocultar cbxImporteTipo y txtImporte.
         Dim selectTipoCalculo As New tipo_producto_calculo
@@ -458,7 +458,7 @@ Partial Public Class FrmActualizacionPreciosProd
 
     End Sub
 
-    Private Sub cbxFechaActualizacion_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cbxFechaActualizacion_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbxFechaActualizacion.SelectedIndexChanged
         ' A hidden picker makes the searches send no date at all.
         If cbxFechaActualizacion.Text = "NO FILTRAR" Then
             dtpFechaActualizacion.Visible = False
@@ -467,7 +467,7 @@ Partial Public Class FrmActualizacionPreciosProd
         End If
     End Sub
 
-    Private Sub lklTodos_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs)
+    Private Sub lklTodos_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lklTodos.LinkClicked
         Me.dgvProductos.SelectAll()
     End Sub
 End Class

@@ -350,4 +350,11 @@ Partial Public Class FrmAutorizarOrdenesCompraNuevo
         End If
     End Sub
 
+    ''' <summary>
+    ''' A line can still be received on a remito when it is a product with quantity pending.
+    ''' </summary>
+    Private Function PuedeRemitir(linea As ordencompra_linea) As Boolean
+        Return linea.producto_id > 0 AndAlso linea.v_CantidadPendienteRemitoLinea > 0
+    End Function
+
 End Class

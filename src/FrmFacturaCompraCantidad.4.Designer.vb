@@ -152,6 +152,8 @@ Partial Class FrmFacturaCompraCantidad
         Me.colUtilidad = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.vPrecioVtaProdStock = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.colSubtotal = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.colSubtotalConIva = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.DataPropertyName = "vSubtotalAFecha", .HeaderText = "Sub Total c/Iva", .Name = "colSubtotalConIva", .ReadOnly = True}
+        Me.lklDetallarPago = New System.Windows.Forms.LinkLabel() With {.AutoSize = True, .Location = New System.Drawing.Point(210, 100), .Name = "lklDetallarPago", .Text = "Vencimientos"}
         Me.ToolStripStatusLabel1 = New System.Windows.Forms.ToolStripStatusLabel()
         Me.ToolStripStatusLabel2 = New System.Windows.Forms.ToolStripStatusLabel()
         Me.ToolStripStatusLabel4 = New System.Windows.Forms.ToolStripStatusLabel()
@@ -213,6 +215,7 @@ Partial Class FrmFacturaCompraCantidad
         Me.gbxComprobante.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.gbxComprobante.BackColor = System.Drawing.Color.FromArgb(CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer))
         Me.gbxComprobante.Controls.Add(Me.chkConIva)
+        Me.gbxComprobante.Controls.Add(Me.lklDetallarPago)
         Me.gbxComprobante.Controls.Add(Me.chkVencimiento)
         Me.gbxComprobante.Controls.Add(Me.dtpVencimiento)
         Me.gbxComprobante.Controls.Add(Me.txtObservaciones)
@@ -1554,7 +1557,7 @@ Partial Class FrmFacturaCompraCantidad
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.dgvLineas.BackgroundColor = System.Drawing.Color.FromArgb(CType(CType(131, Byte), Integer), CType(CType(130, Byte), Integer), CType(CType(129, Byte), Integer))
         Me.dgvLineas.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
-        Me.dgvLineas.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.nro_remito, Me.cod_bar, Me.cantidad, Me.descripcion, Me.CostoSIVA, Me.vSubtotal, Me.periodo, Me.colBonifPosta, Me.colBonificacion, Me.colBonifPorc, Me.vMontoIvaPeso, Me.colUtilidad, Me.vPrecioVtaProdStock, Me.colSubtotal})
+        Me.dgvLineas.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.nro_remito, Me.cod_bar, Me.cantidad, Me.descripcion, Me.CostoSIVA, Me.vSubtotal, Me.periodo, Me.colBonifPosta, Me.colBonificacion, Me.colBonifPorc, Me.vMontoIvaPeso, Me.colUtilidad, Me.vPrecioVtaProdStock, Me.colSubtotal, Me.colSubtotalConIva})
         Me.dgvLineas.ContextMenuStrip = Me.cmsLineas
         DataGridViewCellStyle1.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
         DataGridViewCellStyle1.BackColor = System.Drawing.Color.White

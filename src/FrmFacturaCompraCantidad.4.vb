@@ -65,14 +65,14 @@ Partial Public Class FrmFacturaCompraCantidad
             cbxTipo.DataSource = ClsEnumerados.Instancia.lst_FacturaTipoCompraPrueba
         End If
 
-        tabProducto.Tag = Cls.PermitirCargaDe(True)
-        tabServicio.Tag = Cls.PermitirCargaDe(True)
-        tabGasto.Tag = Cls.PermitirCargaDe(True)
-        tabRemito.Tag = Cls.PermitirCargaDe(True)
-        tabCheque.Tag = Cls.PermitirCargaDe(True)
+        tabProducto.Tag = Cls(True, True)
+        tabServicio.Tag = Cls(True, True)
+        tabGasto.Tag = Cls(True, True)
+        tabRemito.Tag = Cls(True, True)
+        tabCheque.Tag = Cls(True, True)
 
         If soloGastos Then
-            tabProducto.Tag = Cls.PermitirCargaDe(False)
+            tabProducto.Tag = Cls(False, False)
         End If
 
         With Cls.Factura
@@ -81,7 +81,7 @@ Partial Public Class FrmFacturaCompraCantidad
 
         ' With no product categories loaded, products cannot be entered.
         If ClsEnumerados.Instancia.lst_Rubro.Count = 0 Then
-            tabProducto.Tag = Cls.PermitirCargaDe(False)
+            tabProducto.Tag = Cls(False, False)
         End If
 
         With cbxServicio
@@ -100,7 +100,7 @@ Partial Public Class FrmFacturaCompraCantidad
                 .OrderBy(Function(x) x.descripcion).ToList
             .DataSource = lstServicio
             If lstServicio.Count = 0 Then
-                tabServicio.Tag = Cls.PermitirCargaDe(False)
+                tabServicio.Tag = Cls(False, False)
             End If
         End With
 
@@ -150,8 +150,8 @@ Partial Public Class FrmFacturaCompraCantidad
         gbxComprobante.Text = Cls.Factura.v_TipoComprobante
         ' Cheques are allowed only on a debit note, and the delivery-note tab is always disabled
         ' at this point, overriding the earlier defaults.
-        tabCheque.Tag = Cls.PermitirCargaDe(Cls.Factura.tipo_factura = "ND COMPRA")
-        tabRemito.Tag = Cls.PermitirCargaDe(False)
+        tabCheque.Tag = Cls(Cls.Factura.tipo_factura = "ND COMPRA", Cls.Factura.tipo_factura = "ND COMPRA")
+        tabRemito.Tag = Cls(False, False)
         'relleno los datos
         With Cls.Factura
             If .tipo <> "" Then
@@ -327,7 +327,6 @@ Partial Public Class FrmFacturaCompraCantidad
         ActiveControl = txtComprobante1
         txtComprobante1.Focus()
 
-        FinishProperty()
         ' The ids "Porcentaje" and "Importe" are the values read back. The symbols % and $ are
         ' only what is displayed.
         Dim lstBonif As New List(Of datoCadena)
@@ -506,5 +505,49 @@ Partial Public Class FrmFacturaCompraCantidad
             tabOpciones.Select()
         End If
     End Sub
+
+
+    ''' <summary>
+    ''' A non-numeric cost gives 0. For id 1, or when no usable typed rate is visible, the value is
+    ''' returned as typed. Otherwise it is converted with the rate the user typed.
+    ''' </summary>
+    Private Function getCostoCotizacionUsuario(ByVal strCosto As String) As Decimal
+        Dim costoNuevo As Decimal
+
+        If IsNumeric(strCosto) Then
+            If (txtCotizacion.Visible AndAlso IsNumeric(txtCotizacion.Text)) Then
+                If MonedaCarga.id = 1 Then
+                    costoNuevo = CDec(strCosto)
+                Else
+                    costoNuevo = moneda.Cotizar(strCosto, CDec(txtCotizacion.Text))
+                End If
+            Else
+                costoNuevo = CDec(strCosto)
+            End If
+
+        Else
+            costoNuevo = 0
+        End If
+        Return costoNuevo
+    End Function
+
+    ''' <summary>
+    ''' Unlike the user variant, this ignores the typed rate. Ids 0 and 1 pass through unchanged,
+    ''' and other currencies go through CotizarDePeso.
+    ''' </summary>
+    Private Function getCostoCotizacionSistema(ByVal strCosto As String) As Decimal
+        Dim costoNuevo As Decimal
+        If IsNumeric(strCosto) Then
+            If (MonedaCarga.id = 1 Or MonedaCarga.id = 0) Then
+                costoNuevo = CDec(strCosto)
+            Else
+                costoNuevo = MonedaCarga.CotizarDePeso(strCosto)
+            End If
+
+        Else
+            costoNuevo = 0
+        End If
+        Return costoNuevo
+    End Function
 
 End Class

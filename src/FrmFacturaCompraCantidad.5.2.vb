@@ -248,7 +248,7 @@ Partial Public Class FrmFacturaCompraCantidad
         If buscaPorDesc Then
             Cls.FindProductosFiltros(txtCodigoProducto.Text, False)
         Else
-            Cls.FindProductosFiltros(txtCodigoProducto.Text, Nothing)
+            Cls.FindProductosFiltros(txtCodigoProducto.Text, Rubro:=Nothing)
         End If
         ' One match loads directly. Several matches open the picker over that list, and none shows
         ' a message.
@@ -549,5 +549,168 @@ Partial Public Class FrmFacturaCompraCantidad
     End Sub
 
 #End Region
+
+
+    Private Sub ActualizarTotalesFactura()
+        lblTotalBruto.Text = String.Format(strFormatDec, Cls.Factura.v_TotalFacturaBruto)
+        lblTotIva.Text = String.Format(strFormatDecIva, Cls.Factura.v_TotalIva)
+        ' Shown taxes are credit minus debit plus other taxes.
+        lblTotImpuestos.Text = String.Format(strFormatDecImpuesto, Cls.Factura.v_TotalImpuestosCredito - Cls.Factura.v_TotalImpuestosDebito + Cls.Factura.v_TotalImpuestosOtro)
+        lblTotalFactura.Text = String.Format(strFormatDec, Cls.Factura.v_TotalFactura)
+    End Sub
+
+    Private Sub cmsLineas_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles cmsLineas.Opening
+        ' The current row's line becomes Cls.FacturaLinea before any menu item runs. An empty grid
+        ' disables the menu, so no item runs without a line.
+        If bgsLineas.Count > 0 Then
+            Cls.FacturaLinea = dgvLineas.CurrentRow.DataBoundItem("factura_linea")
+            cmsLineas.Enabled = True
+        Else
+            cmsLineas.Enabled = False
+        End If
+    End Sub
+
+    Private Sub btnModificarLinea_Click(sender As Object, e As EventArgs) Handles btnModificarLinea.Click
+        modificar = True
+        'Es un producto o un servicio o gasto?
+        If Cls.FacturaLinea.servicio_id > 0 Then
+            CargarConcepto()
+            ToolTip1.SetToolTip(btnAgregarConcepto, "Confirmar")
+            btnAgregarConcepto.Image = My.Resources.predeterminado
+            ' The other tabs' tags are rebuilt with False before ArmarTabs rebuilds the strip from
+            ' all five tags.
+            tabProducto.Tag = Cls(tabProducto.Tag.EstadoInicial, False)
+            tabGasto.Tag = Cls(tabGasto.Tag.EstadoInicial, False)
+            tabCheque.Tag = Cls(tabCheque.Tag.EstadoInicial, False)
+            ArmarTabs(tabProducto.Tag, tabServicio.Tag, tabGasto.Tag, tabCheque.Tag, tabRemito.Tag)
+        ElseIf Cls.FacturaLinea.gasto_tipo_id > 0 Then
+            CargarGasto()
+            ToolTip1.SetToolTip(btnAgregarGasto, "Confirmar")
+            btnAgregarGasto.Image = My.Resources.predeterminado
+            tabProducto.Tag = Cls(tabProducto.Tag.EstadoInicial, False)
+            tabServicio.Tag = Cls(tabServicio.Tag.EstadoInicial, False)
+            tabCheque.Tag = Cls(tabCheque.Tag.EstadoInicial, False)
+            ArmarTabs(tabProducto.Tag, tabServicio.Tag, tabGasto.Tag, tabCheque.Tag, tabRemito.Tag)
+        Else
+            CargarProducto()
+            ToolTip1.SetToolTip(btnAgregarProducto, "Confirmar")
+            btnAgregarProducto.Image = My.Resources.predeterminado
+            tabGasto.Tag = Cls(tabGasto.Tag.EstadoInicial, False)
+            tabServicio.Tag = Cls(tabServicio.Tag.EstadoInicial, False)
+            tabCheque.Tag = Cls(tabCheque.Tag.EstadoInicial, False)
+            ArmarTabs(tabProducto.Tag, tabServicio.Tag, tabGasto.Tag, tabCheque.Tag, tabRemito.Tag)
+        End If
+        ' The grid stays disabled while a line is being edited, so the line being edited cannot
+        ' change under the form.
+        dgvLineas.Enabled = 0
+    End Sub
+
+    Private Sub QuitarToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles btnQuitarProducto.Click
+        If MessageBox.Show("¿Está seguro que desea eliminar la línea seleccionada?", "Eliminar", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
+            For Each row As DataGridViewRow In dgvLineas.SelectedRows
+                Dim el_obj = row.DataBoundItem("factura_linea")
+                If el_obj IsNot Nothing AndAlso el_obj.GetType = GetType(factura_linea) Then
+                    Cls.FacturaLinea = CType(el_obj, factura_linea)
+                    ' Saved lines stay in lst_FacturaLinea marked "D". Lines never saved (id 0)
+                    ' are dropped from the list outright. Both are removed from the grid.
+                    If Cls.FacturaLinea.id > 0 Then
+                        Cls.FacturaLinea.EstadoFila = "D"c
+                    Else
+                        Cls.Factura.lst_FacturaLinea.Remove(Cls.FacturaLinea)
+                    End If
+                    txtCostoProducto.Text = ""
+                    bgsLineas.RemoveAt(row.Index)
+                End If
+            Next
+            MensajeAvisoRemitoPendiente()
+            ActualizarTotalesFactura()
+        End If
+
+    End Sub
+
+    Private Sub CargarProducto()
+        Dim dgw = Cls.FacturaLinea
+        Cls.Producto = dgw.Producto
+        Cls.Producto.id = dgw.producto_id
+        txtCodigoProducto.Text = dgw.cod_bar
+        txtDescProd.Text = dgw.descripcion
+        txtCostoProducto.Text = FormatNumber(getCostoParaModificar(Cls.FacturaLinea), decPrecio)
+        ' Clamped to Minimum because assigning a NumericUpDown value below its Minimum throws.
+        numCant.Value = Math.Max(dgw.cantidad, numCant.Minimum)
+        txtUtilidadProducto.Text = dgw.vAdicUtilidad
+        If dgw.vTipoBonif = "%" Then
+            ' The percentage is rounded to the form's discount decimals before display.
+            txtBonifProd.Text = Math.Round(dgw.v_BonificacionPorcentaje, decBonif)
+            cbxBonif.SelectedValue = "Porcentaje"
+        Else
+            txtBonifProd.Text = dgw.v_BonificacionSinIva
+            cbxBonif.SelectedValue = "Importe"
+        End If
+        PrecargarComboBoxIva(Cls.FacturaLinea, cbxIvaProducto)
+    End Sub
+
+    Private Sub PrecargarComboBoxIva(ByVal fl As factura_linea, ByRef cbxIva As ComboBox)
+        Dim dgw = fl
+        Dim iva As Object
+        ' A numeric value is matched against v_ImporteSinIva, anything else against the
+        ' description. A match with id 0 reloads the combo's list instead of selecting it. No
+        ' match leaves the combo unchanged.
+        If IsNumeric(dgw.vImporteIva) Then
+            iva = Cls.ListaIvaCompra(True).Find(Function(x) x.v_ImporteSinIva = dgw.vImporteIva)
+        Else
+            iva = Cls.ListaIvaCompra(True).Find(Function(x) x.descripcion = dgw.vImporteIva)
+        End If
+        If iva IsNot Nothing Then
+            If iva.id = 0 Then
+                cbxIva.DataSource = Cls.ListaIvaCompra(True)
+            Else
+                cbxIva.SelectedItem = iva
+            End If
+        End If
+    End Sub
+
+    Private Function ControlarImportes() As Boolean
+
+        'Controla el tema del +/- importe vs tipo factura
+        If dgvLineas.RowCount = 0 Then
+            ' With no lines, the error is shown on the add-product button.
+            ErrorProvider1.SetError(btnAgregarProducto, "Ingrese al menos una línea")
+            ControlarImportes = False
+        Else
+            For Each fila As DataGridViewRow In dgvLineas.Rows
+                ' The last grid row is left out. Each other row must have no description error and
+                ' a non-zero quantity.
+                If fila.Index <> dgvLineas.RowCount - 1 Then
+                    If fila.Cells(descripcion.Name).ErrorText <> "" Then
+                        ControlarImportes = False
+                        Exit Function
+                    ElseIf fila.Cells(cantidad.Name).Value = 0 Then
+                        fila.Cells(cantidad.Name).ErrorText = "Indique la cantidad"
+                        ControlarImportes = False
+                        Exit Function
+                    End If
+                End If
+            Next
+            ' A zero total passes for every type. Credit notes must not be positive, and every
+            ' other type must not be negative.
+            If Cls.Factura.tipo_factura = "NC COMPRA" Then
+                If Cls.Factura.v_TotalFactura > 0 Then
+                    ErrorProvider1.SetError(lblTotalFactura, "La Nota de Crédito debe tener importe negativo")
+                    ControlarImportes = False
+                    Exit Function
+                End If
+            ElseIf Cls.Factura.v_TotalFactura < 0 Then
+                ErrorProvider1.SetError(lblTotalFactura, "La " & IIf(Cls.Factura.tipo_factura = "ND COMPRA", "Nota de Débito", "Factura") & " debe tener importe positivo")
+                ControlarImportes = False
+                Exit Function
+            End If
+
+            ControlarImportes = True
+        End If
+    End Function
+
+    Private Sub cbxServicio_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbxServicio.SelectedIndexChanged
+        txtServicio.Text = cbxServicio.Text
+    End Sub
 
 End Class

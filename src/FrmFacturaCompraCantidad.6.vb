@@ -184,7 +184,7 @@ Partial Public Class FrmFacturaCompraCantidad
 
     Private Sub btnBuscarRemito_Click(sender As Object, e As EventArgs) Handles btnBuscarRemito.Click
 
-        Dim dlgForm As Form = loadForm(New DlgRemito("no", "recibidos", True, Nothing, Nothing), True)
+        Dim dlgForm As Form = loadForm(New modStock.DlgRemito("no", "recibidos", True, Nothing, Nothing), True)
 
         If (dlgForm.ShowDialog = Windows.Forms.DialogResult.OK) Then
 

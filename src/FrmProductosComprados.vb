@@ -156,7 +156,7 @@ Public Class FrmProductosComprados
 
     End Sub
 
-    Private Sub dgvFacturaLinea_DataBindingComplete(sender As Object, e As DataGridViewBindingCompleteEventArgs)
+    Private Sub dgvFacturaLinea_DataBindingComplete(sender As Object, e As DataGridViewBindingCompleteEventArgs) Handles dgvFacturaLinea.DataBindingComplete
 
     End Sub
 

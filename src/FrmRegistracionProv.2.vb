@@ -446,4 +446,135 @@ Partial Public Class FrmRegistracionProv
     Private Sub cbxGasto_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbxGasto.SelectedIndexChanged
 
     End Sub
+
+    Private Sub btnAgregarGasto_Click(sender As Object, e As EventArgs) Handles btnAgregarGasto.Click
+        If GastoValido() Then
+            If Not modificar Then
+                Cls.FacturaLinea = Nothing
+            End If
+            With Cls.FacturaLinea
+                .Gasto_tipo = cbxGasto.SelectedItem
+                .gasto_tipo_id = .Gasto_tipo.id
+                .descripcion = txtGasto.Text
+
+                .entidad_id = cbxCentroCostos.SelectedValue
+                ' SelectedItem must be a centro_costo. GastoValido has already rejected an empty
+                ' selection and value 0.
+                .Entidad = CType(cbxCentroCostos.SelectedItem, centro_costo).Entidad
+                .vencimiento = dtpVencimientoGastos.Value
+                .Sucursal = Nothing
+                .sucursal_id = cbxSucursalGasto.SelectedValue
+                .cantidad = nudCantGasto.Value
+                .iva = 0
+                ' Expenses follow the same VAT rule as goods: conciliado and type "A".
+                If Cls.Factura.conciliado Then
+                    If CType(cbxTipo.SelectedItem, afip_tablas).getAdicional("TIPO") = "A" Then
+                        .iva = cbxIvaGasto.Text
+                    End If
+                End If
+                .EstadoFila = "N"
+                .Factura = Cls.Factura
+            End With
+
+            If txtImporteGasto.Visible Then
+                AgregarPrecio(txtImporteGasto)
+            End If
+            If modificar Then
+                dgvLineas_CurrentRow().Cells(colCantidad.Name).ErrorText = Nothing
+                bgsLineas.DataSource = Cls.ActualizarSource(dgvLineas, Cls.FacturaLinea)
+                modificar = False
+                dgvLineas.Enabled = True
+                btnCancelarGasto_Click(Nothing, Nothing)
+            Else
+                'Sucede cuando no hay valor en el ultimo Iva
+                If Not txtImporteGasto.Visible Then
+                    Dim frm As Form = ClsPermisos.loadForm(New FrmFacturaLineaPrecio(Cls.FacturaLinea, Nothing, Cls.Proveedor), True)
+                    If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
+                        Cls.Factura.lst_FacturaLinea.Add(Cls.FacturaLinea)
+                        Cls.FacturaLinea.lst_Factura_Linea_Precio.Add(frm.Tag)
+                        CType(frm.Tag, factura_linea_precio).Factura_linea = Cls.FacturaLinea
+                        bgsLineas.DataSource = Cls.ActualizarSource(dgvLineas, frm.Tag)
+                    End If
+                End If
+                ' Runs whether or not the price dialog was accepted.
+                btnCancelarGasto_Click(Nothing, Nothing)
+                ErrorProvider1.SetError(btnAgregarGasto, Nothing)
+            End If
+        End If
+        LimpiarGasto()
+    End Sub
+    Private Function GastoValido() As Boolean
+        If txtImporteGasto.Visible And (Not IsNumeric(txtImporteGasto.Text) OrElse CDbl(txtImporteGasto.Text) = 0) Then
+            ErrorProvider1.SetError(txtImporteGasto, "Indique el importe")
+            Return False
+        Else
+            If cbxGasto.SelectedItem Is Nothing Then
+                ErrorProvider1.SetError(cbxGasto, "Indique el gasto")
+                Return False
+            Else
+                ErrorProvider1.SetError(cbxGasto, Nothing)
+                If cbxCentroCostos.SelectedItem Is Nothing OrElse cbxCentroCostos.SelectedValue = 0 Then
+                    ErrorProvider1.SetError(cbxCentroCostos, "Indique el centro de costos")
+                    Return False
+                Else
+                    ErrorProvider1.SetError(cbxCentroCostos, Nothing)
+                    If cbxSucursalGasto.SelectedItem Is Nothing Then
+                        ErrorProvider1.SetError(cbxSucursalGasto, "Indique la sucursal")
+                        Return False
+                    Else
+                        ErrorProvider1.SetError(cbxSucursalGasto, Nothing)
+                        Return True
+                    End If
+                End If
+            End If
+        End If
+    End Function
+    Private Sub LimpiarGasto()
+        txtImporteGasto.Text = "0"
+        txtGasto.Text = ""
+        Cls.FacturaLinea = Nothing
+        cbxGasto_SelectedIndexChanged(Nothing, Nothing)
+        modificar = False
+        ToolTip1.SetToolTip(btnAgregarGasto, "Agregar Gasto")
+        btnAgregarGasto.Image = My.Resources.add
+    End Sub
+    Private Sub CargarGasto()
+        With Cls.FacturaLinea
+            txtGasto.Text = .descripcion
+            nudCantGasto.Value = .cantidad
+            If .gasto_tipo_id > 0 Then
+                cbxGasto.SelectedValue = .gasto_tipo_id
+            End If
+            If .entidad_id > 0 Then
+                cbxCentroCostos.SelectedValue = .entidad_id
+            End If
+            If cbxIvaGasto.Enabled Then
+                cbxIvaGasto.Text = .iva
+            End If
+            dtpVencimientoGastos.Value = .vencimiento
+            If .sucursal_id > 0 Then
+                cbxSucursalGasto.SelectedValue = .sucursal_id
+            End If
+            If txtImporteGasto.Visible Then
+                If .lst_Factura_Linea_Precio.Count > 0 Then
+                    txtImporteGasto.Text = Math.Round(.lst_Factura_Linea_Precio.First.vImporteSinIva, 2)
+                End If
+            End If
+        End With
+    End Sub
+    Private Sub btnCancelarGasto_Click(sender As Object, e As EventArgs) Handles btnCancelarGasto.Click
+        dgvLineas.Enabled = True
+        LimpiarGasto()
+    End Sub
+    Private Sub txtGasto_TextChanged(sender As Object, e As EventArgs) Handles txtGasto.TextChanged
+        If txtGasto.Text.Length > 0 Then
+            ' Guesses the expense type from earlier lines whose description matches the typed
+            ' text; the first match wins. An empty text leaves the selection unchanged.
+            Dim lst As IEnumerable(Of factura_linea) = Cls.lstFacturaLinea.Where(Function(fl) ContienePalabras(fl.descripcion, txtGasto.Text))
+            If lst.Count > 0 Then
+                cbxGasto.SelectedValue = lst.First.gasto_tipo_id
+            End If
+        End If
+    End Sub
+
 End Class

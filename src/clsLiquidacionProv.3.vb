@@ -35,7 +35,7 @@ Partial Public Class ClsLiquidacionProv
             Dim cuentaMadre = parametro.GetValor("CUENTA MADRE PROVEEDOR", 21100000, "Cuenta madre de deuda con el proveedor (pasivo)")
             ' Prefix match on the configured parent account code, taking as many leading
             ' characters of cuenta_id as the code has.
-            lstLDProcesos = lstLDProcesos.FindAll(Function(x) Mid(x.cuenta_id, 1, cuentaMadre.valor.Length) = cuentaMadre.valor).ToList
+            lstLDProcesos = lstLDProcesos.FindAll(Function(x) Mid(x.cuenta_id, 1, cuentaMadre.Length) = cuentaMadre).ToList
             For Each item As libro_diario In lstLDProcesos
                 ' Zeroed so these entries carry no balance of their own; the allocation loop below
                 ' then sets haber from the saved payments.
@@ -214,7 +214,7 @@ Partial Public Class ClsLiquidacionProv
     End Sub
 
     'Setea el Comprobante del proceso, segun su orden de Importancia
-    Protected Sub Setear_v_Comprobante(ByRef ppp As pago_prov_proceso)
+    Protected Sub Setear_v_Comprobante(ByVal ppp As pago_prov_proceso)
         Dim itemFac = lstFacturas.Find(Function(x) x.proceso_id = ppp.proceso_id)
         If Not itemFac Is Nothing Then
             ppp.v_Comprobante = itemFac.v_PrefijoTipo & " " & itemFac.nro_factura

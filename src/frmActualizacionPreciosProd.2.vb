@@ -98,7 +98,7 @@ Partial Public Class FrmActualizacionPreciosProd
     ''' e.Cancel is never set, so focus can still leave the box, and the error shows only through
     ''' ErrorProvider2.
     ''' </summary>
-    Private Sub txtImporte_Validating(sender As Object, e As CancelEventArgs)
+    Private Sub txtImporte_Validating(sender As Object, e As CancelEventArgs) Handles txtImporte.Validating
         Dim tipoCalculo As tipo_producto_calculo = TryCast(cbxTipoCalculo.SelectedItem, tipo_producto_calculo)
         'Si es un tipo de calculo de texto
         If tipoCalculo IsNot Nothing AndAlso tipoCalculo.formacalculo.ToUpper = "Texto".ToUpper Then

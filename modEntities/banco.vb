@@ -1,0 +1,7 @@
+Public Class banco
+    Inherits EntidadBase
+
+    Public Property id As Integer
+    Public Property nombre As String = ""
+
+End Class

@@ -1,0 +1,10 @@
+''' <summary>A characteristic (caracteristica) given to an entity.</summary>
+Public Class entidad_caracteristica
+    Inherits EntidadBase
+
+    Public Property id As Integer
+    Public Property entidad_id As Integer
+    Public Property caracteristica_id As Integer
+    Public Property valor As String
+
+End Class

@@ -1,0 +1,188 @@
+Imports modEntities
+
+''' <summary>
+''' The handlers of DlgProductosDetalle that no copy of the first commit holds. Each acts on the
+''' rows of dgvProductos through the properties their columns are bound to (vSeleccionadoAct,
+''' vTipoPrecioAct, vPrecioVtaAct, vAdicUtilidad, vSeleccAplicarBonif, vSeleccAplicarTipoProdCalculo).
+''' </summary>
+Partial Public Class DlgProductosDetalle
+
+    Private Const TIPO_PRECIO_CALCULADO As String = "CALCULADO"
+    Private Const TIPO_PRECIO_FIJO As String = "FIJO"
+
+    Private Function FilasSeleccionadas() As List(Of DataGridViewRow)
+        Return dgvProductos.SelectedRows.Cast(Of DataGridViewRow).Where(Function(r) r.DataBoundItem IsNot Nothing).ToList
+    End Function
+
+    Private Function FilasTodas() As List(Of DataGridViewRow)
+        Return dgvProductos.Rows.Cast(Of DataGridViewRow).Where(Function(r) r.DataBoundItem IsNot Nothing).ToList
+    End Function
+
+    Private Shared Function Leer(fila As DataGridViewRow, propiedad As String) As Object
+        Return CallByName(fila.DataBoundItem, propiedad, CallType.Get)
+    End Function
+
+    Private Shared Sub Escribir(fila As DataGridViewRow, propiedad As String, valor As Object)
+        CallByName(fila.DataBoundItem, propiedad, CallType.Let, valor)
+    End Sub
+
+    ''' <summary>A row changed when any current value differs from the previous one.</summary>
+    Private Shared Function TieneCambios(fila As DataGridViewRow) As Boolean
+        For Each par In {({"vCostoBrutoAct", "vCostoBrutoAnt"}), ({"vPrecioVtaAct", "vPrecioAnt"}), ({"vFletePorcAct", "vFletePorcAnt"}),
+                         ({"vFleteImpAct", "vFleteImpAnt"}), ({"vIvaActStr", "v_ivaAntString"}), ({"vTipoPrecioAct", "vTipoPrecioAnt"})}
+            If CStr(Leer(fila, par(0))) <> CStr(Leer(fila, par(1))) Then Return True
+        Next
+        Return False
+    End Function
+
+    ''' <summary>Marks rows per the choice: Todos, Ninguno or Solo Cambios.</summary>
+    Private Sub Marcar(propiedad As String, opcion As String)
+        For Each fila In FilasTodas()
+            Select Case opcion
+                Case "Todos" : Escribir(fila, propiedad, True)
+                Case "Ninguno" : Escribir(fila, propiedad, False)
+                Case "Solo Cambios" : Escribir(fila, propiedad, TieneCambios(fila))
+            End Select
+        Next
+        dgvProductos.Refresh()
+    End Sub
+
+    Private Sub btnAplicarActualizar_Click(sender As Object, e As EventArgs) Handles btnAplicarActualizar.Click
+        Marcar("vSeleccionadoAct", cbxActualizar.Text)
+    End Sub
+
+    Private Sub btnAplicarTipoProdCalculo_Click(sender As Object, e As EventArgs) Handles btnAplicarTipoProdCalculo.Click
+        Marcar("vSeleccAplicarTipoProdCalculo", cbxTipoProdCalculo.Text)
+    End Sub
+
+    Private Sub cbxTipoProdCalculo_SelectedValueChanged(sender As Object, e As EventArgs) Handles cbxTipoProdCalculo.SelectedValueChanged
+        btnAplicarTipoProdCalculo.Enabled = cbxTipoProdCalculo.SelectedItem IsNot Nothing
+    End Sub
+
+    Private Sub chkTodosTipoProdCalculo_CheckedChanged(sender As Object, e As EventArgs) Handles chkTodosTipoProdCalculo.CheckedChanged
+        Marcar("vSeleccAplicarTipoProdCalculo", If(chkTodosTipoProdCalculo.Checked, "Todos", "Ninguno"))
+    End Sub
+
+    Private Sub chkAplicarBonif_CheckedChanged(sender As Object, e As EventArgs) Handles chkAplicarBonif.CheckedChanged
+        Marcar("vSeleccAplicarBonif", If(chkAplicarBonif.Checked, "Todos", "Ninguno"))
+    End Sub
+
+    ''' <summary>The price type chosen goes to the selected rows.</summary>
+    Private Sub btnAplicarTipoPrecio_Click(sender As Object, e As EventArgs) Handles btnAplicarTipoPrecio.Click
+        If cbxTipoPrecio.Text = "" Then Exit Sub
+        For Each fila In FilasSeleccionadas()
+            Escribir(fila, "vTipoPrecioAct", cbxTipoPrecio.Text)
+        Next
+        dgvProductos.Refresh()
+    End Sub
+
+    Private Sub DefinirTipoPrecio(tipo As String)
+        For Each fila In FilasSeleccionadas()
+            Escribir(fila, "vTipoPrecioAct", If(tipo Is Nothing, Leer(fila, "vTipoPrecioAnt"), tipo))
+        Next
+        dgvProductos.Refresh()
+    End Sub
+
+    Private Sub btnDefinirCalculado_Click(sender As Object, e As EventArgs) Handles btnDefinirCalculado.Click
+        DefinirTipoPrecio(TIPO_PRECIO_CALCULADO)
+    End Sub
+
+    Private Sub btnDefinirFijo_Click(sender As Object, e As EventArgs) Handles btnDefinirFijo.Click
+        DefinirTipoPrecio(TIPO_PRECIO_FIJO)
+    End Sub
+
+    ''' <summary>Original: each row goes back to the price type it had.</summary>
+    Private Sub btnDefinirOriginal_Click(sender As Object, e As EventArgs) Handles btnDefinirOriginal.Click
+        DefinirTipoPrecio(Nothing)
+    End Sub
+
+    Private Function PedirImporte(titulo As String, actual As Object, ByRef valor As Decimal) As Boolean
+        Dim txt = InputBox(titulo, "Productos", CStr(actual))
+        If txt = "" Then Return False
+        If Not Decimal.TryParse(txt, valor) OrElse valor < 0 Then
+            MessageBox.Show("Ingrese un importe válido.", "Atención")
+            Return False
+        End If
+        Return True
+    End Function
+
+    ''' <summary>A fixed sale price for the selected rows.</summary>
+    Private Sub btnDefinirPrecio_Click(sender As Object, e As EventArgs) Handles btnDefinirPrecio.Click
+        Dim filas = FilasSeleccionadas()
+        If Not filas.Any Then Exit Sub
+        Dim valor As Decimal
+        If Not PedirImporte("Precio de venta:", Leer(filas(0), "vPrecioVtaAct"), valor) Then Exit Sub
+        For Each fila In filas
+            Escribir(fila, "vPrecioVtaAct", valor)
+            Escribir(fila, "vTipoPrecioAct", TIPO_PRECIO_FIJO)
+        Next
+        dgvProductos.Refresh()
+    End Sub
+
+    ''' <summary>A margin (%) for the selected rows, whose price is then calculated.</summary>
+    Private Sub btnDefinirUtilidad_Click(sender As Object, e As EventArgs) Handles btnDefinirUtilidad.Click
+        Dim filas = FilasSeleccionadas()
+        If Not filas.Any Then Exit Sub
+        Dim valor As Decimal
+        If Not PedirImporte("Utilidad (%):", Leer(filas(0), "vAdicUtilidad"), valor) Then Exit Sub
+        For Each fila In filas
+            Escribir(fila, "vAdicUtilidad", valor)
+            Escribir(fila, "vTipoPrecioAct", TIPO_PRECIO_CALCULADO)
+        Next
+        dgvProductos.Refresh()
+    End Sub
+
+    ''' <summary>Puts the products of the selected rows in the group chosen.</summary>
+    Private Sub btnAsignarGrupo_Click(sender As Object, e As EventArgs) Handles btnAsignarGrupo.Click
+        Dim ids = FilasSeleccionadas().Select(Function(f) CInt(f.Cells(colid.Index).Value)).Where(Function(id) id > 0).Distinct.ToList
+        If Not ids.Any Then Exit Sub
+        Dim conn = ClsVariablesSesion.Instancia.getConn
+        Dim grupos = EntidadBase.Listar(Of producto_grupo)("SELECT * FROM producto_grupo ORDER BY nombre", conn)
+        If Not grupos.Any Then
+            MessageBox.Show("No hay grupos de productos definidos.", "Atención")
+            Exit Sub
+        End If
+        Dim grupo As producto_grupo
+        Using dlg As New Form With {.Text = "Asignar Grupo", .FormBorderStyle = FormBorderStyle.FixedDialog, .StartPosition = FormStartPosition.CenterParent,
+                                   .ClientSize = New Size(300, 90), .MinimizeBox = False, .MaximizeBox = False}
+            Dim cbx As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Location = New Point(10, 20), .Width = 280, .DisplayMember = "nombre", .DataSource = grupos}
+            Dim ok As New Button With {.Text = "Aceptar", .DialogResult = DialogResult.OK, .Location = New Point(130, 58)}
+            Dim cancel As New Button With {.Text = "Cancelar", .DialogResult = DialogResult.Cancel, .Location = New Point(215, 58)}
+            dlg.Controls.AddRange(New Control() {cbx, ok, cancel})
+            dlg.AcceptButton = ok
+            dlg.CancelButton = cancel
+            If dlg.ShowDialog(Me) <> DialogResult.OK OrElse cbx.SelectedItem Is Nothing Then Exit Sub
+            grupo = CType(cbx.SelectedItem, producto_grupo)
+        End Using
+        Dim existentes = producto_grupo_linea.FillListByParameters(conn, New List(Of Integer) From {grupo.id}, ids).Select(Function(l) l.producto_id).ToList
+        Dim trn = ClsVariablesSesion.Instancia.IniciarTrn()
+        Try
+            For Each id In ids.Except(existentes)
+                Dim linea As New producto_grupo_linea With {.producto_grupo_id = grupo.id, .producto_id = id, .activo = True}
+                linea.Insert(conn, trn)
+            Next
+            trn.Commit()
+        Catch ex As Exception
+            trn.Rollback()
+            MessageBox.Show("Ha ocurrido un error." & vbNewLine & ex.Message)
+            Exit Sub
+        End Try
+        MessageBox.Show("Se asignaron los productos al grupo " & grupo.nombre & ".", "Asignar Grupo")
+    End Sub
+
+    Private Sub cmsProductos_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles cmsProductos.Opening
+        If Not FilasSeleccionadas().Any Then e.Cancel = True
+    End Sub
+
+    Private Sub btnAceptar_Click(sender As Object, e As EventArgs) Handles btnAceptar.Click
+        dgvProductos.EndEdit()
+        Me.DialogResult = DialogResult.OK
+        Me.Close()
+    End Sub
+
+    Private Sub btnCancelar_Click(sender As Object, e As EventArgs) Handles btnCancelar.Click
+        Me.DialogResult = DialogResult.Cancel
+        Me.Close()
+    End Sub
+
+End Class

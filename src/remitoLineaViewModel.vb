@@ -1,3 +1,0 @@
-Public Class remitoLineaViewModel
-
-End Class
