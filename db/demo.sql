@@ -10,6 +10,9 @@ INSERT INTO usuario (id, nombre, apellido) VALUES (1, 'Ana', 'Gómez'), (4083, '
 -- == facturas ==
 -- == end facturas ==
 
+-- == notas y gestion de facturas ==
+-- == end notas y gestion de facturas ==
+
 -- == ordenes de compra ==
 -- == end ordenes de compra ==
 
