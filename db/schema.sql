@@ -682,7 +682,11 @@ CREATE TABLE IF NOT EXISTS `ordencompra_linea` (
   `cantidad` DECIMAL(20,6) NULL,
   `importe` DECIMAL(20,6) NULL,
   `iva` DECIMAL(20,6) NULL,
-  `vencimiento` DATETIME NULL
+  `vencimiento` DATETIME NULL,
+  `bonif1` DECIMAL(20,6) NULL,
+  `bonif2` DECIMAL(20,6) NULL,
+  `bonif3` DECIMAL(20,6) NULL,
+  `bonif4` DECIMAL(20,6) NULL
 ) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
 
 CREATE TABLE IF NOT EXISTS `ordencompra_linea_comprobante_linea` (
@@ -1196,7 +1200,7 @@ CREATE TABLE IF NOT EXISTS `moneda_cotizacion` (
 ) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
 
 -- usuario: a user is an entity (Public Class usuario / Inherits entidad), which the generator skips:
--- the columns of entidad plus its own.
+-- the columns of entidad plus its own; clave is the password FrmAutorizar checks with the login.
 CREATE TABLE IF NOT EXISTS `usuario` (
   `id` INT NOT NULL AUTO_INCREMENT PRIMARY KEY,
   `apellido` TEXT NULL,
@@ -1216,7 +1220,8 @@ CREATE TABLE IF NOT EXISTS `usuario` (
   `baja` DATETIME NULL,
   `login` TEXT NULL,
   `rol_id` INT NULL,
-  `sucursal_id` INT NULL
+  `sucursal_id` INT NULL,
+  `clave` TEXT NULL
 ) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
 
 -- modStock.ClsPuntoPedido: the reorder point of a product in a company (the stock module's data;

@@ -9,8 +9,9 @@ Public Class cheque
     ''' <summary>The company's bank account it is drawn on (own cheques).</summary>
     Public Property banco_sucursal_cuenta_id As Integer
     Public Property importe As Decimal
-    Public Property fecha_emision As Date
-    Public Property vencimiento As Date
+    ''' <summary>Issue and payment dates (1900-01-01: not given yet).</summary>
+    Public Property fecha_emision As Date = New Date(1900, 1, 1)
+    Public Property vencimiento As Date = New Date(1900, 1, 1)
     ''' <summary>PROPIO or TERCERO.</summary>
     Public Property pertenece As String = ""
     Public Property e_cheq As Boolean

@@ -344,6 +344,13 @@ Public Class factura
         End Get
     End Property
 
+    ''' <summary>The entity's CUIT, else its document number (the sales grid of FrmRegInfCompVentas).</summary>
+    Public ReadOnly Property v_cuitOdni As String
+        Get
+            Return If(String.IsNullOrEmpty(Entidad.cuit), Entidad.nro_documento, Entidad.cuit)
+        End Get
+    End Property
+
     ''' <summary>FC, NC or ND followed by the letter, e.g. "FC A".</summary>
     Public ReadOnly Property v_PrefijoTipo As String
         Get
@@ -422,7 +429,8 @@ Public Class factura
     Public Function v_TotalFactura(Optional M As moneda = Nothing, Optional concilAzul As Nullable(Of Boolean) = Nothing) As Decimal
         Dim lineas = lst_FacturaLinea.FindAll(Function(x) x.EstadoFila <> "D")
         If M Is Nothing OrElse M.id = 1 Then
-            Return lineas.Sum(Function(x) x.v_Subtotal(concilAzul)) + v_TotalImpuestos
+            ' The invoice's taxes are posted with its conciliated side only (ClsCompraContable).
+            Return lineas.Sum(Function(x) x.v_Subtotal(concilAzul)) + If(concilAzul Is Nothing OrElse concilAzul.Value, v_TotalImpuestos, 0D)
         End If
         Return lineas.Sum(Function(x) x.v_Subtotal(M, concilAzul))
     End Function

@@ -37,7 +37,7 @@ Public Class factura_linea
     Public Property gasto_tipo_id As Integer
     Public Property orden_id As Integer
     Public Property trabajo_precio_id As Integer
-    Public Property moneda_id As Integer
+    Public Property moneda_id As Integer = 1 ' a new line is in the local currency (1) until told otherwise
     Public Property entidad_id As Integer
     Public Property sucursal_id As Integer
     Public Property adicionales As String = ""
@@ -74,6 +74,88 @@ Public Class factura_linea
         End Set
     End Property
     Public Property v_Remito As remito
+
+    ' What DlgProductosDetalle shows and sets for the cost update: the product's values now in the
+    ' list Producto.listaPrecioId (Ant), the new ones (Act) and the row's choices.
+    Public ReadOnly Property grupo_id As Integer
+        Get
+            Return Producto.vGrupoComponenteCosto.id
+        End Get
+    End Property
+    Public ReadOnly Property vGrupo As String
+        Get
+            Return Producto.vLstGrupo
+        End Get
+    End Property
+    Public ReadOnly Property vCostoBrutoAnt As Decimal
+        Get
+            Return Producto.vCostoBruto()
+        End Get
+    End Property
+    Public ReadOnly Property v_ivaAntString As String
+        Get
+            Return Producto.vIva.ToString("0.##")
+        End Get
+    End Property
+    Public ReadOnly Property v_utilidadAnt As Decimal
+        Get
+            Return Producto.ObtenerUtilidad(Producto.lstProductoCalculo, True, Nothing, Producto.listaPrecioId)
+        End Get
+    End Property
+    Public ReadOnly Property vFletePorcAnt As Decimal
+        Get
+            Return Producto.ObtenerFletePorcentaje(Producto.lstProductoCalculo, True, 0, Nothing, Producto.listaPrecioId)
+        End Get
+    End Property
+    Public ReadOnly Property vFleteImpAnt As Decimal
+        Get
+            Return Producto.ObtenerFleteImporte(Producto.lstProductoCalculo, True, 0, Nothing, Producto.listaPrecioId)
+        End Get
+    End Property
+    Public ReadOnly Property vPrecioAnt As Decimal
+        Get
+            Return Producto.vPrecioVta
+        End Get
+    End Property
+    Public ReadOnly Property vTipoPrecioAnt As String
+        Get
+            Return If(Producto.v_EsPrecioCalculado(Producto.listaPrecioId), "CALCULADO", "FIJO")
+        End Get
+    End Property
+    Public ReadOnly Property vIvaActStr As String
+        Get
+            Return v_ivaAct.ToString("0.##")
+        End Get
+    End Property
+    ''' <summary>"CALCULADO" (from cost and utility) or "FIJO": the new sale price's kind, kept in vAdicPrecioCalculadoNuevo.</summary>
+    <NoColumna> Public Property vTipoPrecioAct As String
+        Get
+            Return If(vAdicPrecioCalculadoNuevo, "CALCULADO", "FIJO")
+        End Get
+        Set(value As String)
+            vAdicPrecioCalculadoNuevo = (value = "CALCULADO")
+        End Set
+    End Property
+    Public ReadOnly Property vSeleccionadoCal As Boolean
+        Get
+            Return vAdicPrecioCalculadoNuevo
+        End Get
+    End Property
+    ''' <summary>The product of the line is updated.</summary>
+    <NoColumna> Public Property vSeleccionadoAct As Boolean
+    ''' <summary>The components chosen in the dialog are updated for the line.</summary>
+    <NoColumna> Public Property vSeleccAplicarTipoProdCalculo As Boolean
+    Private _vSeleccAplicarBonif As Boolean
+    ''' <summary>The new gross cost is the one less the line's bonificacion (net of VAT, per unit).</summary>
+    <NoColumna> Public Property vSeleccAplicarBonif As Boolean
+        Get
+            Return _vSeleccAplicarBonif
+        End Get
+        Set(value As Boolean)
+            _vSeleccAplicarBonif = value
+            vCostoBrutoAct = vCostoBrutoSinBonifAct - If(value AndAlso cantidad <> 0, v_BonificacionSinIva / cantidad, 0)
+        End Set
+    End Property
 
 #End Region
 
@@ -350,6 +432,13 @@ Public Class factura_linea
         End Get
     End Property
 
+    ''' <summary>The price without IVA in the line's own currency, with its symbol ("U$S 10.00").</summary>
+    Public ReadOnly Property vStrPrecioCotizadoSinIva As String
+        Get
+            Return Moneda.simbolo & " " & v_PrecioSinIva.ToString("n2")
+        End Get
+    End Property
+
     Public ReadOnly Property v_BonificacionSinIva As Decimal
         Get
             Return bonificacion * 100 / vDivisorIva
@@ -459,9 +548,15 @@ Public Class factura_linea
         Return If(M Is Nothing, v_Subtotal(True), v_Subtotal(M, True)) * iva / vDivisorIva
     End Function
 
+    ''' <summary>
+    ''' VAT of the conciliated subtotal before the line's bonificacion, in pesos: CompraContable_nueva
+    ''' posts the goods before the bonificacion too and credits the bonificacion with its own VAT
+    ''' (v_iva_bonificacion).
+    ''' </summary>
     Public ReadOnly Property v_montoIvaPeso As Decimal
         Get
-            Return v_Subtotal(True) * iva / vDivisorIva
+            Dim bonif = If(Factura.conciliado, If(moneda_id <= 1, bonificacion, Moneda.Cotizar(bonificacion)), 0D)
+            Return (v_Subtotal(True) + bonif) * iva / vDivisorIva
         End Get
     End Property
 

@@ -22,6 +22,13 @@ Public Class impuesto
         End Get
     End Property
 
+    ''' <summary>The tax's name, as the tax combos show it.</summary>
+    Public ReadOnly Property v_nombre As String
+        Get
+            Return nombre
+        End Get
+    End Property
+
     Private _Cuenta As cuenta
     Public Property Cuenta As cuenta
         Get

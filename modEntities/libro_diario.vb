@@ -287,8 +287,9 @@ Public Class libro_diario
     ''' The supplier's (entity's) unpaid entries on its supplier accounts (children of the parent
     ''' account CUENTA MADRE PROVEEDOR, or the given account), due in [desde, hasta]. Each entry's
     ''' debe includes what settled (confirmed, not voided) payment orders already paid of it; the
-    ''' entries left with no balance, and the debits that payment orders post to cancel debt, are
-    ''' not returned. reg_real and conciliado filter only when given.
+    ''' entries left with no balance, and the entries that payment orders and their payments post
+    ''' to cancel debt (and the reversals of voided orders), are not returned. reg_real and
+    ''' conciliado filter only when given.
     ''' </summary>
     Public Shared Function FillListDeudaPendienteProv(entidad_id As Integer, desde As Date, hasta As Date, reg_real As Boolean?, conciliado As Boolean?, cuenta_id As Integer) As List(Of libro_diario)
         Dim pars As New List(Of Object) From {"@ent", entidad_id, "@desde", desde, "@hasta", hasta}
@@ -298,7 +299,9 @@ Public Class libro_diario
                   "LEFT JOIN (SELECT l.libro_diario_id, SUM(l.importe) AS pagado FROM orden_pago_linea l JOIN orden_pago op ON op.id = l.orden_pago_id " &
                   "           WHERE IFNULL(op.proceso_id, 0) > 0 AND IFNULL(op.anulado, 0) = 0 GROUP BY l.libro_diario_id) pg ON pg.libro_diario_id = ld.id " &
                   "WHERE ld.entidad_id = @ent AND ld.vencimiento BETWEEN @desde AND @hasta " &
-                  "AND NOT (ld.debe > 0 AND ld.proceso_id > 0 AND ld.proceso_id IN (SELECT proceso_id FROM orden_pago WHERE IFNULL(proceso_id, 0) > 0)) " &
+                  "AND NOT (ld.proceso_id > 0 AND ld.proceso_id IN (SELECT proceso_id FROM orden_pago WHERE IFNULL(proceso_id, 0) > 0 " &
+                  "     UNION SELECT anulado FROM orden_pago WHERE IFNULL(anulado, 0) > 0 " &
+                  "     UNION SELECT proceso_id FROM pago_prov WHERE IFNULL(proceso_id, 0) > 0)) " &
                   "AND ROUND(ld.haber - ld.debe - IFNULL(pg.pagado, 0), 2) <> 0 "
         If cuenta_id > 0 Then
             sql &= "AND ld.cuenta_id = @cta "
@@ -395,8 +398,15 @@ Public Class libro_diario
 #End Region
 
 #Region "Asientos"
-    ''' <summary>Saves the entries that carry an amount (zero lines are left out), in the transaction.</summary>
+    ''' <summary>
+    ''' Posts the entries that carry an amount (zero lines are left out) as new journal lines, in the
+    ''' transaction: each one gets a new id, also a copy (Clone) of a posted entry, as reversals are.
+    ''' </summary>
     Public Shared Sub AsientoContable(lst As List(Of libro_diario), conn As MySqlConnection, trn As MySqlTransaction)
+        If lst Is Nothing Then Exit Sub
+        For Each ld In lst.Where(Function(l) l.debe <> 0 OrElse l.haber <> 0)
+            ld.id = 0
+        Next
         AsientoContableTodo(lst, False, True, conn, trn)
     End Sub
 

@@ -10,6 +10,13 @@ Public Class lista_precio
     ''' <summary>Position of the list when lists are shown.</summary>
     Public Property orden As Integer
 
+    ''' <summary>The list's name, as the screens show it (DisplayMember "nombre").</summary>
+    Public ReadOnly Property nombre As String
+        Get
+            Return descripcion
+        End Get
+    End Property
+
     Public ReadOnly Property vBaja As Boolean
         Get
             Return fecha_baja.HasValue

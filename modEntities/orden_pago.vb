@@ -9,7 +9,7 @@ Public Class orden_pago
     Public Property empresa_id As Integer
     Public Property fechahora As Date
     ''' <summary>When the payments were confirmed (settled).</summary>
-    Public Property confirmado As Date?
+    Public Property confirmado As Date
     ''' <summary>The settlement process (0: not settled yet).</summary>
     Public Property proceso_id As Integer
     ''' <summary>The voiding process (0: not voided).</summary>
@@ -53,6 +53,7 @@ Public Class orden_pago
         End Get
         Set(value As proveedor)
             _Proveedor = value : _Proveedor_k = -1
+            If value IsNot Nothing Then proveedor_id = value.id
         End Set
     End Property
 
@@ -126,9 +127,13 @@ Public Class orden_pago
     End Property
 
     Private _lst_OrdenPagoRetencion As List(Of orden_pago_retencion)
+    ''' <summary>
+    ''' The saved withholdings of the order. A new order (EstadoFila N) loads none: ClsLiquidacionProv
+    ''' adds to this list each withholding it saves with the order.
+    ''' </summary>
     Public Property lst_OrdenPagoRetencion As List(Of orden_pago_retencion)
         Get
-            Return NavPago.Hijos(_lst_OrdenPagoRetencion, "orden_pago_id", id)
+            Return NavPago.Hijos(_lst_OrdenPagoRetencion, "orden_pago_id", If(EstadoFila = "N", 0, id))
         End Get
         Set(value As List(Of orden_pago_retencion))
             _lst_OrdenPagoRetencion = value

@@ -58,13 +58,12 @@ Public Class orden_pago_linea
 
     ''' <summary>
     ''' The journal entry the line cancels, rebuilt from the line: its data kept as extra values,
-    ''' the line's amount as haber (also the amount taken), the entry's id and the line's id.
+    ''' the line's amount as haber (also the amount taken) and the line's id; a new entry (id 0).
     ''' </summary>
     Public Function crearLibroDiario() As modEntities.libro_diario
         Dim ld As New modEntities.libro_diario(_adicionales.Entero("cuenta_id"), 0, importe, _adicionales.Logico("conciliado"), _adicionales.Fecha("vencimiento"),
                                                _adicionales.Entero("proceso_id"), 0, _adicionales.Entero("moneda_id"), True, _adicionales.Valor("comprobante"),
                                                _adicionales.Entero("cuota"), _adicionales.Entero("cuotas"))
-        ld.id = libro_diario_id
         ld.sucursal_id = _adicionales.Entero("sucursal_id")
         If _adicionales.Entero(modEntities.libro_diario.vNombreAdicPagoProvID) <> 0 Then ld.setAdicional(modEntities.libro_diario.vNombreAdicPagoProvID, _adicionales.Entero(modEntities.libro_diario.vNombreAdicPagoProvID))
         ld.lineaid = id

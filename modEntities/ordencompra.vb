@@ -38,6 +38,7 @@ Public Class ordencompra
         End Get
         Set(value As proveedor)
             _Proveedor = value
+            If value IsNot Nothing Then proveedor_id = value.id
         End Set
     End Property
 
@@ -153,11 +154,12 @@ Public Class ordencompra
     End Property
 
     ''' <summary>
-    ''' Total of the order: quantity by price plus VAT for each line; a tax line (impuesto_id) adds its amount.
+    ''' Total of the order: quantity by price after the bonuses plus VAT for each line; a tax line (impuesto_id) adds
+    ''' its amount. Lines marked for deletion ("D") do not count.
     ''' </summary>
     Public ReadOnly Property v_total As Decimal
         Get
-            Return lst_OrdencompraLinea.Sum(Function(l) l.v_Subtotal)
+            Return lst_OrdencompraLinea.Where(Function(l) l.EstadoFila <> "D").Sum(Function(l) l.v_Subtotal)
         End Get
     End Property
 
@@ -169,10 +171,10 @@ Public Class ordencompra
         End Get
     End Property
 
-    ''' <summary>Whether the order, not yet received, is older than vDiasVencimiento days.</summary>
+    ''' <summary>Whether the order, not yet received nor enabled again (rehabilitada), is older than vDiasVencimiento days.</summary>
     Public ReadOnly Property vVencida As Boolean
         Get
-            If estado = "RECIBIDO" OrElse fecha = Date.MinValue Then Return False
+            If estado = "RECIBIDO" OrElse fecha = Date.MinValue OrElse hasAdicional("rehabilitada", "1") Then Return False
             Return fecha.Date.AddDays(vDiasVencimiento) < ClsMain.FechaHoy
         End Get
     End Property
@@ -187,6 +189,75 @@ Public Class ordencompra
         Get
             If usuario_compra_id = 0 Then Return ""
             Return Trim(If(fechahora_compra = Date.MinValue, "", fechahora_compra.ToString("g")) & " " & UsuarioCompra.AyN)
+        End Get
+    End Property
+
+    Public ReadOnly Property vProveedor As String
+        Get
+            Return Proveedor.razon_social
+        End Get
+    End Property
+
+    Public ReadOnly Property vSucursal As String
+        Get
+            Return Sucursal.nombre
+        End Get
+    End Property
+
+    Private Function LineasProducto() As List(Of ordencompra_linea)
+        Return lst_OrdencompraLinea.FindAll(Function(l) l.producto_id > 0)
+    End Function
+
+    ''' <summary>Units of products ordered.</summary>
+    Public ReadOnly Property vCantidadPedidaProductos As Decimal
+        Get
+            Return LineasProducto.Sum(Function(l) l.cantidad)
+        End Get
+    End Property
+
+    ''' <summary>Units of products delivered on delivery notes.</summary>
+    Public ReadOnly Property vCantidadRemitida As Decimal
+        Get
+            Return LineasProducto.Sum(Function(l) l.lst_ordencompra_linea_comprobante_linea.Where(Function(c) c.remito_linea_id > 0).Sum(Function(c) c.cantidad))
+        End Get
+    End Property
+
+    ''' <summary>Units of products still to be delivered on delivery notes.</summary>
+    Public ReadOnly Property vCantidadPendienteARecibirRemito As Decimal
+        Get
+            Return LineasProducto.Sum(Function(l) l.v_CantidadPendienteRemitoLinea)
+        End Get
+    End Property
+
+    ''' <summary>Product lines with units still to be delivered.</summary>
+    Public ReadOnly Property vProductosPendientes As Integer
+        Get
+            Return LineasProducto.Where(Function(l) l.v_CantidadPendienteRemitoLinea > 0).Count
+        End Get
+    End Property
+
+    ''' <summary>Delivery of the products: PENDIENTE (none delivered), PARCIAL or COMPLETA; "" without product lines.</summary>
+    Public ReadOnly Property vEstadoEntrega As String
+        Get
+            If LineasProducto.Count = 0 Then Return ""
+            If vCantidadPendienteARecibirRemito = 0 Then Return "COMPLETA"
+            Return If(vCantidadRemitida = 0, "PENDIENTE", "PARCIAL")
+        End Get
+    End Property
+
+    ''' <summary>The delivery notes that cover the lines, joined.</summary>
+    Public ReadOnly Property vNroRemitos As String
+        Get
+            Return String.Join(", ", lst_OrdencompraLinea.SelectMany(Function(l) l.vNroRemitos.Split({", "}, StringSplitOptions.RemoveEmptyEntries)).Distinct)
+        End Get
+    End Property
+
+    ''' <summary>The invoices that cover the order or its lines, joined.</summary>
+    Public ReadOnly Property vNroFacturas As String
+        Get
+            Dim l = lst_OrdencompraLinea.SelectMany(Function(x) x.vNroFacturas.Split({", "}, StringSplitOptions.RemoveEmptyEntries)).ToList
+            If factura_id > 0 Then l.Insert(0, Factura.nro_factura)
+            Return String.Join(", ", l.Distinct)
         End Get
     End Property
 

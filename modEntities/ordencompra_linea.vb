@@ -18,6 +18,11 @@ Public Class ordencompra_linea
     Public Property importe As Decimal
     Public Property iva As Decimal
     Public Property vencimiento As Date
+    ''' <summary>Bonuses 1 to 4 of the line, percentages applied one after the other to the unit price.</summary>
+    Public Property bonif1 As Decimal
+    Public Property bonif2 As Decimal
+    Public Property bonif3 As Decimal
+    Public Property bonif4 As Decimal
 
     Private _Ordencompra As ordencompra
     Public Property Ordencompra As ordencompra
@@ -50,11 +55,124 @@ Public Class ordencompra_linea
         End Set
     End Property
 
-    ''' <summary>Amount of the line: quantity by price plus VAT; a tax line gives quantity by its amount.</summary>
+    Private _Gasto_tipo As gasto_tipo
+    Public Property Gasto_tipo As gasto_tipo
+        Get
+            Return Adic.Relacion(_Gasto_tipo, gasto_tipo_id)
+        End Get
+        Set(value As gasto_tipo)
+            _Gasto_tipo = value
+        End Set
+    End Property
+
+    Private _Servicio As servicio
+    Public Property Servicio As servicio
+        Get
+            Return Adic.Relacion(_Servicio, servicio_id)
+        End Get
+        Set(value As servicio)
+            _Servicio = value
+        End Set
+    End Property
+
+    Private _Entidad As entidad
+    Public Property Entidad As entidad
+        Get
+            Return Adic.Relacion(_Entidad, entidad_id)
+        End Get
+        Set(value As entidad)
+            _Entidad = value
+        End Set
+    End Property
+
+    Private _Sucursal As sucursal
+    Public Property Sucursal As sucursal
+        Get
+            Return Adic.Relacion(_Sucursal, sucursal_id)
+        End Get
+        Set(value As sucursal)
+            _Sucursal = value
+        End Set
+    End Property
+
+    ''' <summary>Unit price without VAT, before the bonuses (importe).</summary>
+    Public ReadOnly Property v_PrecioSinIva As Decimal
+        Get
+            Return importe
+        End Get
+    End Property
+
+    ''' <summary>Unit price without VAT after bonuses 1 to 4, each on what the one before left.</summary>
+    Public ReadOnly Property v_PrecioBonificado As Decimal
+        Get
+            Return importe * (1D - bonif1 / 100D) * (1D - bonif2 / 100D) * (1D - bonif3 / 100D) * (1D - bonif4 / 100D)
+        End Get
+    End Property
+
+    ''' <summary>Unit price after the bonuses, plus VAT; a tax line gives its amount.</summary>
+    Public ReadOnly Property v_PrecioFinal As Decimal
+        Get
+            If impuesto_id > 0 Then Return importe
+            Return v_PrecioBonificado * (1D + iva / 100D)
+        End Get
+    End Property
+
+    ''' <summary>The unit price shown on the authorisation screen: without VAT, after the bonuses.</summary>
+    Public ReadOnly Property precio As Decimal
+        Get
+            Return If(impuesto_id > 0, importe, v_PrecioBonificado)
+        End Get
+    End Property
+
+    ''' <summary>Total of the line: quantity by the final price.</summary>
+    Public ReadOnly Property v_totallinea As Decimal
+        Get
+            Return cantidad * v_PrecioFinal
+        End Get
+    End Property
+
+    ''' <summary>Amount of the line: quantity by price after the bonuses plus VAT; a tax line gives quantity by its amount.</summary>
     Public ReadOnly Property v_Subtotal As Decimal
         Get
-            If impuesto_id > 0 Then Return cantidad * importe
-            Return cantidad * importe * (1D + iva / 100D)
+            Return v_totallinea
+        End Get
+    End Property
+
+    ''' <summary>The description; a product line leads with the product's code.</summary>
+    Public ReadOnly Property vDescripcion As String
+        Get
+            If producto_id > 0 AndAlso Not String.IsNullOrEmpty(Producto.cod_bar) Then Return Producto.cod_bar & " - " & descripcion
+            Return descripcion
+        End Get
+    End Property
+
+    ''' <summary>The expense type or the service of the line.</summary>
+    Public ReadOnly Property vGastoOServicio As String
+        Get
+            If gasto_tipo_id > 0 Then Return Gasto_tipo.descripcion
+            If servicio_id > 0 Then Return Servicio.descripcion
+            Return ""
+        End Get
+    End Property
+
+    ''' <summary>The cost centre's entity of an expense line.</summary>
+    Public ReadOnly Property vEntidad As String
+        Get
+            Return If(entidad_id > 0, Entidad.AyN, "")
+        End Get
+    End Property
+
+    ''' <summary>The period (due date) of an expense line; Nothing when it has none.</summary>
+    Public ReadOnly Property vPeriodo As Date?
+        Get
+            If vencimiento = Date.MinValue Then Return Nothing
+            Return vencimiento
+        End Get
+    End Property
+
+    Public ReadOnly Property vSucursal As String
+        Get
+            Return If(sucursal_id > 0, Sucursal.nombre, "")
         End Get
     End Property
 
@@ -105,6 +223,14 @@ Public Class ordencompra_linea
     Public ReadOnly Property v_CantidadPendienteFacturaLinea As Decimal
         Get
             Return Math.Max(0D, cantidad - vCantidadFacturada)
+        End Get
+    End Property
+
+    ''' <summary>Quantity received by a plain receipt (no voucher) not yet covered by delivery notes.</summary>
+    Public ReadOnly Property vCantidadPendienteARecibirRemito As Decimal
+        Get
+            Dim recibida = lst_ordencompra_linea_comprobante_linea.Where(Function(c) c.factura_linea_id = 0 AndAlso c.remito_linea_id = 0).Sum(Function(c) c.cantidad)
+            Return Math.Max(0D, recibida - lst_ordencompra_linea_comprobante_linea.Where(Function(c) c.remito_linea_id > 0).Sum(Function(c) c.cantidad))
         End Get
     End Property
 

@@ -28,6 +28,17 @@ Public Class parametro
     End Function
 
     ''' <summary>
+    ''' The value of the setting <paramref name="nombre"/>, or "" when it does not exist; it is
+    ''' created (empty) only when <paramref name="crear"/> is True.
+    ''' </summary>
+    Public Shared Function GetValor(nombre As String, crear As Boolean) As String
+        If crear Then Return GetValor(nombre, "")
+        Dim p As New parametro
+        If p.CargarDonde("nombre = @nombre", Nothing, Nothing, "@nombre", nombre) Then Return If(p.valor, "")
+        Return ""
+    End Function
+
+    ''' <summary>
     ''' The initial search range of a screen: up to today, from <paramref name="mesesDefecto"/>
     ''' months back, or as many months as the setting "BUSQUEDA INICIAL MESES &lt;pantalla&gt;" says.
     ''' </summary>

@@ -162,7 +162,7 @@ Public Class remito
     ''' <summary>Whether every line has been entered in stock in full.</summary>
     Public ReadOnly Property v_entregadoTotal As Boolean
         Get
-            Return lst_RemitoLinea.All(Function(l) l.v_CantPendienteIngr <= 0)
+            Return lst_RemitoLinea.All(Function(l) l.vCantPendienteStock <= 0)
         End Get
     End Property
 
@@ -176,6 +176,78 @@ Public Class remito
     Public ReadOnly Property v_SumaCostos As Decimal
         Get
             Return v_totalCosto
+        End Get
+    End Property
+
+    ''' <summary>How many goods the note carries: the quantities of its lines added.</summary>
+    Public ReadOnly Property v_SumaCantidad As Decimal
+        Get
+            Return lst_RemitoLinea.Sum(Function(l) l.cantidad)
+        End Get
+    End Property
+
+    ''' <summary>Where the goods go: the destination branch, or else the destination entity.</summary>
+    Public ReadOnly Property v_DestinoDelRemito As String
+        Get
+            Return NombreLado(sucursal_destino_id, entidad_destino_id)
+        End Get
+    End Property
+
+    ''' <summary>Where the goods come from: the origin branch, or else the origin entity.</summary>
+    Public ReadOnly Property v_OrigenDelRemito As String
+        Get
+            Return NombreLado(sucursal_origen_id, entidad_origen_id)
+        End Get
+    End Property
+
+    ''' <summary>Company and branch the goods come from, or else the origin entity.</summary>
+    Public ReadOnly Property v_EmpresaSucursalOrigen As String
+        Get
+            If sucursal_origen_id <= 0 Then Return v_OrigenDelRemito
+            Dim v = Escalar("SELECT CONCAT(IFNULL(e.nombre, ''), ' - ', s.nombre) FROM sucursal s LEFT JOIN empresa e ON e.id = s.empresa_id WHERE s.id = @id",
+                            Nothing, Nothing, "@id", sucursal_origen_id)
+            Return If(v Is Nothing OrElse IsDBNull(v), "", CStr(v))
+        End Get
+    End Property
+
+    Private Shared Function NombreLado(sucursal_id As Integer, entidad_id As Integer) As String
+        Dim v = If(sucursal_id > 0, Escalar("SELECT nombre FROM sucursal WHERE id = @id", Nothing, Nothing, "@id", sucursal_id),
+                   Escalar("SELECT TRIM(CONCAT(IFNULL(apellido, ''), ' ', IFNULL(nombre, ''))) FROM entidad WHERE id = @id", Nothing, Nothing, "@id", entidad_id))
+        Return If(v Is Nothing OrElse IsDBNull(v), "", CStr(v))
+    End Function
+
+    ''' <summary>The warehouse that the first line with a destination warehouse goes to.</summary>
+    Public ReadOnly Property v_PrimerDepositoDestino As String
+        Get
+            Return NombreDeposito(lst_RemitoLinea.Select(Function(l) l.deposito_destino_id).FirstOrDefault(Function(d) d > 0))
+        End Get
+    End Property
+
+    ''' <summary>The warehouse that the first line with an origin warehouse comes from.</summary>
+    Public ReadOnly Property v_PrimerDepositoOrigen As String
+        Get
+            Return NombreDeposito(lst_RemitoLinea.Select(Function(l) l.deposito_origen_id).FirstOrDefault(Function(d) d > 0))
+        End Get
+    End Property
+
+    Private Shared Function NombreDeposito(deposito_id As Integer) As String
+        If deposito_id <= 0 Then Return ""
+        Dim v = Escalar("SELECT nombre FROM deposito WHERE id = @id", Nothing, Nothing, "@id", deposito_id)
+        Return If(v Is Nothing OrElse IsDBNull(v), "", CStr(v))
+    End Function
+
+    ''' <summary>The user who made the note (surname and name).</summary>
+    Public ReadOnly Property v_Usuario As String
+        Get
+            Dim v = Escalar("SELECT TRIM(CONCAT(IFNULL(apellido, ''), ' ', IFNULL(nombre, ''))) FROM usuario WHERE id = @id", Nothing, Nothing, "@id", usuario_id)
+            Return If(v Is Nothing OrElse IsDBNull(v), "", CStr(v))
+        End Get
+    End Property
+
+    ''' <summary>"SI" when the note is left out of the pending-invoice control, else "NO".</summary>
+    Public ReadOnly Property vExcluirControl As String
+        Get
+            Return If(excluir_control_factura, "SI", "NO")
         End Get
     End Property
 

@@ -86,9 +86,18 @@ Public Class remito_linea
 #End Region
 
 #Region "Computed"
-    ''' <summary>Quantity invoiced: the whole line when tied to an invoice line, plus what factura_linea_remito_linea links to it.</summary>
+    ''' <summary>The lines that a grouped line (FillListByRemitoIdsAgrupado) stands for; Nothing for a plain line.</summary>
+    Private _idsGrupo As List(Of Integer)
+
+    ''' <summary>Quantity invoiced: the whole line when tied to an invoice line, plus what factura_linea_remito_linea links to it (for a grouped line, of every line it stands for).</summary>
     Public ReadOnly Property vCantidadFacturada As Decimal
         Get
+            If _idsGrupo IsNot Nothing Then
+                Dim pars As New List(Of Object)
+                Dim g = Escalar("SELECT SUM(LEAST(rl.cantidad, IF(rl.factura_linea_id > 0, rl.cantidad, 0) + IFNULL((SELECT SUM(x.cantidad) FROM factura_linea_remito_linea x" &
+                                " WHERE x.remito_linea_id = rl.id), 0))) FROM remito_linea rl WHERE rl.id " & EnIds(_idsGrupo, pars), Nothing, Nothing, pars.ToArray)
+                Return If(g Is Nothing OrElse IsDBNull(g), 0D, CDec(g))
+            End If
             Dim v = If(id > 0, Escalar("SELECT SUM(cantidad) FROM factura_linea_remito_linea WHERE remito_linea_id = @id", Nothing, Nothing, "@id", id), Nothing)
             Return Math.Min(cantidad, If(factura_linea_id > 0, cantidad, 0D) + If(v Is Nothing, 0D, CDec(v)))
         End Get
@@ -121,12 +130,23 @@ Public Class remito_linea
     End Property
 
     ''' <summary>
-    ''' Quantity still to enter in stock: for a stock item, the whole line until an incoming movement
-    ''' of the note records it; otherwise the quantity less cantidad_recibida. With
-    ''' <paramref name="porItem"/> False a stock item line counts as its quantity less cantidad_recibida too.
+    ''' Quantity of the line still to bring into an invoice (the remito grid's pending-invoice
+    ''' column; what an invoice of the note carries). With <paramref name="porItem"/> False a product
+    ''' line counts every line of the note with that product.
     ''' </summary>
     Public Function v_CantPendienteIngr(Optional porItem As Boolean = True) As Decimal
-        If porItem AndAlso producto_stk_id > 0 Then
+        If Not porItem AndAlso producto_id > 0 AndAlso remito_id > 0 AndAlso _idsGrupo Is Nothing Then
+            Return FillListByRemito(remito_id, Nothing).Where(Function(l) l.producto_id = producto_id).Sum(Function(l) l.v_CantidadPendienteFacturaLinea)
+        End If
+        Return v_CantidadPendienteFacturaLinea
+    End Function
+
+    ''' <summary>
+    ''' Quantity still to enter in stock: for a stock item, the whole line until an incoming movement
+    ''' of the note records it; otherwise the quantity less cantidad_recibida.
+    ''' </summary>
+    Public Function vCantPendienteStock() As Decimal
+        If producto_stk_id > 0 Then
             Dim v = Escalar("SELECT 1 FROM movimiento m JOIN movimiento_estado me ON me.id = m.movimiento_estado_id" &
                             " WHERE m.remito_id = @r AND m.producto_stk_id = @p AND me.efecto = 'INGRESO' LIMIT 1",
                             Nothing, Nothing, "@r", remito_id, "@p", producto_stk_id)
@@ -145,9 +165,10 @@ Public Class remito_linea
     ''' <summary>The numbers of the invoices that cover the line, joined.</summary>
     Public ReadOnly Property v_FacturasNro As String
         Get
+            Dim pars As New List(Of Object) From {"@fl", factura_linea_id}
             Dim dt = Consultar("SELECT DISTINCT f.nro_factura FROM factura f JOIN factura_linea fl ON fl.factura_id = f.id" &
-                               " WHERE fl.id = @fl OR fl.id IN (SELECT x.factura_linea_id FROM factura_linea_remito_linea x WHERE x.remito_linea_id = @id)",
-                               Nothing, Nothing, "@fl", factura_linea_id, "@id", id)
+                               " WHERE fl.id = @fl OR fl.id IN (SELECT x.factura_linea_id FROM factura_linea_remito_linea x WHERE x.remito_linea_id " &
+                               EnIds(If(_idsGrupo, New List(Of Integer) From {id}), pars) & ")", Nothing, Nothing, pars.ToArray)
             Return String.Join(", ", dt.Rows.Cast(Of DataRow).Select(Function(r) If(IsDBNull(r(0)), "", CStr(r(0)))))
         End Get
     End Property
@@ -155,6 +176,25 @@ Public Class remito_linea
     Public ReadOnly Property v_CodigoBarra As String
         Get
             Return cod_bar
+        End Get
+    End Property
+
+    ''' <summary>The bar code of the line's stock item (or product), else the line's own.</summary>
+    Public ReadOnly Property v_CodBarProdStk As String
+        Get
+            If producto_stk_id > 0 Then Return Producto_Stk.cod_bar
+            If producto_id > 0 Then Return Producto.cod_bar
+            Return cod_bar
+        End Get
+    End Property
+
+    ''' <summary>The supplier's code of the goods: the line's own (adicional cod_prov), else its product's.</summary>
+    Public ReadOnly Property v_CodBarProv As String
+        Get
+            If vCodProvAdic <> "" Then Return vCodProvAdic
+            If producto_id > 0 Then Return Producto.cod_bar_proveedor
+            If producto_stk_id > 0 Then Return Producto_Stk.cod_bar_proveedor
+            Return ""
         End Get
     End Property
 
@@ -290,7 +330,13 @@ Public Class remito_linea
                   " MIN(rl.deposito_origen_id) AS deposito_origen_id, MIN(rl.deposito_destino_id) AS deposito_destino_id" &
                   " FROM remito_linea rl WHERE rl.remito_id " & EnIds(ids, pars) &
                   " GROUP BY rl.remito_id, rl.producto_id, IF(rl.producto_id > 0, 0, rl.id) ORDER BY rl.remito_id, MIN(rl.id)"
-        Return Listar(Of remito_linea)(sql, Nothing, pars.ToArray)
+        Dim dt = Consultar(sql.Replace(" FROM remito_linea rl WHERE", ", GROUP_CONCAT(rl.id) AS ids_grupo FROM remito_linea rl WHERE"), Nothing, Nothing, pars.ToArray)
+        Return dt.Rows.Cast(Of DataRow).Select(Function(f)
+                                                   Dim l As New remito_linea
+                                                   l.CargarFila(f)
+                                                   l._idsGrupo = CStr(f("ids_grupo")).Split(","c).Select(Function(x) CInt(x)).ToList
+                                                   Return l
+                                               End Function).ToList
     End Function
 #End Region
 

@@ -45,6 +45,13 @@ Public Class sucursal
         End Set
     End Property
 
+    ''' <summary>Company and branch name, as branch lists show them.</summary>
+    Public ReadOnly Property v_EmpresaSucursal As String
+        Get
+            Return Empresa.nombre & " - " & nombre
+        End Get
+    End Property
+
     ''' <summary>The ids of the branch's warehouses (through their sectors), comma separated; "" when it has none.</summary>
     Public ReadOnly Property StringIdsDepositosSucursal As String
         Get

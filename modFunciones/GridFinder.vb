@@ -47,6 +47,23 @@ Public Class GridFinder
         If _intervalo > 0 AndAlso Visible Then _timer.Start()
     End Sub
 
+    ''' <summary>
+    ''' Mono hands the bar the focus and then may fail activating its box ("Cannot activate
+    ''' invisible or disabled control", e.g. when a message box closes during its form's Load),
+    ''' which would end the form: such a focus is left as it is.
+    ''' </summary>
+    Protected Overrides Sub WndProc(ByRef m As Message)
+        Const WM_SETFOCUS As Integer = &H7
+        If m.Msg <> WM_SETFOCUS Then
+            MyBase.WndProc(m)
+            Return
+        End If
+        Try
+            MyBase.WndProc(m)
+        Catch ex As ArgumentException
+        End Try
+    End Sub
+
     Protected Overrides Sub OnVisibleChanged(e As EventArgs)
         MyBase.OnVisibleChanged(e)
         If Visible Then

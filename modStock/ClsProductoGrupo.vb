@@ -31,6 +31,9 @@ Public Class ClsProductoGrupo
             Dim miembro As New producto
             If Not miembro.Cargar(l.producto_id, conn, ClsVariablesSesion.Instancia.getTrn) Then Continue For
             miembro.listaPrecioId = producto.listaPrecioId
+            ' Like the product, the member keeps only the components of the lists being written.
+            Dim listas = producto.lstProductoCalculo.Select(Function(x) x.lista_precio_id).Distinct.ToList
+            miembro.lstProductoCalculo = miembro.lstProductoCalculo.FindAll(Function(x) listas.Contains(x.lista_precio_id))
 
             For Each pc In producto.lstProductoCalculo.Where(Function(x) tipos.Contains((x.Tipo_producto_calculo.tipo & "").ToUpper)).ToList
                 Dim propio = miembro.lstProductoCalculo.Find(Function(x) x.tipo_producto_calculo_id = pc.tipo_producto_calculo_id AndAlso

@@ -1,8 +1,8 @@
-Friend Class ClsImportar
+Public Class ClsImportar
     Inherits modEntities.ClsMain
     Private _CambiarFormato As Boolean = False
 
-    Friend Class RegistroGenerico
+    Public Class RegistroGenerico
         Public Property codigo As String = ""
         Public Property id As String = ""
         Public Property cod_prov As String = ""
@@ -88,9 +88,10 @@ Friend Class ClsImportar
     End Sub
     Private Sub ImportarExcelPreciosGenericos(ByVal T As DataTable, ByVal TipoArchivo As Char)
         ' Column names are normalised in place before any row is read. A non-empty result names
-        ' the first missing column and ends the import before the lists are reset.
-        If ControlarColumnasGenericos(T, TipoArchivo).Length > 0 Then
-            Exit Sub
+        ' the first missing column and ends the import, with its message, before the lists are reset.
+        Dim falta As String = ControlarColumnasGenericos(T, TipoArchivo)
+        If falta.Length > 0 Then
+            Throw New Exception("Error en el formato Excel. Falta la columna " & falta & ". Por favor corregir para poder procesar.")
         End If
         ' Setting the lists to Nothing makes their getters create empty ones, so each import
         ' starts fresh.

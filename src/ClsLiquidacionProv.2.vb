@@ -132,6 +132,7 @@ Partial Public Class ClsLiquidacionProv
                 End If
             End If
             linea.factura_id = l.Proceso.Factura.id
+            If linea.libro_diario_id = 0 Then linea.libro_diario_id = l.id
             linea.setAdicional("cuenta_id", l.cuenta_id)
             linea.setAdicional("comprobante", l.comprobante)
             linea.setAdicional("cuota", l.cuota)

@@ -116,7 +116,7 @@ Partial Public Class ClsLiquidacionProv
 
         'busco las deudas de menor a mayor de acuerdo al vto.
         Dim lst_cmp = (From ld In Me.lstLibroDiario
-                                    Where ld.conciliado = conci AndAlso ld.reg_real = regreal
+                                    Where (conci Is Nothing OrElse ld.conciliado = conci) AndAlso (regreal Is Nothing OrElse ld.reg_real = regreal)
                                     Group By ld.proceso_id, ld.comprobante, ld.cuenta_id, ld.conciliado, ld.reg_real, ld.cuota
                                         Into Group
                                     Where (From x In Group Select x.v_ImporteAcreedor).Sum > 0
@@ -133,7 +133,7 @@ Partial Public Class ClsLiquidacionProv
 
             Dim imp_lbd = (From x In Me.lstLibroDiario.FindAll(Function(x) x.cuota = prov.cuota AndAlso
                                                                             x.proceso_id = prov.proceso_id)
-                            Select x.v_Importe).Sum
+                            Select x.v_ImporteAcreedor).Sum
 
             ' imp_lbd sums every ledger line of the installment, across all vouchers and accounts.
             ' An installment gets a new line only while it still exceeds what is allocated.
@@ -195,6 +195,7 @@ Partial Public Class ClsLiquidacionProv
                             .Pago_prov = pp
                             .OrdenPagoRetencion = opr
                             .proceso_id = prov.proceso_id
+                            .cuenta_id = prov.cuenta_id
                             .apagar_moneda_id = prov.Group.First.moneda_id
                         End With
 

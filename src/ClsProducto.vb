@@ -635,7 +635,7 @@ Public Class ClsProducto
 			If Prod.vGrupoComponenteCosto.id > 0 Then 'si es un producto del grupo
 				Dim lstProdGrup As New List(Of modEntities.producto)
 				Dim lstPr As New List(Of modEntities.producto)
-				lstPr.Add(Producto)
+				lstPr.Add(Prod)
 				lstProdGrup = modStock.ClsProductoGrupo.ObtenerProdParaActualizar(Prod, lstPr, False)
 				If lstProdGrup.Any() Then
 					lstProductos.AddRange(lstProdGrup)
@@ -765,6 +765,8 @@ Public Class ClsProducto
 					End If
 				Else
 					If ProductoCalculo.EstadoFila <> "D" Then
+						' No stored row for this list and company: a new row, not the id of the last one written.
+						.id = 0
 						.Insert(getConn, gettrn)
 						' cambiado hace que la actualizacion sea mas rapida pero deja desactualizada la _componentesLeidos
 						' si hubiera que actualizar de nuevo el mismo producto.
@@ -1040,6 +1042,8 @@ Public Class ClsProducto
 			For Each pcp In lstpcp
 				Dim Prod As New producto()
 				Prod.FillByproducto(pcp.producto_id, ClsVariablesSesion.Instancia.getConn)
+				' As after a search, the product holds only the components of the scheduled row's list.
+				Prod.lstProductoCalculo = FiltrarComponentesDeLista(Prod.lstProductoCalculo, pcp.lista_precio_id)
 				Dim pc As producto_calculo = Prod.lstProductoCalculo.Find(Function(x) x.tipo_producto_calculo_id = pcp.tipo_producto_calculo_id)
 				If pc Is Nothing Then
 					pc = New modEntities.producto_calculo

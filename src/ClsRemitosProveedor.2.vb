@@ -43,7 +43,7 @@ Public Class ClsRemitosProveedor
 
     Public Property Cfg As Cfg_RemitosProveedor
     ''' <summary>
-    ''' Any tipo other than RECIBIDO or ENTREGADO leaves lstRemitos as it was.
+    ''' Any tipo other than INGRESO or EGRESO leaves lstRemitos as it was.
     ''' </summary>
     Public Sub CargarLstRemitos(desde As Date, hasta As Date, tipo As remito.EnumTipoRemito,
                                 sucursal_id As Integer, numero As String, agruparRemitoLineas As Boolean, Optional provCatalogo As proveedor = Nothing)

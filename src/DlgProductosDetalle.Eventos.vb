@@ -1,4 +1,5 @@
 Imports modEntities
+Imports Telerik.WinControls.UI
 
 ''' <summary>
 ''' The handlers of DlgProductosDetalle that no copy of the first commit holds. Each acts on the
@@ -9,6 +10,55 @@ Partial Public Class DlgProductosDetalle
 
     Private Const TIPO_PRECIO_CALCULADO As String = "CALCULADO"
     Private Const TIPO_PRECIO_FIJO As String = "FIJO"
+
+    ''' <summary>The component types that ActualizarComponentesCosto writes.</summary>
+    Private Shared ReadOnly TiposActualizables As String() = {"COSTO BRUTO", "IVA", "SUNTUARIO", "UTILIDAD", "PRECIO VENTA", "FLETE"}
+
+    ''' <summary>
+    ''' Opened by FrmFacturaCompraCantidad when it saves with "Actualizar Costos Productos": one row
+    ''' per goods line of cls.Factura, with the product's values in the default list and the new ones
+    ''' from the line; on Aceptar each line gets the components and lists to update (monedaCarga: the
+    ''' currency the invoice is loaded in).
+    ''' </summary>
+    Public Sub New(cls As ClsFacturaCompraCantidad, monedaCarga As modEntities.moneda)
+        InitializeComponent()
+        Me.Cls = cls
+        moneda = monedaCarga
+        Dim lpDefecto = cfg_Configuracion.Param_LISTA_PRECIO_DEFECTO
+        lblListaPrecioDef.Text = "(" & lpDefecto.descripcion & ")"
+        cbxTipoPrecio.Items.AddRange(New Object() {TIPO_PRECIO_CALCULADO, TIPO_PRECIO_FIJO})
+
+        cbxRadComponentesAct = New RadCheckedDropDownList With {.Location = cbxCompActualizar.Location, .Size = cbxCompActualizar.Size,
+                                                               .Anchor = cbxCompActualizar.Anchor, .ShowCheckAllItems = True,
+                                                               .DisplayMember = "descripcion", .ValueMember = "id"}
+        cbxRadComponentesAct.DataSource = ClsEnumerados.Instancia.lstTipoProductoCalculo.Where(Function(t) TiposActualizables.Contains(t.tipo)).ToList
+        cbxRadListasDePrecio = New RadCheckedDropDownList With {.Location = cbxListasDePrecio.Location, .Size = cbxListasDePrecio.Size,
+                                                               .Anchor = cbxListasDePrecio.Anchor, .ShowCheckAllItems = True,
+                                                               .DisplayMember = "descripcion", .ValueMember = "id"}
+        cbxRadListasDePrecio.DataSource = ClsEnumerados.Instancia.lstListaPrecioActivas
+        Controls.AddRange(New Control() {cbxRadComponentesAct, cbxRadListasDePrecio})
+        For Each it In cbxRadComponentesAct.Items
+            it.Checked = True
+        Next
+        For Each it In cbxRadListasDePrecio.Items
+            it.Checked = CInt(it.Value) = lpDefecto.id
+        Next
+
+        Dim lineas = cls.Factura.lst_FacturaLinea.FindAll(Function(fl) fl.producto_id > 0 AndAlso fl.EstadoFila <> "D")
+        For Each fl In lineas
+            fl.Producto.listaPrecioId = lpDefecto.id
+            fl.v_ivaAct = fl.iva
+            fl.vAdicUtilidad = fl.v_utilidadAnt
+            fl.vTipoPrecioAct = fl.vTipoPrecioAnt
+            fl.vPrecioVtaAct = fl.vPrecioAnt
+            If fl.vFleteImpMonedaId = 0 Then fl.vFleteImpMonedaId = If(moneda Is Nothing OrElse moneda.id = 0, 1, moneda.id)
+            fl.vSeleccionadoAct = True
+        Next
+        dgvProductos.AutoGenerateColumns = False
+        bgsProducto = New BindingSource With {.DataSource = lineas}
+        dgvProductos.DataSource = bgsProducto
+        chkTodosTipoProdCalculo.Checked = True
+    End Sub
 
     Private Function FilasSeleccionadas() As List(Of DataGridViewRow)
         Return dgvProductos.SelectedRows.Cast(Of DataGridViewRow).Where(Function(r) r.DataBoundItem IsNot Nothing).ToList
@@ -174,8 +224,20 @@ Partial Public Class DlgProductosDetalle
         If Not FilasSeleccionadas().Any Then e.Cancel = True
     End Sub
 
+    ''' <summary>
+    ''' Hands back to each line what ActualizarComponentesCosto reads: the lists checked, the
+    ''' components checked (for the rows that apply them) and, for a fixed price, the new price.
+    ''' </summary>
     Private Sub btnAceptar_Click(sender As Object, e As EventArgs) Handles btnAceptar.Click
         dgvProductos.EndEdit()
+        Dim tipos = cbxRadComponentesAct.CheckedItems.Select(Function(i) CType(i.DataBoundItem, tipo_producto_calculo)).ToList
+        Dim listas = cbxRadListasDePrecio.CheckedItems.Select(Function(i) CType(i.DataBoundItem, lista_precio)).ToList
+        For Each fila In FilasTodas()
+            Dim fl = CType(fila.DataBoundItem, factura_linea)
+            fl.vListaPrecioActualizar = New List(Of lista_precio)(listas)
+            fl.vListaTipoProdCalculoActualizar = If(fl.vSeleccAplicarTipoProdCalculo, New List(Of tipo_producto_calculo)(tipos), New List(Of tipo_producto_calculo))
+            If fl.vTipoPrecioAct = TIPO_PRECIO_FIJO Then fl.vAdicPrecioFijoNuevo = fl.vPrecioVtaAct
+        Next
         Me.DialogResult = DialogResult.OK
         Me.Close()
     End Sub

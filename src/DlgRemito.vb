@@ -4,7 +4,7 @@ Public Class DlgRemito
 
 #Region "ATRIBUTOS"
     Public Cls As ClsRemito = New ClsRemito()
-    Public bgsRemito As BindingSource = New BindingSource()
+    Public bgsRemito As BindingSource = New BindingSource(GetType(remito), "") ' typed before the grid binds (Mono maps the columns then)
     Private i As Integer = New Integer()
     Dim pendiente As String
     Dim TipoRemito As String

@@ -98,10 +98,10 @@ Partial Public Class FrmActualizacionPreciosProd
         ' Set before the first load, so the "ANTERIOR" flag below is False on opening.
         cbxFechaActualizacion.Text = "NO FILTRAR"
 
-        dgvProductos.DataSource = bgsProducto
-        ' The grid is bound to bgsProducto before it is filled. The date is passed only while
-        ' dtpFechaActualizacion is visible, otherwise Nothing.
+        ' The date is passed only while dtpFechaActualizacion is visible, otherwise Nothing. The
+        ' grid is bound once bgsProducto holds the table, so its columns find their fields.
         bgsProducto.DataSource = Cls.ProductoCalculosSource(dgvProductos, IIf(dtpFechaActualizacion.Visible, dtpFechaActualizacion.Value, Nothing), CInt(cbxListaPrecio.SelectedValue), IIf(cbxFechaActualizacion.Text = "ANTERIOR", True, False), False, Nothing)
+        dgvProductos.DataSource = bgsProducto
         txtImporte.Text = 0
 
         txtBuscar.Select()

@@ -16,10 +16,10 @@ Partial Public Class FrmAutorizarOrdenesCompraNuevo
 
     Protected Cls As New ClsAutorizarOrdenesCompra
 
-    Dim bgsOrdenesCompra As New BindingSource
-    Dim bgsOrdenesCompraLinea As New BindingSource
-    Dim bgsGastoLinea As New BindingSource
-    Dim bgsImpuestos As New BindingSource
+    Dim bgsOrdenesCompra As New BindingSource(New List(Of ordencompra), "")
+    Dim bgsOrdenesCompraLinea As New BindingSource(New List(Of ordencompra_linea), "")
+    Dim bgsGastoLinea As New BindingSource(New List(Of gasto_linea), "")
+    Dim bgsImpuestos As New BindingSource(New List(Of factura_impuesto), "")
 
     Protected heredado As Boolean = False
     Dim ResetProv As Boolean = False
@@ -192,7 +192,9 @@ Partial Public Class FrmAutorizarOrdenesCompraNuevo
         Cls.CargarOrdenes(dtpDesde.Value, dtpHasta.Value, cbxSucursal.SelectedItem, cbxCompAsociado.SelectedItem)
 
         ' Each search replaces the whole list. FiltrarOrdenes then reapplies the view that is
-        ' currently selected.
+        ' currently selected. Mono's grid fails when a shorter list comes under a current row past
+        ' its end: the first row is made current before.
+        bgsOrdenesCompra.Position = 0
         bgsOrdenesCompra.DataSource = Cls.lst_ordenCompra
 
         FiltrarOrdenes()
@@ -244,8 +246,8 @@ Partial Public Class FrmAutorizarOrdenesCompraNuevo
     End Sub
     Protected Function ControlVencida() As Boolean
         ' True when the current order is not expired, or when it carries the additional value
-        ' "habilitada" = "1". It reads Cls.Ordencompra, so a current order must already be set.
-        Return (Not Cls.Ordencompra.vVencida) OrElse (Cls.Ordencompra.hasAdicional("habilitada", "1"))
+        ' "rehabilitada" = "1". It reads Cls.Ordencompra, so a current order must already be set.
+        Return (Not Cls.Ordencompra.vVencida) OrElse (Cls.Ordencompra.hasAdicional("rehabilitada", "1"))
     End Function
 
     ''' <summary>

@@ -250,8 +250,9 @@ Partial Public Class FrmAutorizarOrdenesCompraNuevo
 
     Private Sub dgvOrdenesCompra_SelectionChanged(sender As Object, e As EventArgs) Handles dgvOrdenesCompra.SelectionChanged
         ' Position is -1 when the source is empty. Cls.Ordencompra then becomes Nothing, and
-        ' handlers that use it depend on a row being selected.
-        If bgsOrdenesCompra.Position > -1 Then
+        ' handlers that use it depend on a row being selected. Mono raises this event while a new
+        ' list replaces the old one, with Position still on the old list: past the end is skipped.
+        If bgsOrdenesCompra.Position > -1 AndAlso bgsOrdenesCompra.Position < bgsOrdenesCompra.Count Then
             Cls.Ordencompra = bgsOrdenesCompra(bgsOrdenesCompra.Position)
             cargarCampos()
         Else

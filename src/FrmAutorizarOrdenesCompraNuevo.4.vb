@@ -235,6 +235,7 @@ Partial Public Class FrmAutorizarOrdenesCompraNuevo
         ' The detail panel is cleared first, because rebinding the list drops the current
         ' selection.
         limpiarCampos()
+        bgsOrdenesCompra.Position = 0
 
         ' Only orders of suppliers returned by this lookup are listed.
         Dim list_proveedores_ids As IEnumerable(Of Integer) = proveedor.FillListConRestricciones(ClsVariablesSesion.Instancia.getConn, "", "", False, False, 0, Nothing).ToList.Select(Function(o) o.id)
@@ -259,6 +260,8 @@ Partial Public Class FrmAutorizarOrdenesCompraNuevo
         End If
 
         bgsOrdenesCompra.ResetBindings(False)
+        ' Mono raises no DataBindingComplete on a reset: the expired marks are set here.
+        dgvOrdenesCompra_DataBindingComplete(dgvOrdenesCompra, Nothing)
     End Sub
 
     Public Sub limpiarCampos()
@@ -345,6 +348,7 @@ Partial Public Class FrmAutorizarOrdenesCompraNuevo
     Public Sub cargarCampos()
         bgsOrdenesCompraLinea.DataSource = Cls.Ordencompra.lst_OrdencompraLinea
         bgsOrdenesCompraLinea.ResetBindings(False)
+        dgvOrdenCompraLinea_DataBindingComplete(dgvOrdenCompraLinea, Nothing)
 
         With Cls.Ordencompra
             lblOrdenCompra.Text = "Orden de Compra " & .vPrefNro

@@ -81,7 +81,7 @@ Public Class FrmCuentaProveedor
     Public Sub tbcPestanias_SelectedIndexChanged(sender As Object, e As EventArgs) Handles tbcCuenta.SelectedIndexChanged
         ' Refreshes only when this page is the selected tab of whichever TabControl holds it, so
         ' selecting other tabs does not reload the report.
-        If CType(Pestaña.Parent, TabControl).SelectedTab Is Pestaña Then
+        If TypeOf Pestaña.Parent Is TabControl AndAlso CType(Pestaña.Parent, TabControl).SelectedTab Is Pestaña Then
             btnBuscarCuenta_Click(Nothing, Nothing)
         End If
     End Sub

@@ -15,6 +15,9 @@ Public Class FrmFacturaCompra
             Cls.Factura = factura.Clone
             Cls.Proveedor = Cls.Factura.Entidad.lst_Proveedor.First
             Cls.Factura.v_real = Cls.Factura.EsReal
+            With Cls.Factura
+                If .id > 0 Then Cls.descripcionLog = "MODIFICACION FACTURA Nro: " & .nro_factura & " " & .fecha.ToShortDateString & ". Proveedor: " & Cls.Proveedor.v_ProveedorAyN & ". Importe: $" & .v_TotalFactura.ToString & ". Observ: " & .observacion
+            End With
         End If
     End Sub
 

@@ -9,7 +9,7 @@ Partial Public Class FrmFacturaCompraCantidad
 
     Dim Cls As New ClsFacturaCompraCantidad
     Dim bgsLineas As New BindingSource
-    Dim bgsFacturaImpuesto As New BindingSource
+    Dim bgsFacturaImpuesto As New BindingSource(GetType(modEntities.factura_impuesto), "")
     Dim modificar As Boolean = False
     Dim CargarServiocCompraMercaderia As Boolean = False
     Dim soloGastos As Boolean = False

@@ -46,6 +46,8 @@ Partial Public Class FrmFacturaCompraCantidad
 
         AdecuarSeccionMonedas()
 
+        ' Mono maps a grid's columns only when its BindingSource already holds the table (or the item type).
+        bgsLineas.DataSource = Cls.FacturaLineasSource(dgvLineas)
         dgvLineas.DataSource = bgsLineas
         dgvFacturaImpuesto.DataSource = bgsFacturaImpuesto
 
@@ -214,6 +216,7 @@ Partial Public Class FrmFacturaCompraCantidad
                 Cls.CargarRemitoEnFactura(CargarServiocCompraMercaderia, Agrupa, chkConIva.Checked)
 
                 bgsLineas.DataSource = Cls.FacturaLineasSource(dgvLineas)
+                dgvLineas_DataBindingComplete(dgvLineas, Nothing) ' Mono raises none when the source's list changes
                 ErrorProvider1.SetError(btnAgregarProducto, Nothing)
                 lblInfo.Visible = False
             End If

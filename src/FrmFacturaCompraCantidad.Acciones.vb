@@ -162,7 +162,12 @@ Partial Public Class FrmFacturaCompraCantidad
     ''' </summary>
     Private Sub Guardar(parcial As Boolean)
         ErrorProvider1.Clear()
-        If Not ValidateChildren() Then Exit Sub
+        ' Only the header's dates are checked here: the product entry fields are validated when a
+        ' line is added, and stay empty once the lines are loaded.
+        Dim ce As New System.ComponentModel.CancelEventArgs
+        dtpFecha_Validating(dtpFecha, ce)
+        dtpVencimiento_Validating(dtpVencimiento, ce)
+        If ce.Cancel Then Exit Sub
         If txtComprobante1.Text.Trim = "" OrElse txtComprobante2.Text.Trim = "" Then
             ErrorProvider1.SetError(txtComprobante2, "Ingrese el número de comprobante")
             Exit Sub
@@ -184,7 +189,11 @@ Partial Public Class FrmFacturaCompraCantidad
 
         Dim lstFlAct As List(Of factura_linea) = Nothing
         If chkActualizarCosto.Visible AndAlso chkActualizarCosto.Checked Then
-            lstFlAct = Cls.Factura.lst_FacturaLinea.FindAll(Function(fl) fl.producto_id > 0 AndAlso fl.EstadoFila <> "D")
+            ' The products to update, and what to update in them, are chosen in DlgProductosDetalle.
+            Using dlg As New DlgProductosDetalle(Cls, MonedaCarga)
+                If dlg.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            End Using
+            lstFlAct = Cls.Factura.lst_FacturaLinea.FindAll(Function(fl) fl.producto_id > 0 AndAlso fl.EstadoFila <> "D" AndAlso fl.vSeleccionadoAct)
         End If
 
         Cls.IniciarTrn()
@@ -267,12 +276,22 @@ Partial Public Class FrmFacturaCompraCantidad
         btnModificarLinea_Click(sender, e)
     End Sub
 
+    ''' <summary>
+    ''' The expense types offered are those related to the chosen cost centre (or to none), after the
+    ''' "(Tipo de Gasto)" placeholder that ValidarGasto rejects; the "(Centro de Costos)" placeholder
+    ''' offers none.
+    ''' </summary>
     Private Sub cbxCentroCosto_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbxCentroCosto.SelectedIndexChanged
-        ' The chosen cost centre (its entidad_id) goes to every line; 0 is the "(Centro de Costos)" placeholder.
-        If Not IsNumeric(cbxCentroCosto.SelectedValue) OrElse CInt(cbxCentroCosto.SelectedValue) = 0 Then Return
-        For Each fl In Cls.Factura.lst_FacturaLinea
-            fl.entidad_id = CInt(cbxCentroCosto.SelectedValue)
-        Next
+        Dim cc = TryCast(cbxCentroCosto.SelectedItem, centro_costo)
+        Dim lista As New List(Of gasto_tipo) From {New gasto_tipo With {.id = 0, .descripcion = "(Tipo de Gasto)"}}
+        If cc IsNot Nothing AndAlso cc.entidad_id > 0 Then
+            lista.AddRange(ClsEnumerados.Instancia.lst_Gasto_tipo.Where(Function(g) Not g.baja AndAlso (g.centro_costo_id = cc.id OrElse g.centro_costo_id = 0)))
+        End If
+        With cbxGasto
+            .ValueMember = "id"
+            .DisplayMember = "descripcion"
+            .DataSource = lista
+        End With
     End Sub
 
     Private Sub cmsAccionesFactura_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles cmsAccionesFactura.Opening

@@ -164,9 +164,9 @@ Partial Public Class FrmFacturasCompra
 
     Public Sub tbcPestanias_SelectedIndexChanged(sender As Object, e As EventArgs) Handles tbcFacturas.SelectedIndexChanged
 
-        ' Logging, reload and hotkeys apply only while this tab is selected. Leaving it removes
-        ' the hotkeys, so they stay active only on this tab.
-        If CType(tbpFacturasCompra.Parent, TabControl).SelectedTab Is tbpFacturasCompra Then
+        ' Logging, reload and hotkeys apply only while this tab is selected. Leaving it (or the page
+        ' being moved out of its tab control, as FrmGestionBanco does) removes the hotkeys.
+        If TypeOf tbpFacturasCompra.Parent Is TabControl AndAlso CType(tbpFacturasCompra.Parent, TabControl).SelectedTab Is tbpFacturasCompra Then
 
             Dim logAcceso As New log_acceso
             logAcceso.LoguearFormularioAutorizacionParametro("FORMULARIO", Me, "")

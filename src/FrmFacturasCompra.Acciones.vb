@@ -157,7 +157,7 @@ Partial Public Class FrmFacturasCompra
 
     Private Sub btnNotaCreditoFcCompra_Click(sender As Object, e As EventArgs) Handles btnNotaCreditoFcCompra.Click
         If Not HayFactura() Then Return
-        AbrirRegistracion(New FrmRegistracionProv_2015("C", Cls.Factura))
+        AbrirRegistracion(New FrmRegistracionProv_2015("C", frmCreditoDebito.CopiaParaNota(Cls.Factura)))
     End Sub
 
     ''' <summary>A partial invoice is taken up again where it was left.</summary>

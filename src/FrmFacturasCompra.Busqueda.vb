@@ -42,6 +42,8 @@ Partial Public Class FrmFacturasCompra
         Cursor = Cursors.WaitCursor
         Try
             Cls.CargarlstFacturasCompra(desde, hasta, sucursalId, cuentaId, txtNumero.Text.Trim)
+            ' Mono's grid fails when the current row lies past the end of the new list.
+            bgsFacturas.Position = 0
             bgsFacturas.DataSource = Cls.lstFacturasCompra
         Finally
             Cursor = Cursors.Default

@@ -63,6 +63,10 @@ Public Class FrmLiquidacionSimple
     Private Sub btnAgregarPago_Click(sender As Object, e As EventArgs) Handles btnAgregarPago.Click
         Dim dlg As New DlgPagoProveedor(ClsVariablesSesion.Instancia, Cls.OrdenPago)
         If dlg.ShowDialog = DialogResult.OK AndAlso dlg.Tag IsNot Nothing Then
+            ' With cheques the dialog hands back every payment of the order (copies of those already
+            ' in it, through ClsPagosProveedores.getPagosOrden) and the new cheques: that list
+            ' replaces the order's. Otherwise it hands back only the new payment.
+            If CType(dlg.Tag, List(Of pago_prov)).Exists(Function(p) p.Forma_pago.tipo.Contains("CHEQUE")) Then Cls.OrdenPago.lst_PagoProv.Clear()
             For Each pp As pago_prov In CType(dlg.Tag, List(Of pago_prov))
                 If Not Cls.OrdenPago.lst_PagoProv.Contains(pp) Then Cls.OrdenPago.lst_PagoProv.Add(pp)
             Next
@@ -79,14 +83,19 @@ Public Class FrmLiquidacionSimple
     Private Sub btnConfirmar_Click(sender As Object, e As EventArgs) Handles btnConfirmar.Click
         If MessageBox.Show("¿Confirma el pago?", "Atención", MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Exit Sub
         Cls.CrearOrdenPagoSeleccion()
+        ' The payments are linked (VincularPagoADedua) to the selected debts, each for the amount
+        ' chosen to pay; a credit note taken keeps its debit.
+        Cls.lstLibroDiario = Cls.lstLibroDiarioSel.Select(Function(l) DeudaSeleccionada(l)).ToList
         If Cls.OrdenPago.nro_orden = 0 Then Cls.OrdenPago.nro_orden = orden_pago.ReturnLastNro(Cls.OrdenPago.pto_vta_id)
         Cls.IniciarTrn()
         Try
             For Each pp In Cls.OrdenPago.lst_PagoProv
                 Cls.VincularPagoADedua(pp)
             Next
-            Cls.PreservarOrdenPagoPendiente()
-            Cls.ConfirmarLiquidacion()
+            ' The order is paid at once, without the movement account: its process holds the
+            ' payments against the debts its lines cancel, so voiding or deleting it undoes them.
+            Cls.PreservarOrdenPagoPendiente(False)
+            Cls.ConfirmarLiquidacion(Nothing, Nothing, Nothing, False)
             Cls.getTrn.Commit()
         Catch ex As Exception
             Cls.getTrn.Rollback()
@@ -96,6 +105,13 @@ Public Class FrmLiquidacionSimple
         MessageBox.Show("Se registró la Orden de Pago Nro. " & Cls.OrdenPago.nro_orden & ".", "Pago a Proveedor")
         Me.Close()
     End Sub
+
+    Private Function DeudaSeleccionada(l As libro_diario) As libro_diario
+        Dim ld As libro_diario = l.Clone
+        ld.debe = If(l.vImporteModificado < 0, -l.vImporteModificado, 0)
+        ld.haber = If(l.vImporteModificado > 0, l.vImporteModificado, 0)
+        Return ld
+    End Function
 
     Private Sub btnCerrar_Click(sender As Object, e As EventArgs) Handles btnCerrar.Click
         Me.Close()

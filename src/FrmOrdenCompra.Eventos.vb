@@ -33,9 +33,10 @@ Partial Public Class FrmOrdenCompra
         lblNroSuc.Text = oc.Sucursal.nro.ToString("0000")
         txtNroOrden.ReadOnly = True
         txtNroOrden.Text = If(oc.id > 0, oc.id.ToString("00000000"), "")
-        txtSucursal.Text = oc.Sucursal.nombre
         dtpVencimiento.Value = If(oc.fecha_entrega > dtpVencimiento.MinDate, oc.fecha_entrega, ClsMain.FechaHoy)
         txtObservaciones.Text = oc.observaciones
+        ' Mono draws no text in a label lower than its font's line: the total's label gets that height.
+        lblValorTotal.Height = Math.Max(lblValorTotal.Height, lblValorTotal.Font.Height + 2)
         cbxTipo.Items.Clear()
         cbxTipo.Items.AddRange(New Object() {"BIENES DE USO", "BIENES DE CAMBIO"})
         cbxTipo.Text = If(String.IsNullOrEmpty(oc.tipo), seleccTipoOrdenCompra, oc.tipo)
@@ -57,7 +58,7 @@ Partial Public Class FrmOrdenCompra
         ' Line tabs
         Dim lstIva = ClsEnumerados.Instancia.lst_impuesto.FindAll(Function(x) x.grupo.ToUpper = "IVA").GroupBy(Function(x) x.valor).Select(Function(g) g.First).OrderBy(Function(x) x.valor).ToList
         For Each cbx In {cbxIvaProducto, cbxIvaGasto, cbxIvaServ}
-            cbx.DisplayMember = "nombre"
+            cbx.DisplayMember = "descripcion"
             cbx.ValueMember = "valor"
             cbx.DataSource = lstIva.ToList
         Next
@@ -95,8 +96,10 @@ Partial Public Class FrmOrdenCompra
         End If
 
         dgvOrdenCompraLinea.AutoGenerateColumns = False
-        dgvOrdenCompraLinea.DataSource = bgsOrdenCompraLinea
+        ' The source gets its list before the grid binds to it: Mono's grid does not map its
+        ' columns when bound to a BindingSource that has no data source yet.
         MostrarLineas()
+        dgvOrdenCompraLinea.DataSource = bgsOrdenCompraLinea
         LimpiarLinea()
     End Sub
 
@@ -124,8 +127,12 @@ Partial Public Class FrmOrdenCompra
     End Function
 
     Private Sub MostrarLineas()
+        ' Mono's grid fails when the list shrinks under a current row past its new end.
+        bgsOrdenCompraLinea.Position = 0
         bgsOrdenCompraLinea.DataSource = LineasVisibles()
         bgsOrdenCompraLinea.ResetBindings(False)
+        ' Mono raises no DataBindingComplete on a reset: the columns and the total follow here.
+        dgvOrdenCompraLinea_DataBindingComplete(dgvOrdenCompraLinea, Nothing)
     End Sub
 
     Private Sub dgvOrdenCompraLinea_DataBindingComplete(sender As Object, e As DataGridViewBindingCompleteEventArgs) Handles dgvOrdenCompraLinea.DataBindingComplete
@@ -226,8 +233,26 @@ Partial Public Class FrmOrdenCompra
                 CargarProducto(Cls.lstProducto(0))
             Case Else
                 Dim prod = ElegirProducto(Cls.lstProducto)
-                If prod IsNot Nothing Then CargarProducto(prod)
+                If prod IsNot Nothing Then IngresarLineaProducto(prod)
         End Select
+    End Sub
+
+    ''' <summary>
+    ''' The product picked from the search list is entered through FrmIngresarOrdCompraLinea
+    ''' (quantity, VAT and gross cost) and added as a new line.
+    ''' </summary>
+    Private Sub IngresarLineaProducto(prod As producto)
+        Using frm As New FrmIngresarOrdCompraLinea(prod)
+            If frm.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            LimpiarLinea()
+            Dim linea = LineaAGrabar()
+            linea.producto_id = prod.id
+            linea.descripcion = prod.descripcion
+            linea.cantidad = frm.nudCantidad
+            linea.importe = frm.CostoProducto
+            linea.iva = frm.IvaProducto
+            LineaGrabada()
+        End Using
     End Sub
 
     Private Function ElegirProducto(lst As List(Of producto)) As producto

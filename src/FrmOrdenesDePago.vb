@@ -88,7 +88,7 @@ Public Class FrmOrdenesDePago
         ElseIf e.ColumnIndex = colEstado.Index Then
             If op.anulado > 0 Then
                 e.Value = "ANULADA"
-            ElseIf op.confirmado IsNot Nothing AndAlso CDate(op.confirmado) > #1/1/1900# Then
+            ElseIf op.confirmado > #1/1/1900# Then
                 e.Value = "CONFIRMADA"
             Else
                 e.Value = "PENDIENTE"
@@ -120,13 +120,14 @@ Public Class FrmOrdenesDePago
         Dim op = OrdenSeleccionada()
         If op Is Nothing Then Exit Sub
         If MessageBox.Show("¿Anular la Orden de Pago Nro. " & op.nro_orden & "?", "Atención", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) <> DialogResult.Yes Then Exit Sub
-        Cls.OrdenPago = op
-        Cls.IniciarTrn()
+        ' ClsLiquidacionProv voids it through ClsOrdenesDePago and reverses its journal entries.
+        Dim Liq As New ClsLiquidacionProv With {.OrdenPago = op, .Proveedor = Cls.Proveedor}
+        Liq.IniciarTrn()
         Try
-            Cls.AnularOrdenDePago()
-            Cls.getTrn.Commit()
+            Liq.AnularOrdenPago()
+            Liq.getTrn.Commit()
         Catch ex As Exception
-            Cls.getTrn.Rollback()
+            Liq.getTrn.Rollback()
             MessageBox.Show("No se pudo anular la orden: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
         btnBuscarOrdenDePago_Click(Nothing, Nothing)

@@ -20,6 +20,9 @@ Public Class FrmPagosProv
         ClsEstilo.AplicarEstilo(Me, ClsVariablesSesion.Instancia)
         lblProveedor.Text = "Proveedor: " & Cls.Proveedor.razon_social & If(Cls.OrdenPago.id > 0, "  -  Orden de Pago Nro. " & Cls.OrdenPago.nro_orden, "")
         Cls.getPagosOrden()
+        ' A saved order (opened from FrmOrdenesDePago) is only shown: its lines were already posted
+        ' when it was confirmed, so no payments are added to it here.
+        btnAgregar.Enabled = (Cls.OrdenPago.id = 0)
         MostrarPagos()
     End Sub
 
@@ -65,13 +68,28 @@ Public Class FrmPagosProv
         If Cls.OrdenPago.id = 0 Then Cls.OrdenPago.EstadoFila = "N"
         If Cls.OrdenPago.nro_orden = 0 Then Cls.OrdenPago.nro_orden = orden_pago.ReturnLastNro(Cls.OrdenPago.pto_vta_id)
         Cls.OrdenPago.lst_PagoProv = Cls.lst_PagoProv.FindAll(Function(p) p.id = 0)
+        If Cls.OrdenPago.id = 0 Then
+            ' A new order cancels the supplier's pending debts, the oldest due first, for what its
+            ' payments add up to; the payments are then linked to those debts.
+            Liq.CargarComprobantesDisponibles(Date.MinValue, Date.MaxValue)
+            Liq.SeleccionarComprobantes(Cls.OrdenPago.lst_PagoProv.Sum(Function(p) CDec(p.importe)))
+            Liq.CrearOrdenPagoSeleccion()
+            Liq.lstLibroDiario = Liq.lstLibroDiarioSel.Select(Function(l)
+                                                                   Dim ld As libro_diario = l.Clone
+                                                                   ld.debe = If(l.vImporteModificado < 0, -l.vImporteModificado, 0)
+                                                                   ld.haber = If(l.vImporteModificado > 0, l.vImporteModificado, 0)
+                                                                   Return ld
+                                                               End Function).ToList
+        End If
         Liq.IniciarTrn()
         Try
             For Each pp In Cls.OrdenPago.lst_PagoProv
                 Liq.VincularPagoADedua(pp)
             Next
-            Liq.PreservarOrdenPagoPendiente()
-            Liq.ConfirmarLiquidacion()
+            ' The order is paid at once, without the movement account: its process holds the
+            ' payments against the debts its lines cancel, so voiding or deleting it undoes them.
+            Liq.PreservarOrdenPagoPendiente(False)
+            Liq.ConfirmarLiquidacion(Nothing, Nothing, Nothing, False)
             Liq.getTrn.Commit()
         Catch ex As Exception
             Liq.getTrn.Rollback()

@@ -9,8 +9,20 @@ Partial Public Class FrmRegistracionProv
 
     Private Sub RefrescarGrillas()
         bgsLineas.DataSource = Cls.FacturaLineasSource(dgvLineas)
+        Cls.AgragarFilaTotales(dgvLineas)
         bgsFacturaExtra.DataSource = Cls.Factura.lst_FacturaExtra.FindAll(Function(x) x.EstadoFila <> "D")
         bgsFacturaImpueso.DataSource = Cls.Factura.lst_FacturaImpuesto.FindAll(Function(x) x.EstadoFila <> "D")
+        ActualizarTotales()
+    End Sub
+
+    ''' <summary>The totals box follows the voucher, as in FrmFacturaCompraCantidad.</summary>
+    Private Sub ActualizarTotales()
+        With Cls.Factura
+            lblTotalBruto.Text = .v_TotalFacturaBruto.ToString("C2")
+            lblTotIva.Text = .v_TotalIva.ToString("C2")
+            lblTotImpuestos.Text = (.v_TotalImpuestosCredito - .v_TotalImpuestosDebito + .v_TotalImpuestosOtro).ToString("C2")
+            lblTotalFactura.Text = .v_TotalFactura.ToString("C2")
+        End With
     End Sub
 
 #Region "Impuestos"
@@ -187,6 +199,7 @@ Partial Public Class FrmRegistracionProv
     Private Sub dgvLineas_DataBindingComplete(sender As Object, e As DataGridViewBindingCompleteEventArgs) Handles dgvLineas.DataBindingComplete
         ' The totals row closes the grid.
         If dgvLineas.RowCount > 0 Then dgvLineas.Rows(dgvLineas.RowCount - 1).DefaultCellStyle.Font = New Font(dgvLineas.Font, FontStyle.Bold)
+        ActualizarTotales()
     End Sub
 
     ''' <summary>While a line is being edited the other tabs cannot be chosen.</summary>

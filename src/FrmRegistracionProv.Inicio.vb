@@ -251,6 +251,7 @@ Partial Public Class FrmRegistracionProv
             dtpVencimiento.Enabled = chkVencimiento.Checked
             txtObservaciones.Text = .observacion
             bgsLineas.DataSource = Cls.FacturaLineasSource(dgvLineas)
+            Cls.AgragarFilaTotales(dgvLineas)
             bgsFacturaExtra.DataSource = .lst_FacturaExtra.FindAll(Function(x) x.EstadoFila <> "D")
             bgsFacturaImpueso.DataSource = .lst_FacturaImpuesto.FindAll(Function(x) x.EstadoFila <> "D")
         End With
@@ -306,6 +307,18 @@ Partial Public Class FrmRegistracionProv
             Close()
             Return
         End If
+        ' A credit note stores its amounts negative, as PersistirNotaCredDeb does with its extras
+        ' and taxes.
+        If Cls.Factura.tipo_factura = "NC COMPRA" Then
+            For Each fl In Cls.Factura.lst_FacturaLinea.FindAll(Function(x) x.EstadoFila <> "D")
+                If fl.precio > 0 Then fl.precio = -fl.precio
+                For Each flp In fl.lst_Factura_Linea_Precio
+                    If flp.importe > 0 Then flp.importe = -flp.importe
+                Next
+            Next
+        End If
+        ' Lines entered with only a price entry take their price and currency from it.
+        Cls.AdecuarPreciosDeLineas()
         Cls.IniciarTrn()
         Try
             If Cls.Factura.tipo_factura = "NC COMPRA" OrElse Cls.Factura.tipo_factura = "ND COMPRA" Then

@@ -11,8 +11,8 @@ Partial Public Class FrmRegistracionProv_2015
 
     Public Cls As New ClsFacturas
     Public bgsLineas As New BindingSource
-    Dim bgsFacturaExtra As New BindingSource
-    Dim bgsFacturaImpueso As New BindingSource
+    Dim bgsFacturaExtra As New BindingSource(GetType(factura_extra), "")
+    Dim bgsFacturaImpueso As New BindingSource(GetType(factura_impuesto), "")
     Dim ClsCom As New modComunicacion.ClsComunicacion
     Dim ClsServ As New modServicios.ClsServicios
     Dim guardar As Boolean = True

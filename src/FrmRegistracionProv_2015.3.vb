@@ -181,6 +181,12 @@ Partial Public Class FrmRegistracionProv_2015
         End If
 
         ' The grids are bound before CargarFactura fills the binding sources.
+        ' Mono maps a grid's columns only when its BindingSource already holds the table (or the item type),
+        ' and the grids generate no columns of their own.
+        dgvLineas.AutoGenerateColumns = False : dgvFacturaExtra.AutoGenerateColumns = False : dgvFacturaImpuesto.AutoGenerateColumns = False
+        bgsLineas.DataSource = Cls.FacturaLineasSource(dgvLineas)
+        bgsFacturaExtra.DataSource = GetType(factura_extra)
+        bgsFacturaImpueso.DataSource = GetType(factura_impuesto)
         dgvLineas.DataSource = bgsLineas
         dgvFacturaExtra.DataSource = bgsFacturaExtra
         dgvFacturaImpuesto.DataSource = bgsFacturaImpueso

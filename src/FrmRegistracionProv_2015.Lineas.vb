@@ -44,7 +44,7 @@ Partial Public Class FrmRegistracionProv_2015
         For Each oRow In dgvLineas.Rows
             If oRow.Index + 1 < dgvLineas.RowCount Then
                 For Each oCell In oRow.Cells
-                    If oRow.Index = dgvLineas.CurrentRow.Index Then
+                    If dgvLineas.CurrentRow IsNot Nothing AndAlso oRow.Index = dgvLineas.CurrentRow.Index Then
                         oCell.Style.BackColor = colSelBack
                         oCell.Style.ForeColor = colorSelFactura
 

@@ -7,8 +7,9 @@ Imports System.ComponentModel
 
 Public Class FrmRemitosProveedor
     Private bgsRemitos As New BindingSource
-    Private bgsRemitoLineaAgrupado As New BindingSource
-    Private bgsRemitoMovimiento As New BindingSource
+    ' The detail sources know their row type before the grids bind to them (Mono's grid maps its columns only then).
+    Private bgsRemitoLineaAgrupado As New BindingSource With {.DataSource = GetType(remitoLineaViewModel)}
+    Private bgsRemitoMovimiento As New BindingSource With {.DataSource = GetType(remitoLineaViewModel)}
     Private COLOR_ANULACION As Color = Color.Red
     Private COL_BACK As Color
     Private COL_SEL_BACK As Color

@@ -19,9 +19,10 @@ Public Class frmCred_deb_tipo
         cbxTipoNota.DataSource = ClsEnumerados.Instancia.lst_tipoImpuesto
         cbxAplicable.DataSource = ClsEnumerados.Instancia.lst_Cred_Deb_Tipo_Aplicable
 
-        dgvCredDebTipo.DataSource = bgsCredDebTipo
-
+        ' Mono maps the grid's columns only when its BindingSource already holds the list.
         bgsCredDebTipo.DataSource = ClsEnumerados.Instancia.lst_credDebTipo
+
+        dgvCredDebTipo.DataSource = bgsCredDebTipo
 
         Habilitar(False)
 
@@ -179,6 +180,8 @@ Public Class frmCred_deb_tipo
     Private Sub btnEliminar_Click(sender As Object, e As EventArgs) Handles btnEliminar.Click
         Cls.CredDebTipo.EstadoFila = "D"
         Cls.PersistirCreDeb()
+        ' Mono's grid fails when the current row lies past the end of the new list.
+        bgsCredDebTipo.Position = 0
         ' Setting Text raises TextChanged, which runs Filtrar.
         txtBuscar.Text = ""
 

@@ -32,10 +32,36 @@ Public Class frmCreditoDebito
 
     Private Sub btnNota_Click(sender As Object, e As EventArgs) Handles btnNotaCredito.Click, btnNotaDebito.Click
         If dgvFacturas.CurrentRow Is Nothing Then Return
-        Dim fac = CType(dgvFacturas.CurrentRow.DataBoundItem, factura)
+        Dim fac = CopiaParaNota(CType(dgvFacturas.CurrentRow.DataBoundItem, factura))
         Using frm As New FrmRegistracionProv_2015(If(sender Is btnNotaDebito, "D", "C"), fac)
             If frm.ShowDialog(Me) = DialogResult.OK Then btnBuscar_Click(Nothing, Nothing)
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' The invoice read again with its lines, prices, taxes and extras as new rows (id 0), so that
+    ''' the note made from it is saved as a voucher of its own and the invoice stays as it is.
+    ''' </summary>
+    Friend Shared Function CopiaParaNota(fac As factura) As factura
+        Dim c As New factura
+        c.FillByfactura(fac.id, ClsVariablesSesion.Instancia.getConn)
+        For Each fl In c.lst_FacturaLinea
+            For Each flp In fl.lst_Factura_Linea_Precio
+                flp.id = 0
+            Next
+            fl.id = 0
+        Next
+        c.lst_FacturaImpuesto.ForEach(Sub(fi) fi.id = 0)
+        c.lst_FacturaExtra.ForEach(Sub(fe) fe.id = 0)
+        c.id = 0
+        c.proceso_id = 0
+        c.Proceso = Nothing
+        Return c
+    End Function
+
+    ''' <summary>Form1 shows the screen modeless, where the button's DialogResult alone does not close it.</summary>
+    Private Sub btnCerrar_Click(sender As Object, e As EventArgs) Handles btnCerrar.Click
+        Close()
     End Sub
 
     Private Sub dgvFacturas_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvFacturas.CellDoubleClick

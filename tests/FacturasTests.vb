@@ -1,0 +1,131 @@
+Imports modCompras
+
+''' <summary>
+''' Jobs 3 (FrmFacturaCompra over ClsFacturas) and 4 (FrmFacturaCompraCantidad over
+''' ClsFacturaCompraCantidad, from remito 372 of supplier 25), as the screens join the classes.
+''' </summary>
+Public Class FacturasTests
+    Implements IClassFixture(Of BaseDatos)
+
+    Public Sub New(bd As BaseDatos)
+        With ClsVariablesSesion.Instancia
+            .Sucursal.FillBysucursal(3, .getConn)
+            .Usuario.FillByUsuario(1, .getConn)
+            .Empresa.FillByempresa(.Sucursal.empresa_id, .getConn)
+        End With
+    End Sub
+
+    Private Shared Function Cuenta(sql As String, ParamArray p() As Object) As Decimal
+        Dim v = EntidadBase.Consultar(sql, ClsVariablesSesion.Instancia.getConn, ClsVariablesSesion.Instancia.getTrn, p).Rows(0)(0)
+        Return If(IsDBNull(v), 0D, CDec(v))
+    End Function
+
+    ''' <summary>An invoice of supplier 1 with one line (10 x 121 with IVA 21) and a perception of 25.</summary>
+    Private Shared Function NuevaFacturaProveedor1(nro As String) As ClsFacturas
+        Dim cls As New ClsFacturas
+        cls.Proveedor.FillByproveedor(1, ClsVariablesSesion.Instancia.getConn)
+        With cls.Factura
+            .tipo_factura = "COMPRA" : .tipo = "A" : .conciliado = True : .v_real = True
+            .Entidad = cls.Proveedor.Entidad : .entidad_id = cls.Proveedor.entidad_id
+            .sucursal_id = 3 : .nro_factura = nro : .fecha = ClsMain.FechaHoy
+            .lst_FacturaLinea.Add(New factura_linea With {.EstadoFila = "N"c, .descripcion = "TORNILLO HEXAGONAL 1/4 X 2", .producto_id = 1,
+                                                         .cantidad = 10, .precio = 121, .iva = 21})
+            .lst_FacturaImpuesto.Add(New factura_impuesto With {.EstadoFila = "N"c, .impuesto_id = 5, .importe = 25})
+        End With
+        Return cls
+    End Function
+
+    <Fact>
+    Public Sub FacturaCompra_RegistraFacturaLineasImpuestosYAsientosBalanceados()
+        Dim cls = NuevaFacturaProveedor1("0001-00000501")
+        Assert.True(cls.NroFacturaValido())
+        Assert.Equal(1235D, CDec(cls.Factura.v_TotalFactura))
+        cls.IniciarTrn()
+        cls.PersistirFacturaCompra()
+        cls.getTrn.Commit()
+
+        Dim id = cls.Factura.id
+        Dim proc = cls.Factura.proceso_id
+        Assert.Equal(1D, Cuenta("SELECT COUNT(*) FROM factura WHERE id = @id AND entidad_id = 1001 AND tipo_factura = 'COMPRA'", "@id", id))
+        Assert.Equal(1210D, Cuenta("SELECT SUM(cantidad * precio) FROM factura_linea WHERE factura_id = @id", "@id", id))
+        Assert.Equal(25D, Cuenta("SELECT SUM(importe) FROM factura_impuesto WHERE factura_id = @id", "@id", id))
+        ' Goods 1000 + IVA 210 + perception 25 against the supplier's 1235.
+        Assert.Equal(1235D, Cuenta("SELECT SUM(debe) FROM libro_diario WHERE proceso_id = @p", "@p", proc))
+        Assert.Equal(1235D, Cuenta("SELECT SUM(haber) FROM libro_diario WHERE proceso_id = @p AND cuenta_id DIV 100 = 211000", "@p", proc))
+        Assert.Equal(210D, Cuenta("SELECT SUM(debe) FROM libro_diario WHERE proceso_id = @p AND cuenta_id = 11500001", "@p", proc))
+    End Sub
+
+    <Fact>
+    Public Sub NroFacturaValido_RechazaElNumeroYaRegistradoDelProveedor()
+        Dim cls = NuevaFacturaProveedor1("0001-00000502")
+        cls.IniciarTrn()
+        cls.PersistirFacturaCompra()
+        cls.getTrn.Commit()
+
+        Dim otra = NuevaFacturaProveedor1("0001-00000502")
+        Assert.False(otra.NroFacturaValido())
+        otra.Factura.nro_factura = "0001-00000503"
+        Assert.True(otra.NroFacturaValido())
+        ' Re-registering the saved invoice does not clash with itself.
+        Assert.True(cls.NroFacturaValido())
+    End Sub
+
+    ''' <summary>A partial save keeps lines and remito links without journal entries (rolled back here so the
+    ''' remito stays pending); the final one posts them balanced.</summary>
+    <Fact>
+    Public Sub FacturaCompraCantidad_DesdeRemito372_GuardaParcialSinAsientosYFinalAsentada()
+        For Each parcial In {True, False}
+            Dim prv As New proveedor
+            prv.FillByproveedor(25, ClsVariablesSesion.Instancia.getConn)
+            Dim rem1 As New remito()
+            rem1.FillByremito(372, ClsVariablesSesion.Instancia.getConn)
+            Dim cls As New ClsFacturaCompraCantidad
+            cls.lstRemito = New List(Of remito) From {rem1}
+            cls.lstRemitoLinea.AddRange(remito_linea.FillListByRemito(372, ClsVariablesSesion.Instancia.getConn))
+            cls.Proveedor = prv
+            With cls.Factura
+                .tipo_factura = "COMPRA" : .conciliado = True : .EstadoFila = "N"c : .tipo = "A"
+                .Entidad = prv.Entidad : .entidad_id = prv.entidad_id
+            End With
+            cls.CargarRemitoEnFactura(False, False, True)
+            Assert.Equal(2, cls.Factura.lst_FacturaLinea.Count)
+            ' 8 x 95000 and 4 x 120000, plus IVA 21.
+            Assert.Equal(1500400D, CDec(cls.Factura.v_TotalFactura))
+            cls.Factura.nro_factura = "0001-00010372"
+            cls.Factura.fecha = ClsMain.FechaHoy
+            cls.Factura.vFacturaParcialAdic = If(parcial, 1, 0)
+
+            cls.IniciarTrn()
+            cls.PersistirFacturaCompra(False, 1, Nothing, parcial, 1)
+            Dim p = cls.Factura.proceso_id
+            Assert.Equal(2D, Cuenta("SELECT COUNT(*) FROM factura_linea fl JOIN factura_linea_remito_linea x ON x.factura_linea_id = fl.id " &
+                                    "WHERE fl.factura_id = @id AND x.remito_linea_id IN (10001, 10002)", "@id", cls.Factura.id))
+            Dim debe = Cuenta("SELECT SUM(debe) FROM libro_diario WHERE proceso_id = @p", "@p", p)
+            Assert.Equal(If(parcial, 0D, 1500400D), debe)
+            Assert.Equal(debe, Cuenta("SELECT SUM(haber) FROM libro_diario WHERE proceso_id = @p", "@p", p))
+            If parcial Then cls.getTrn.Rollback() Else cls.getTrn.Commit()
+        Next
+    End Sub
+
+    ''' <summary>A line with a bonificacion: goods before it and its VAT against the bonificacion with its VAT.</summary>
+    <Fact>
+    Public Sub FacturaCompraCantidad_LineaConBonificacion_AsientoBalanceado()
+        Dim cls As New ClsFacturaCompraCantidad
+        cls.Proveedor.FillByproveedor(25, ClsVariablesSesion.Instancia.getConn)
+        With cls.Factura
+            .tipo_factura = "COMPRA" : .conciliado = True : .EstadoFila = "N"c : .tipo = "A"
+            .Entidad = cls.Proveedor.Entidad : .entidad_id = cls.Proveedor.entidad_id
+            .nro_factura = "0012-00010500" : .fecha = ClsMain.FechaHoy
+            .lst_FacturaLinea.Add(New factura_linea With {.EstadoFila = "N"c, .descripcion = "CUBIERTA 195/65 R15 ENERGY",
+                                                         .cantidad = 8, .precio = 95000, .bonificacion = 38000, .iva = 21})
+        End With
+        Assert.Equal(722000D, CDec(cls.Factura.v_TotalFactura))
+        cls.IniciarTrn()
+        cls.PersistirFacturaCompra()
+        cls.getTrn.Commit()
+        Dim p = cls.Factura.proceso_id
+        Assert.Equal(722000D, Math.Round(Cuenta("SELECT SUM(debe) - SUM(haber) + 722000 FROM libro_diario WHERE proceso_id = @p", "@p", p), 2))
+        Assert.Equal(722000D, Cuenta("SELECT SUM(haber) FROM libro_diario WHERE proceso_id = @p AND cuenta_id = 21100001", "@p", p))
+    End Sub
+
+End Class

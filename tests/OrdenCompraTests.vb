@@ -1,0 +1,175 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports modCompras
+
+''' <summary>
+''' Jobs 9-10 (purchase orders: the order screen, their authorisation, invoicing and the reorder
+''' point) on the rows of the ordenes de compra section, then the rules of totals and states.
+''' </summary>
+Public Class OrdenCompraTests
+    Implements IClassFixture(Of BaseDatos)
+
+    Public Sub New(bd As BaseDatos)
+        With ClsVariablesSesion.Instancia
+            .Sucursal.FillBysucursal(3, .getConn)
+            .Usuario.FillByUsuario(1, .getConn)
+            .Empresa.FillByempresa(.Sucursal.empresa_id, .getConn)
+        End With
+    End Sub
+
+    Private Shared Function Proveedor1() As proveedor
+        Dim p As New proveedor
+        p.FillByproveedor(1, ClsVariablesSesion.Instancia.getConn)
+        Return p
+    End Function
+
+    Private Shared Function Campo(f As Form, nombre As String) As Object
+        ' Controls declared WithEvents are properties.
+        Return f.GetType.GetProperty(nombre, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(f)
+    End Function
+
+    Private Shared Function Escalar(sql As String, ParamArray p() As Object) As Object
+        Return EntidadBase.Escalar(sql, ClsVariablesSesion.Instancia.getConn, Nothing, p)
+    End Function
+
+    ''' <summary>Clicks the button and returns the texts of the message boxes it showed (each one closed).</summary>
+    Private Shared Function Pulsar(b As Button) As List(Of String)
+        Dim textos As New List(Of String)
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each m In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name.Contains("MessageBox")).ToList
+                                   Dim c = m.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                                   textos.Add(If(c Is Nothing, m.Text, CStr(c.GetValue(m))))
+                                   m.Close()
+                               Next
+                           End Sub
+        t.Start()
+        b.PerformClick()
+        t.Stop()
+        Return textos
+    End Function
+
+    ' ---- job 9: Form1's new order for supplier 1 ----
+
+    <Fact>
+    Public Sub FrmOrdenCompra_VaciaOSinCantidadAvisa_ConLineasGuardaOrdenYLineas()
+        Using f As New FrmOrdenCompra(Proveedor1(), ClsVariablesSesion.Instancia)
+            f.Show()
+            Dim err = CType(Campo(f, "ErrorProvider1"), ErrorProvider)
+            Dim antes = CInt(Escalar("SELECT COUNT(*) FROM ordencompra"))
+            Assert.Empty(Pulsar(CType(Campo(f, "btnAceptar"), Button)))
+            Assert.Equal("Cargue al menos una línea", err.GetError(CType(Campo(f, "dgvOrdenCompraLinea"), Control)))
+
+            ' A product found by its code, first without quantity.
+            CType(Campo(f, "txtCodigoProducto"), TextBox).Text = "7790000000011"
+            Pulsar(CType(Campo(f, "btnBuscarProducto"), Button))
+            Dim cant = CType(Campo(f, "numCant"), NumericUpDown)
+            cant.Value = 0
+            Pulsar(CType(Campo(f, "btnAgregarProducto"), Button))
+            Assert.Equal("La cantidad debe ser mayor que cero.", err.GetError(cant))
+            cant.Value = 10
+            Pulsar(CType(Campo(f, "btnAgregarProducto"), Button))
+
+            ' A service (concept) line at 21 %.
+            CType(Campo(f, "tbcLinea"), TabControl).SelectedTab = CType(Campo(f, "tbpServicio"), TabPage)
+            CType(Campo(f, "txtDescripcionServ"), TextBox).Text = "Instalacion"
+            CType(Campo(f, "txtImporteServ"), TextBox).Text = "5000"
+            CType(Campo(f, "cbxIvaServ"), ComboBox).SelectedValue = 21D
+            Pulsar(CType(Campo(f, "btnAgregarServ"), Button))
+
+            Dim msgs = Pulsar(CType(Campo(f, "btnAceptar"), Button))
+            Assert.Equal(antes + 1, CInt(Escalar("SELECT COUNT(*) FROM ordencompra")))
+            Dim id = CInt(Escalar("SELECT MAX(id) FROM ordencompra"))
+            Assert.Equal({"Se guardó la Orden de Compra 0001-" & id.ToString("00000000") & "."}, msgs)
+            Assert.Equal("1|INICIADO", CStr(Escalar("SELECT CONCAT(proveedor_id, '|', estado) FROM ordencompra WHERE id = @id", "@id", id)))
+            Dim oc As New ordencompra
+            oc.FillByordencompra(id, ClsVariablesSesion.Instancia.getConn)
+            Assert.Equal({"1|0|10", "0|20001|1"}, oc.lst_OrdencompraLinea.Select(Function(l) l.producto_id & "|" & l.servicio_id & "|" & CInt(l.cantidad)).ToArray)
+            Assert.Equal(10 * 150 * 1.21D + 5000 * 1.21D, oc.v_total)
+        End Using
+    End Sub
+
+    ' ---- job 10: authorise, invoice and delete through the authorisation classes ----
+
+    <Fact>
+    Public Sub AutorizarOrdenes_ListaAutorizaFacturaYElimina()
+        Dim cls As New ClsAutorizarOrdenesCompra
+        cls.CargarOrdenes(ClsMain.FechaHoy.AddDays(-60), ClsMain.FechaHoy)
+        Assert.Contains(20001, cls.lst_ordenCompra.Select(Function(o) o.id))
+        cls.Ordencompra = cls.lst_ordenCompra.Single(Function(o) o.id = 20001)
+        Assert.True(cls.Ordencompra.vVencida)
+
+        ' Enabled again (the screen's btnHabilitarVencida), then authorised as btnAutorizar does.
+        cls.Ordencompra.setAdicional("rehabilitada", "1")
+        Assert.False(cls.Ordencompra.vVencida)
+        With cls.Ordencompra
+            .fechahora_auth = ClsMain.FechaHora
+            .usuario_auth_id = ClsVariablesSesion.Instancia.Usuario.id
+            .estado = "APROBADO"
+            .lst_OrdencompraLinea = Nothing
+            .setAdicional("rehabilitada", "0")
+        End With
+        cls.IniciarTrn()
+        cls.PersistirOrdenCompra(False)
+        cls.getTrn.Commit()
+        Assert.Equal("APROBADO|1", CStr(Escalar("SELECT CONCAT(estado, '|', usuario_auth_id) FROM ordencompra WHERE id = 20001")))
+
+        ' Invoicing: the invoice screen's class takes the order's lines.
+        Dim fc As New ClsFacturaCompraCantidad
+        fc.lstOrdenCompraLinea.AddRange(cls.Ordencompra.lst_OrdencompraLinea)
+        fc.CargarOrdenEnFactura()
+        Dim fl = Assert.Single(fc.Factura.lst_FacturaLinea)
+        Assert.Equal("1|200|150", fl.producto_id & "|" & CInt(fl.cantidad) & "|" & CInt(fl.precio))
+
+        ' Deleting removes the order and its lines and leaves the log.
+        cls.Ordencompra.EstadoFila = "D"
+        cls.IniciarTrn()
+        cls.PersistirOrdenCompra(False)
+        cls.getTrn.Commit()
+        Assert.Equal(0, CInt(Escalar("SELECT COUNT(*) FROM ordencompra WHERE id = 20001")))
+        Assert.Equal(0, CInt(Escalar("SELECT COUNT(*) FROM ordencompra_linea WHERE ordencompra_id = 20001")))
+        Assert.Equal("id=20001", CStr(Escalar("SELECT adicionales FROM log WHERE accion = 'ELIMINA ORDEN COMPRA'")))
+    End Sub
+
+    ' ---- job 10 (host menu): reorder point → order ----
+
+    <Fact>
+    Public Sub PuntoPedido_GeneraOrdenConLosProductosBajoElPunto()
+        Dim pp As New modStock.ClsPuntoPedido With {.Proveedor = Proveedor1()}
+        pp.BuscarProductosBajoPuntoPedido()
+        Assert.Equal({"2|10", "1|100"}, pp.lstPuntoPedido.Select(Function(x) x.Producto.id & "|" & CInt(x.cant_pedir)).ToArray)
+        Using f As New FrmOrdenCompra(pp.Proveedor, ClsVariablesSesion.Instancia, False, "COMPRA", pp.lstPuntoPedido)
+            f.Show()
+            Pulsar(CType(Campo(f, "btnAceptar"), Button))
+        End Using
+        Dim id = CInt(Escalar("SELECT MAX(id) FROM ordencompra"))
+        Assert.Equal("BIENES DE CAMBIO|COMPRA", CStr(Escalar("SELECT CONCAT(tipo, '|', tipo_orden) FROM ordencompra WHERE id = @id", "@id", id)))
+        Assert.Equal("2:10:8500,1:100:150", CStr(Escalar("SELECT GROUP_CONCAT(CONCAT(producto_id, ':', ROUND(cantidad), ':', ROUND(importe)) ORDER BY id) FROM ordencompra_linea WHERE ordencompra_id = @id", "@id", id)))
+    End Sub
+
+    ' ---- rules ----
+
+    <Fact>
+    Public Sub Totales_BonificacionesEnCadenaIvaEImpuestos_SinLineasBorradas()
+        Dim prod As New ordencompra_linea With {.cantidad = 4, .importe = 8500, .iva = 21, .bonif1 = 10, .bonif2 = 5}
+        Assert.Equal(8500D, prod.v_PrecioSinIva)
+        Assert.Equal(7267.5D, prod.precio)
+        Assert.Equal(8793.675D, prod.v_PrecioFinal)
+        Assert.Equal(35174.7D, prod.v_totallinea)
+        Dim imp As New ordencompra_linea With {.impuesto_id = 7, .cantidad = 1, .importe = 850.5D, .iva = 21, .bonif1 = 50}
+        Assert.Equal(850.5D, imp.v_totallinea)
+        Dim borrada As New ordencompra_linea With {.cantidad = 1, .importe = 1000, .iva = 21, .EstadoFila = "D"}
+        Dim oc As New ordencompra With {.lst_OrdencompraLinea = New List(Of ordencompra_linea) From {prod, imp, borrada}}
+        Assert.Equal(36025.2D, oc.v_total)
+    End Sub
+
+    <Fact>
+    Public Sub Vencimiento_SoloSinRecibirNiRehabilitar()
+        Dim vieja = ClsMain.FechaHoy.AddDays(-(ordencompra.vDiasVencimiento + 1))
+        Assert.True(New ordencompra With {.fecha = vieja, .estado = "APROBADO"}.vVencida)
+        Assert.False(New ordencompra With {.fecha = vieja, .estado = "RECIBIDO"}.vVencida)
+        Assert.False(New ordencompra With {.fecha = vieja, .estado = "INICIADO", .adicionales = "rehabilitada=1"}.vVencida)
+        Assert.False(New ordencompra With {.fecha = ClsMain.FechaHoy, .estado = "INICIADO"}.vVencida)
+    End Sub
+
+End Class

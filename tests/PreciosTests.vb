@@ -1,0 +1,185 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports modCompras
+
+''' <summary>
+''' Jobs 18-19 (product prices, products bought, prices from a spreadsheet) on the demo rows of the
+''' precios section, then the rules of the price calculation.
+''' </summary>
+Public Class PreciosTests
+    Implements IClassFixture(Of BaseDatos)
+
+    Public Sub New(bd As BaseDatos)
+        With ClsVariablesSesion.Instancia
+            .Sucursal.FillBysucursal(3, .getConn)
+            .Usuario.FillByUsuario(1, .getConn)
+            .Empresa.FillByempresa(.Sucursal.empresa_id, .getConn)
+        End With
+    End Sub
+
+    Private Shared Function Importe(productoId As Integer, tipoId As Integer, listaId As Integer) As Decimal
+        Return CDec(EntidadBase.Escalar("SELECT importe FROM producto_calculo WHERE producto_id = @p AND tipo_producto_calculo_id = @t AND lista_precio_id = @l",
+                                        ClsVariablesSesion.Instancia.getConn, Nothing, "@p", productoId, "@t", tipoId, "@l", listaId))
+    End Function
+
+    Private Shared Function Historial(productoId As Integer, tipoId As Integer) As List(Of Decimal)
+        Return EntidadBase.Listar(Of producto_calculo_historico)("SELECT * FROM producto_calculo_historico WHERE producto_id = @p AND tipo_producto_calculo_id = @t ORDER BY id",
+                                                                 ClsVariablesSesion.Instancia.getConn, "@p", productoId, "@t", tipoId).Select(Function(h) h.importe).ToList
+    End Function
+
+    ' ---- job 18: search a supplier's products, raise a cost, apply, go back ----
+
+    <Fact>
+    Public Sub ActualizarPrecios_AplicaConHistorialYVuelveAlAnterior()
+        Dim rubro As New rubro
+        rubro.Cargar(50001, ClsVariablesSesion.Instancia.getConn)
+        Dim cls As New ClsProducto
+        cls.FindProductos(Rubro:=rubro, idListaPrecio:=1, idProveedor:=21)
+        Assert.Equal({50004, 50001, 50002}, cls.lstProducto.Select(Function(p) p.id).ToArray)
+
+        ' The screen's INCREMENTAR 10 % on the gross cost (an amount) of the olive oil.
+        Dim oliva = cls.lstProducto.Single(Function(p) p.id = 50001)
+        Dim costo = oliva.lstProductoCalculo.Single(Function(pc) pc.tipo_producto_calculo_id = 1)
+        costo.importe += costo.importe * 10 / 100
+        Assert.Equal(1730.3D, oliva.ObtenerPrecioVta(oliva.lstProductoCalculo, False, 0, 1))
+        Dim filas = Planilla({"producto_id"}, {50001})
+        Using g As New DataGridView With {.AllowUserToAddRows = False, .BindingContext = New BindingContext, .DataSource = filas}
+            g.Rows(0).Selected = True
+            cls.PersistirPreciosActualizados(g.Rows, 1)
+        End Using
+        ' The cost goes to every root list and to the other product of its cost group; the old one to the history.
+        Assert.Equal({1100D, 1100D, 1100D, 1100D}, {Importe(50001, 1, 1), Importe(50001, 1, 50002), Importe(50004, 1, 1), Importe(50004, 1, 50002)})
+        Assert.Equal({1000D}, Historial(50001, 1))
+        Assert.Equal({1000D}, Historial(50004, 1))
+
+        ' Back to the previous price: the latest history set, while the grid left the group's other product as Cls.Producto.
+        Dim lstPCH = EntidadBase.Listar(Of producto_calculo_historico)(
+            "SELECT * FROM producto_calculo_historico WHERE producto_id = 50001 AND fechahora = (SELECT MAX(fechahora) FROM producto_calculo_historico WHERE producto_id = 50001)",
+            ClsVariablesSesion.Instancia.getConn)
+        cls.Producto = cls.lstProducto.Single(Function(p) p.id = 50004)
+        cls.PersistirPreciosProductoFromHistorico(oliva, lstPCH, 1)
+        Assert.Equal({1000D, 1000D, 1000D, 1000D}, {Importe(50001, 1, 1), Importe(50001, 1, 50002), Importe(50004, 1, 1), Importe(50004, 1, 50002)})
+        Assert.Equal({1000D, 1100D}, Historial(50001, 1))
+    End Sub
+
+    <Fact>
+    Public Sub ActualizacionProgramada_SeAplicaAlLlegarSuFecha()
+        Dim cls As New ClsProducto
+        cls.FindProductos("7790050003", idListaPrecio:=1)
+        Dim sal = cls.lstProducto.Single
+        sal.lstProductoCalculo.Single(Function(pc) pc.tipo_producto_calculo_id = 1).importe = 220
+        Dim filas = Planilla({"producto_id"}, {sal.id})
+        Using g As New DataGridView With {.AllowUserToAddRows = False, .BindingContext = New BindingContext, .DataSource = filas}
+            g.Rows(0).Selected = True
+            cls.PersistirPreciosActualizados(g.Rows, 1, True, ClsMain.FechaHoy)
+        End Using
+        Assert.Equal(200D, Importe(sal.id, 1, 1))
+        ' The pending ones up to today, as the scheduled-updates tab applies them; the cost goes to both lists.
+        Dim errores As String = ""
+        cls.ActualizarProductosCalculoProgramacion(errores)
+        Assert.Equal({220D, 220D}, {Importe(sal.id, 1, 1), Importe(sal.id, 1, 50002)})
+        Assert.Equal({200D}, Historial(sal.id, 1))
+    End Sub
+
+    ' ---- job 19: products bought, prices from a spreadsheet ----
+
+    <Fact>
+    Public Sub ProductosComprados_EncuentraLasLineasDeCompraDelProducto()
+        Dim lstProd = producto.FillListByFilter(ClsVariablesSesion.Instancia.getConn, "7790050001")
+        Dim lineas = factura_linea.FillListByCompraProductos(#10/1/2026#, #1/31/2027#, lstProd, "COMPRA")
+        Assert.Equal(50001, lineas.Single.id)
+        Assert.Contains("0003-00050001", lineas.Single.v_FacturaNro)
+    End Sub
+
+    Private Shared Function Planilla(columnas As String(), ParamArray filas As Object()()) As DataTable
+        Dim t As New DataTable
+        For Each c In columnas
+            t.Columns.Add(c)
+        Next
+        For Each f In filas
+            t.Rows.Add(f)
+        Next
+        Return t
+    End Function
+
+    ''' <summary>The sheet the file picker of ImportarExcel hands on to its reader.</summary>
+    Private Shared Sub Leer(imp As ClsImportar, t As DataTable)
+        Try
+            GetType(ClsImportar).GetMethod("ImportarExcelPreciosGenericos", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(imp, {t, "P"c})
+        Catch ex As TargetInvocationException
+            Throw ex.InnerException
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ImportarPrecios_ActualizaCostoOPrecioDeLosCodigosEncontrados()
+        Dim imp As New ClsImportar
+        Leer(imp, Planilla({"codigo", "cod_prov", "precio", "costo"},
+                           {"7790050002", "VI-1000", "850", "0"}, {"7790000000011", "FI-TH14", "0", "160"}, {"7790099999", "XX-999", "100", "0"}))
+        imp.ActualiarPrecios("P"c, 1)
+        Assert.Equal(850D, Importe(50002, 6, 1))
+        Assert.Equal(160D, Importe(1, 1, 1))
+        Assert.Equal({800D}, Historial(50002, 6))
+        Assert.Equal({150D}, Historial(1, 1))
+        Assert.Equal("Código: 7790099999 --> Precio: 100", imp.lstCodigosNoEncontrados.Single)
+    End Sub
+
+    <Fact>
+    Public Sub ImportarPrecios_SinColumnaPrecio_DiceQueFalta()
+        Dim ex = Assert.ThrowsAny(Of Exception)(Sub() Leer(New ClsImportar, Planilla({"Cod.Prov.", "costo"}, {"AC-500", "1"})))
+        Assert.Equal("Error en el formato Excel. Falta la columna precio. Por favor corregir para poder procesar.", ex.Message)
+        ex = Assert.ThrowsAny(Of Exception)(Sub() Leer(New ClsImportar, Planilla({"descripcion", "precio"}, {"X", "1"})))
+        Assert.Contains("Falta la columna codigo o sino cod.prov.", ex.Message)
+    End Sub
+
+    ' ---- the rules of the price calculation ----
+
+    Private Shared Function Producto(ParamArray comps As Object()()) As producto
+        Dim p As New producto With {.id = 0}
+        p.lstProductoCalculo = comps.Select(Function(c) New producto_calculo With {.tipo_producto_calculo_id = CInt(c(0)), .importe = CDec(c(1)), .define_precio = c.Length > 2, .lista_precio_id = 1, .empresa_id = 1}).ToList
+        Return p
+    End Function
+
+    <Fact>
+    Public Sub Precio_CostoMenosBonificacionMasIvaMasUtilidad_OFijo()
+        ' 95000 less 5 % = 90250, plus 21 % IVA = 109202.5, plus 30 % = 141963.25
+        Dim calc = Producto({1, 95000}, {2, 5}, {3, 21}, {5, 30, True})
+        Assert.True(calc.v_EsPrecioCalculado(1))
+        Assert.Equal(141963.25D, calc.ObtenerPrecioVta(calc.lstProductoCalculo, False, 0, 1))
+        ' A sale price that defines it wins over the utility; without utility a sale price is fixed too.
+        Dim fijo = Producto({1, 500}, {3, 21}, {5, 30}, {6, 800, True})
+        Assert.False(fijo.v_EsPrecioCalculado(1))
+        Assert.Equal(800D, fijo.ObtenerPrecioVta(fijo.lstProductoCalculo, False, 0, 1))
+        Assert.Equal(786.5D, fijo.vPrecioCalculado(0, 1))
+        Dim sinUtil = Producto({1, 500}, {6, 700})
+        Assert.Equal(700D, sinUtil.ObtenerPrecioVta(sinUtil.lstProductoCalculo, False, 0, 1))
+    End Sub
+
+    <Fact>
+    Public Sub Precio_SinImpuestosEnLaFormula_UtilidadSobreElCosto()
+        Dim p = Producto({1, 1000}, {3, 21}, {4, 3}, {5, 50, True})
+        ' (1000 + 3 % freight + 21 % IVA) * 1.5
+        Assert.Equal(1860D, p.ObtenerPrecioVta(p.lstProductoCalculo, False, 0, 1))
+        EntidadBase.Ejecutar("UPDATE parametro SET valor = '0' WHERE nombre = 'FORMULA PRECIO VENTA CON IMPUESTOS'", ClsVariablesSesion.Instancia.getConn, Nothing)
+        Try
+            ' (1000 + 3 % freight) * 1.5
+            Assert.Equal(1545D, p.ObtenerPrecioVta(p.lstProductoCalculo, False, 0, 1))
+        Finally
+            EntidadBase.Ejecutar("UPDATE parametro SET valor = '1' WHERE nombre = 'FORMULA PRECIO VENTA CON IMPUESTOS'", ClsVariablesSesion.Instancia.getConn, Nothing)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Aplicar_SinCambios_NoEscribeNiGuardaHistorial()
+        Dim cls As New ClsProducto
+        cls.FindProductos("7790000000035", idListaPrecio:=1)
+        Dim cubierta = cls.lstProducto.Single
+        Assert.False(cls.ActualizarProductosCalculos(cubierta, ClsMain.FechaHora, 1))
+        Assert.Empty(Historial(cubierta.id, 1))
+        cubierta.lstProductoCalculo.Single(Function(pc) pc.tipo_producto_calculo_id = 2).importe = 10
+        Assert.True(cls.ActualizarProductosCalculos(cubierta, ClsMain.FechaHora, 1))
+        Assert.Equal({5D}, Historial(cubierta.id, 2))
+        Assert.Equal(10D, Importe(cubierta.id, 2, 1))
+    End Sub
+
+End Class

@@ -1,0 +1,94 @@
+Imports modCompras
+
+''' <summary>
+''' Job 11: the supplier remitos (FrmRemitosProveedor through ClsRemitosProveedor, invoicing them
+''' through ClsFacturaCompraCantidad, annulling one; DlgRemito through ClsRemito). Supplier 1's
+''' remitos 30001-30005 of db/demo.sql (30001: product 1 on two lines, 100 + 20, and product 2 x 5).
+''' </summary>
+Public Class RemitosTests
+    Implements IClassFixture(Of BaseDatos)
+
+    Public Sub New(bd As BaseDatos)
+        With ClsVariablesSesion.Instancia
+            .Sucursal.FillBysucursal(3, .getConn)
+            .Usuario.FillByUsuario(1, .getConn)
+            .Empresa.FillByempresa(.Sucursal.empresa_id, .getConn)
+        End With
+    End Sub
+
+    Private Shared Function Sql(q As String) As DataTable
+        Return EntidadBase.Consultar(q, ClsVariablesSesion.Instancia.getConn, Nothing)
+    End Function
+
+    ''' <summary>The remitos the screen lists for supplier 1 (branch 3, this search's dates, grouped lines).</summary>
+    Private Shared Function Buscar(tipo As remito.EnumTipoRemito, Optional numero As String = "") As ClsRemitosProveedor
+        Dim prov As New proveedor
+        prov.FillByproveedor(1, ClsVariablesSesion.Instancia.getConn)
+        Dim cls As New ClsRemitosProveedor With {.Proveedor = prov}
+        cls.CargarLstRemitos(#8/14/2026#, #12/14/2026#, tipo, 3, numero, True)
+        Return cls
+    End Function
+
+    <Fact>
+    Public Sub RemitosProveedor_ListaLosDelProveedorEnLasFechas_YAnularMarcaElRemito()
+        Dim cls = Buscar(remito.EnumTipoRemito.INGRESO)
+        ' not the June remito 30003, nor supplier 21's 30006; the annulled 30004 comes for the "Anulados" box
+        Assert.Equal({30001, 30002, 30004}, cls.lstRemitos.Select(Function(r) r.id).OrderBy(Function(i) i).ToArray)
+        Assert.Equal({30005}, Buscar(remito.EnumTipoRemito.EGRESO).lstRemitos.Select(Function(r) r.id).ToArray)
+
+        ' Anular Remito, as the screen does it with its default configuration (stock items)
+        Dim anular As New modStock.ClsRemito With {.Remito = cls.lstRemitos.Single(Function(r) r.id = 30002)}
+        cls.IniciarTrn()
+        anular.AnularRemitoStock(False)
+        cls.getTrn.Commit()
+        Assert.True(CBool(Sql("SELECT anulado FROM remito WHERE id = 30002").Rows(0)(0)))
+    End Sub
+
+    <Fact>
+    Public Sub FacturarRemito_LlevaSusLineasPorProducto_YDejaDeEstarPendiente()
+        Dim rem1 = Buscar(remito.EnumTipoRemito.INGRESO, "30001").lstRemitos.Single
+        Assert.True(rem1.v_TieneLineasSinFactura)
+
+        ' what FrmFacturaCompraCantidad(proveedor, remitos, ...) and its Load do
+        Dim fcc As New ClsFacturaCompraCantidad With {.Proveedor = Buscar(remito.EnumTipoRemito.INGRESO).Proveedor, .lstRemito = New List(Of remito) From {rem1}}
+        fcc.lstRemitoLinea.AddRange(remito_linea.FillListByRemito(rem1.id, ClsVariablesSesion.Instancia.getConn))
+        With fcc.Factura
+            .Entidad = fcc.Proveedor.Entidad
+            .entidad_id = fcc.Proveedor.entidad_id
+            .tipo = "A" : .tipo_factura = "COMPRA" : .conciliado = True : .EstadoFila = "N"c
+            .nro_factura = "0003-00030001" : .fecha = ClsMain.FechaHoy
+        End With
+        fcc.CargarRemitoEnFactura(False, False, False)
+        Assert.Equal({"1:120", "2:5"}, fcc.Factura.lst_FacturaLinea.Select(Function(l) l.producto_id & ":" & CInt(l.cantidad)).ToArray)
+
+        fcc.IniciarTrn()
+        fcc.PersistirFacturaCompra()
+        fcc.getTrn.Commit()
+
+        ' each remito line is covered by the invoice line of its product
+        Dim cubierto = Sql("SELECT x.remito_linea_id, SUM(x.cantidad) c FROM factura_linea_remito_linea x JOIN factura_linea fl ON fl.id = x.factura_linea_id" &
+                           " WHERE fl.factura_id = " & fcc.Factura.id & " GROUP BY x.remito_linea_id ORDER BY x.remito_linea_id")
+        Assert.Equal({"30001:100", "30002:5", "30003:20"}, cubierto.Rows.Cast(Of DataRow).Select(Function(f) f(0) & ":" & CInt(f(1))).ToArray)
+        ' the screen shows it invoiced: nothing pending on its grouped lines
+        Dim otra = Buscar(remito.EnumTipoRemito.INGRESO, "30001").lstRemitos.Single
+        Assert.False(otra.v_TieneLineasSinFactura)
+        Assert.All(otra.lst_RemitoLinea, Sub(l) Assert.Equal(0D, l.v_CantPendienteIngr))
+    End Sub
+
+    <Fact>
+    Public Sub DlgRemito_BuscaLosPendientesOLosRecibidosDelProveedor_SinLosYaUsados()
+        Dim ent As New entidad
+        ent.Cargar(1001, ClsVariablesSesion.Instancia.getConn)
+        Dim cls As New modCompras.ClsRemito
+        ' sent to the supplier and not received yet
+        cls.BuscarRemitos("si", "emitidos", ent)
+        Assert.Equal({30005}, cls.lst_Remito.Select(Function(r) r.id).ToArray)
+        ' received from it, not annulled (30004), leaving out the ones already used (30003)
+        cls.blkLstRemito = New List(Of remito) From {New remito With {.id = 30003}}
+        cls.BuscarRemitos("no", "recibidos", ent)
+        Dim ids = cls.lst_Remito.Select(Function(r) r.id).ToList
+        Assert.Contains(30001, ids)
+        Assert.True(ids.Intersect({30003, 30004, 30005, 30006}).Count = 0)
+    End Sub
+
+End Class
