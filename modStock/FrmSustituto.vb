@@ -1,5 +1,5 @@
-' Stand-in: base of the stand-in screens of modStock that modCompras only opens (the real screens
-' belong to the stock module, which is not part of this project). It shows what the screen was
+' Stand-in: base of the stand-in screens of other modules (modStock, modTesoreria) that modCompras
+' only opens (the real screens belong to those modules, which are not part of this project). It shows what the screen was
 ' handed and lets the caller go on: Aceptar returns OK (and, in a picker, the chosen row in Tag),
 ' Cancelar returns Cancel.
 Public Class FrmSustituto
@@ -22,7 +22,7 @@ Public Class FrmSustituto
         pnlBotones.Controls.Add(btnAceptar)
         lblTitulo.Dock = DockStyle.Top
         lblTitulo.Height = 40
-        lblTitulo.Text = "Pantalla del módulo de stock no incluida en este proyecto (sustituto)."
+        lblTitulo.Text = "Pantalla del módulo " & Me.GetType.Assembly.GetName.Name & " no incluida en este proyecto (sustituto)."
         txtDatos.Multiline = True
         txtDatos.ReadOnly = True
         txtDatos.ScrollBars = ScrollBars.Vertical

@@ -2,7 +2,7 @@
 ' the cheques it picks from and returns the chosen one in Tag (a List(Of cheque) when several are
 ' chosen).
 Public Class DlgCheque
-    Inherits FrmSustituto
+    Inherits modStock.FrmSustituto
 
     ''' <summary>
     ''' Picks among the cheques given to the supplier (their latest movement went to it), leaving

@@ -1,6 +1,6 @@
 ' Stand-in: another module's screen (modTesoreria) that modCompras only opens. It shows what it was handed and lets the caller go on.
 Public Class FrmGastos
-    Inherits FrmSustituto
+    Inherits modStock.FrmSustituto
 
     Public Sub New(ordenCompra As ordencompra, cajaChica As Boolean)
         MostrarDatos("Gastos", "Orden de compra", ordenCompra, "Caja chica", cajaChica)
