@@ -2,7 +2,7 @@ Imports modEntities
 Imports Telerik.WinControls.UI
 
 ''' <summary>
-''' The handlers of DlgProductosDetalle that no copy of the first commit holds. Each acts on the
+''' The constructor and handlers of DlgProductosDetalle that no copy of the first commit holds. Each acts on the
 ''' rows of dgvProductos through the properties their columns are bound to (vSeleccionadoAct,
 ''' vTipoPrecioAct, vPrecioVtaAct, vAdicUtilidad, vSeleccAplicarBonif, vSeleccAplicarTipoProdCalculo).
 ''' </summary>
@@ -25,7 +25,7 @@ Partial Public Class DlgProductosDetalle
         Me.Cls = cls
         moneda = monedaCarga
         Dim lpDefecto = cfg_Configuracion.Param_LISTA_PRECIO_DEFECTO
-        lblListaPrecioDef.Text = "(" & lpDefecto.descripcion & ")"
+        lblListaPrecioDef.Visible = False ' the lists are chosen in cbxRadListasDePrecio, the default one checked
         cbxTipoPrecio.Items.AddRange(New Object() {TIPO_PRECIO_CALCULADO, TIPO_PRECIO_FIJO})
 
         cbxRadComponentesAct = New RadCheckedDropDownList With {.Location = cbxCompActualizar.Location, .Size = cbxCompActualizar.Size,
@@ -47,10 +47,12 @@ Partial Public Class DlgProductosDetalle
         Dim lineas = cls.Factura.lst_FacturaLinea.FindAll(Function(fl) fl.producto_id > 0 AndAlso fl.EstadoFila <> "D")
         For Each fl In lineas
             fl.Producto.listaPrecioId = lpDefecto.id
-            fl.v_ivaAct = fl.iva
-            fl.vAdicUtilidad = fl.v_utilidadAnt
-            fl.vTipoPrecioAct = fl.vTipoPrecioAnt
-            fl.vPrecioVtaAct = fl.vPrecioAnt
+            ' What the line already carries (from its remito, or set here before) is kept.
+            If fl.v_ivaAct = 0 Then fl.v_ivaAct = fl.iva
+            If fl.vCostoBrutoSinBonifAct = 0 Then fl.vCostoBrutoSinBonifAct = fl.vCostoBrutoAct
+            If Not fl.vLstNombresAdicionales.Contains("utilidad") Then fl.vAdicUtilidad = fl.v_utilidadAnt
+            If Not fl.vLstNombresAdicionales.Contains("precio_calculado") Then fl.vTipoPrecioAct = fl.vTipoPrecioAnt
+            If fl.vPrecioVtaAct = 0 Then fl.vPrecioVtaAct = fl.vPrecioAnt
             If fl.vFleteImpMonedaId = 0 Then fl.vFleteImpMonedaId = If(moneda Is Nothing OrElse moneda.id = 0, 1, moneda.id)
             fl.vSeleccionadoAct = True
         Next
@@ -226,7 +228,7 @@ Partial Public Class DlgProductosDetalle
 
     ''' <summary>
     ''' Hands back to each line what ActualizarComponentesCosto reads: the lists checked, the
-    ''' components checked (for the rows that apply them) and, for a fixed price, the new price.
+    ''' components checked (those the product has, for a row that does not apply them) and, for a fixed price, the new price.
     ''' </summary>
     Private Sub btnAceptar_Click(sender As Object, e As EventArgs) Handles btnAceptar.Click
         dgvProductos.EndEdit()
@@ -235,7 +237,9 @@ Partial Public Class DlgProductosDetalle
         For Each fila In FilasTodas()
             Dim fl = CType(fila.DataBoundItem, factura_linea)
             fl.vListaPrecioActualizar = New List(Of lista_precio)(listas)
-            fl.vListaTipoProdCalculoActualizar = If(fl.vSeleccAplicarTipoProdCalculo, New List(Of tipo_producto_calculo)(tipos), New List(Of tipo_producto_calculo))
+            ' A row that does not apply the components chosen updates only those the product has.
+            Dim propios = fl.Producto.lstProductoCalculo.Select(Function(pc) pc.tipo_producto_calculo_id).ToList
+            fl.vListaTipoProdCalculoActualizar = tipos.Where(Function(t) fl.vSeleccAplicarTipoProdCalculo OrElse propios.Contains(t.id)).ToList
             If fl.vTipoPrecioAct = TIPO_PRECIO_FIJO Then fl.vAdicPrecioFijoNuevo = fl.vPrecioVtaAct
         Next
         Me.DialogResult = DialogResult.OK

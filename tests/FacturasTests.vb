@@ -128,4 +128,36 @@ Public Class FacturasTests
         Assert.Equal(722000D, Cuenta("SELECT SUM(haber) FROM libro_diario WHERE proceso_id = @p AND cuenta_id = 21100001", "@p", p))
     End Sub
 
+    ''' <summary>
+    ''' Saving with "Actualizar Costos Productos": DlgProductosDetalle hands each line the components and
+    ''' lists to update; the new cost is written to both root lists with the old rows in the history, and
+    ''' a product with no PRECIO VENTA component set to a fixed price gets one that defines the price.
+    ''' </summary>
+    <Fact>
+    Public Sub FacturaCompraCantidad_ActualizarCostos_ComponentesEHistorico()
+        Dim cls As New ClsFacturaCompraCantidad
+        cls.Proveedor.FillByproveedor(25, ClsVariablesSesion.Instancia.getConn)
+        With cls.Factura
+            .tipo_factura = "COMPRA" : .conciliado = True : .EstadoFila = "N"c : .tipo = "A"
+            .Entidad = cls.Proveedor.Entidad : .entidad_id = cls.Proveedor.entidad_id
+            .nro_factura = "0012-00010501" : .fecha = ClsMain.FechaHoy
+            .lst_FacturaLinea.Add(New factura_linea With {.EstadoFila = "N"c, .producto_id = 3, .cantidad = 8, .precio = 121000, .iva = 21, .vCostoBrutoAct = 100000})
+            .lst_FacturaLinea.Add(New factura_linea With {.EstadoFila = "N"c, .producto_id = 10001, .cantidad = 4, .precio = 145200, .iva = 21, .vCostoBrutoAct = 120000, .vTipoPrecioAct = "FIJO"})
+        End With
+        Using dlg As New DlgProductosDetalle(cls, ClsEnumerados.Instancia.lst_Moneda.First)
+            dlg.Show()
+            CType(dlg.Controls.Find("btnAceptar", True)(0), System.Windows.Forms.Button).PerformClick()
+            Assert.Equal(System.Windows.Forms.DialogResult.OK, dlg.DialogResult)
+        End Using
+        Dim lstFlAct = cls.Factura.lst_FacturaLinea.FindAll(Function(fl) fl.vSeleccionadoAct)
+        cls.IniciarTrn()
+        cls.PersistirFacturaCompra(True, 1, lstFlAct, False, 1)
+        cls.getTrn.Commit()
+
+        Assert.Equal(2D, Cuenta("SELECT COUNT(*) FROM producto_calculo WHERE producto_id = 3 AND tipo_producto_calculo_id = 1 AND importe = 100000 AND lista_precio_id IN (1, 50002)"))
+        Assert.Equal(95000D, Cuenta("SELECT importe FROM producto_calculo_historico WHERE producto_id = 3 AND tipo_producto_calculo_id = 1 AND lista_precio_id = 1"))
+        Assert.Equal(188760D, Cuenta("SELECT importe FROM producto_calculo WHERE producto_id = 10001 AND tipo_producto_calculo_id = 6 AND lista_precio_id = 1 AND define_precio = 1"))
+        Assert.Equal(0D, Cuenta("SELECT define_precio FROM producto_calculo WHERE producto_id = 10001 AND tipo_producto_calculo_id = 5 AND lista_precio_id = 1"))
+    End Sub
+
 End Class
