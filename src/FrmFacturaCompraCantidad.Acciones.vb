@@ -259,6 +259,11 @@ Partial Public Class FrmFacturaCompraCantidad
             dtpVencimiento.Value = fac.vencimiento
         End If
         For Each fl In fac.lst_FacturaLinea
+            ' An A (or M) invoice writes its prices without VAT; the line keeps them VAT-inclusive.
+            If fac.tipo = "A" OrElse fac.tipo = "M" Then
+                fl.precio = fl.precio * (1 + fl.iva / 100)
+                fl.bonificacion = fl.bonificacion * (1 + fl.iva / 100)
+            End If
             fl.EstadoFila = "N"c
             fl.Factura = Cls.Factura
             Cls.Factura.lst_FacturaLinea.Add(fl)

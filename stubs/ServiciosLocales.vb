@@ -101,11 +101,15 @@ Namespace ServiciosLocales
         Private Shared ReadOnly rxNroAfip As New Regex("Punto\s+de\s+Venta:?\s*(\d{1,5})\s*Comp\.?\s*Nro:?\s*(\d{1,8})", RegexOptions.IgnoreCase)
         Private Shared ReadOnly rxNro As New Regex("\b(\d{4,5})\s*-\s*(\d{8})\b")
         Private Shared ReadOnly rxFecha As New Regex("\b(\d{1,2})[/.-](\d{1,2})[/.-](\d{4})\b")
-        Private Shared ReadOnly rxFechaEmision As New Regex("Fecha(?:\s+de\s+Emisi[oó]n)?:?\s*(\d{1,2}[/.-]\d{1,2}[/.-]\d{4})", RegexOptions.IgnoreCase)
+        Private Shared ReadOnly rxFechaEmision As New Regex("Fecha[^\d\n]{0,30}?(\d{1,2}[/.-]\d{1,2}[/.-]\d{4})", RegexOptions.IgnoreCase)
         Private Shared ReadOnly rxVencimiento As New Regex("(?:Vto|Venc\w*)[^\d\n]{0,40}(\d{1,2}[/.-]\d{1,2}[/.-]\d{4})", RegexOptions.IgnoreCase)
-        Private Shared ReadOnly rxLetra As New Regex("(?:FACTURA|NOTA\s+DE\s+CR[EÉ]DITO|NOTA\s+DE\s+D[EÉ]BITO)\s+([ABCEM])\b|^\s*([ABCEM])\s*$|C[oó]d(?:igo)?\.?\s*0?(\d{1,3})\b", RegexOptions.IgnoreCase Or RegexOptions.Multiline)
-        Private Shared ReadOnly rxTotal As New Regex("(?:Importe\s+)?Total(?:\s+a\s+pagar)?\s*:?\s*\$?\s*" & Num, RegexOptions.IgnoreCase)
-        Private Shared ReadOnly rxLinea As New Regex("^\s*(\S+)\s+(.+?)\s+" & Num & "\s+\$?\s*" & Num & "(?:\s+" & Num & "\s*%)?\s+\$?\s*" & Num & "\s*$")
+        Private Shared ReadOnly rxLetra As New Regex("(?:FACTURA|NOTA\s+DE\s+CR[EÉ]DITO|NOTA\s+DE\s+D[EÉ]BITO)\s+([ABCEM])\b|^\s*([ABCEM])\s*$|C[oó]d(?:igo)?\.?\s*0?(\d{1,3})\b|\b([ABCEM])\s*-\s*\d{4,5}\s*-\s*\d{8}\b", RegexOptions.IgnoreCase Or RegexOptions.Multiline)
+        ' A line whose label says Total (not Subtotal) and ends in an amount; the IVA/VAT amount lines.
+        Private Shared ReadOnly rxTotal As New Regex("^[^\d\n]*\bTotal\b[^\d\n]*?\$?\s*" & Num & "\s*$", RegexOptions.IgnoreCase Or RegexOptions.Multiline)
+        Private Shared ReadOnly rxIvaImporte As New Regex("^\s*(?:IVA|VAT)\b[^\n]*?\$?\s*" & Num & "\s*$", RegexOptions.IgnoreCase Or RegexOptions.Multiline)
+        ' A detail line: a code, a description and the numbers that end the line ("$" before, "%" after).
+        Private Shared ReadOnly rxLinea As New Regex("^\s*(\S+)\s+(.+?)((?:\s+\$?\s*-?\d[\d.,]*%?)+)\s*$")
+        Private Shared ReadOnly rxValor As New Regex("(-?\d[\d.,]*)(%?)")
         Private Shared ReadOnly rxPorcIva As New Regex("(\d{1,2}(?:[.,]\d{1,2})?)\s*%")
 
         ''' <summary>
@@ -137,66 +141,86 @@ Namespace ServiciosLocales
             If Not m.Success Then m = rxNro.Match(t)
             r("nro_factura") = If(m.Success, CInt(m.Groups(1).Value).ToString("0000") & "-" & CLng(m.Groups(2).Value).ToString("00000000"), "")
 
-            m = rxFechaEmision.Match(t)
-            Dim fecha As Date? = If(m.Success, AFecha(m.Groups(1).Value), Nothing)
+            ' The issue date: the first date labelled Fecha (not a due date); the due date: the one
+            ' labelled Vto/Venc, else a later date labelled Fecha.
+            Dim fechas = rxFechaEmision.Matches(t).Cast(Of Match)().Where(Function(x) Not rxVencimiento.IsMatch(x.Value)) _
+                .Select(Function(x) AFecha(x.Groups(1).Value)).Where(Function(x) x.HasValue).ToList()
+            Dim fecha As Date? = fechas.FirstOrDefault()
             If Not fecha.HasValue Then
                 m = rxFecha.Match(t)
                 If m.Success Then fecha = AFecha(m.Value)
             End If
             r("fecha") = If(fecha.HasValue, fecha.Value.ToString("yyyy-MM-dd"), "")
             m = rxVencimiento.Match(t)
-            Dim venc As Date? = If(m.Success, AFecha(m.Groups(1).Value), Nothing)
+            Dim venc As Date? = If(m.Success, AFecha(m.Groups(1).Value), fechas.FirstOrDefault(Function(x) fecha.HasValue AndAlso x.Value > fecha.Value))
             r("vencimiento") = If(venc.HasValue, venc.Value.ToString("yyyy-MM-dd"), "")
 
             r("tipo") = Letra(t, tipos)
 
-            Dim total As Decimal = 0D
-            For Each mt As Match In rxTotal.Matches(t)
-                total = ANumero(mt.Groups(1).Value)
-            Next
+            ' The document's total: the largest amount on a Total line (the subtotal comes before the taxes).
+            Dim total As Decimal = rxTotal.Matches(t).Cast(Of Match)().Select(Function(x) ANumero(x.Groups(1).Value)).DefaultIfEmpty(0D).Max()
             r("total") = total.ToString(CultureInfo.InvariantCulture)
 
-            ' The VAT rate of the lines: the allowed rate written most often as "nn %" in the text.
+            ' Whether the detail's header puts the quantity before the unit price (so when there is no header).
+            Dim renglones = t.Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            Dim cab = renglones.Select(Function(x) x.ToLower()).FirstOrDefault(Function(x) x.Contains("cant") AndAlso (x.Contains("precio") OrElse x.Contains("unit")))
+            Dim cantPrimero = cab Is Nothing OrElse cab.IndexOf("cant") < If(cab.Contains("precio"), cab.IndexOf("precio"), cab.IndexOf("unit"))
+
+            Dim lineas As New List(Of Dictionary(Of String, Object))
+            For Each renglon In renglones
+                Dim ml = rxLinea.Match(renglon)
+                If Not ml.Success Then Continue For
+                Dim valores = rxValor.Matches(ml.Groups(3).Value).Cast(Of Match)().ToList()
+                Dim nm = valores.Where(Function(x) x.Groups(2).Value = "").ToList()
+                Dim n = nm.Select(Function(x) ANumero(x.Groups(1).Value)).ToList()
+                Dim pcts = valores.Where(Function(x) x.Groups(2).Value = "%").Select(Function(x) ANumero(x.Groups(1).Value)).ToList()
+                ' The line's amount is the last of its numbers that is quantity by unit price of two
+                ' before it, less a discount written "n %" on the line (to a cent a unit).
+                Dim c = (From s In Enumerable.Range(0, n.Count).Reverse() From i In Enumerable.Range(0, s) From j In Enumerable.Range(i + 1, s - i - 1)
+                         From d In {0D}.Concat(pcts)
+                         Let cant = If(cantPrimero, n(i), n(j)), precio = If(cantPrimero, n(j), n(i))
+                         Where cant > 0 AndAlso precio > 0 AndAlso Math.Abs(cant * precio * (1D - d / 100D) - n(s)) <= Math.Max(0.02D, cant * 0.01D)
+                         Select New With {cant, precio, d, .subtotal = n(s), .desde = nm(i).Index}).FirstOrDefault()
+                If c Is Nothing Then Continue For
+                ' A "n %" on the line that is an allowed VAT rate is the line's VAT.
+                Dim ivaLinea = pcts.FirstOrDefault(Function(x) x <> c.d AndAlso tiposIva.Contains(x))
+                lineas.Add(New Dictionary(Of String, Object) From {
+                    {"codigo", ml.Groups(1).Value},
+                    {"descripcion", (ml.Groups(2).Value & ml.Groups(3).Value.Substring(0, c.desde)).Trim().TrimEnd("$"c).Trim()},
+                    {"cantidad", c.cant.ToString(CultureInfo.InvariantCulture)},
+                    {"importe", c.precio.ToString(CultureInfo.InvariantCulture)},
+                    {"bonificacion", Math.Round(c.cant * c.precio * c.d / 100D, 2).ToString(CultureInfo.InvariantCulture)},
+                    {"tipo_bonificacion", "Importe"},
+                    {"iva", If(ivaLinea > 0, ivaLinea.ToString(CultureInfo.InvariantCulture), Nothing)},
+                    {"subtotal", c.subtotal.ToString(CultureInfo.InvariantCulture)}})
+            Next
+            r("lineas") = lineas
+
+            ' The VAT rate of the other lines: the VAT amounts written in the text over the lines' sum,
+            ' as the nearest allowed rate; else the allowed rate written most often as "nn %".
             Dim ivaDoc As Decimal = 21D
+            Dim sumaLineas As Decimal = lineas.Sum(Function(l) ANumero(CStr(l("subtotal"))))
+            Dim ivaImporte As Decimal = rxIvaImporte.Matches(t).Cast(Of Match)().Sum(Function(x) ANumero(x.Groups(1).Value))
             Dim conteo = rxPorcIva.Matches(t).Cast(Of Match)().Select(Function(x) ANumero(x.Groups(1).Value)) _
                 .Where(Function(x) tiposIva.Count = 0 OrElse tiposIva.Contains(x)).GroupBy(Function(x) x).OrderByDescending(Function(g) g.Count()).FirstOrDefault()
-            If conteo IsNot Nothing Then
+            If ivaImporte > 0 AndAlso sumaLineas > 0 Then
+                Dim tasa = ivaImporte * 100D / sumaLineas
+                ivaDoc = If(tiposIva.Count > 0, tiposIva.OrderBy(Function(x) Math.Abs(x - tasa)).First(), Math.Round(tasa, 2))
+            ElseIf conteo IsNot Nothing Then
                 ivaDoc = conteo.Key
             ElseIf tiposIva.Count > 0 Then
                 ivaDoc = tiposIva.Max()
             End If
-
-            Dim lineas As New List(Of Dictionary(Of String, Object))
-            For Each renglon In t.Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
-                Dim ml = rxLinea.Match(renglon)
-                If Not ml.Success Then Continue For
-                Dim cant = ANumero(ml.Groups(3).Value)
-                Dim precio = ANumero(ml.Groups(4).Value)
-                Dim bonif = If(ml.Groups(5).Success, ANumero(ml.Groups(5).Value), 0D)
-                Dim subtotal = ANumero(ml.Groups(6).Value)
-                If cant <= 0 OrElse precio <= 0 Then Continue For
-                ' A line is one whose quantity by price, less the discount, gives its amount (1% margin).
-                Dim calculado = cant * precio * (1D - bonif / 100D)
-                If Math.Abs(calculado - subtotal) > Math.Max(0.02D, Math.Abs(subtotal) * 0.01D) Then Continue For
-                lineas.Add(New Dictionary(Of String, Object) From {
-                    {"codigo", ml.Groups(1).Value},
-                    {"descripcion", ml.Groups(2).Value.Trim()},
-                    {"cantidad", cant.ToString(CultureInfo.InvariantCulture)},
-                    {"importe", precio.ToString(CultureInfo.InvariantCulture)},
-                    {"bonificacion", bonif.ToString(CultureInfo.InvariantCulture)},
-                    {"tipo_bonificacion", "Porcentaje"},
-                    {"iva", ivaDoc.ToString(CultureInfo.InvariantCulture)},
-                    {"subtotal", subtotal.ToString(CultureInfo.InvariantCulture)}})
+            For Each l In lineas.Where(Function(x) x("iva") Is Nothing)
+                l("iva") = ivaDoc.ToString(CultureInfo.InvariantCulture)
             Next
-            r("lineas") = lineas
 
             Dim advertencias As New List(Of String)
             If lineas.Count = 0 Then advertencias.Add("No se encontraron líneas de detalle en el documento.")
             If total > 0 AndAlso lineas.Count > 0 Then
-                Dim suma As Decimal = lineas.Sum(Function(l) ANumero(CStr(l("subtotal"))))
-                Dim conIva As Decimal = Math.Round(suma * (1D + ivaDoc / 100D), 2)
-                If Math.Abs(suma - total) > 0.05D AndAlso Math.Abs(conIva - total) > 0.05D Then
-                    advertencias.Add(String.Format(CultureInfo.InvariantCulture, "La suma de las líneas ({0:0.00}; con IVA {1:0.00}) no coincide con el total del documento ({2:0.00}).", suma, conIva, total))
+                Dim conIva As Decimal = Math.Round(lineas.Sum(Function(l) ANumero(CStr(l("subtotal"))) * (1D + ANumero(CStr(l("iva"))) / 100D)), 2)
+                If Math.Abs(sumaLineas - total) > 0.05D AndAlso Math.Abs(conIva - total) > 0.05D Then
+                    advertencias.Add(String.Format(CultureInfo.InvariantCulture, "La suma de las líneas ({0:0.00}; con IVA {1:0.00}) no coincide con el total del documento ({2:0.00}).", sumaLineas, conIva, total))
                 End If
             End If
             r("advertencias") = String.Join(" ", advertencias)
@@ -208,8 +232,8 @@ Namespace ServiciosLocales
                 Dim l As String = ""
                 If m.Groups(1).Success Then
                     l = m.Groups(1).Value.ToUpper()
-                ElseIf m.Groups(2).Success Then
-                    l = m.Groups(2).Value.ToUpper()
+                ElseIf m.Groups(2).Success OrElse m.Groups(4).Success Then
+                    l = (m.Groups(2).Value & m.Groups(4).Value).ToUpper()
                 ElseIf m.Groups(3).Success Then
                     ' AFIP document codes: 1-3 A, 6-8 B, 11-13 C, 51-53 M.
                     Select Case CInt(m.Groups(3).Value)

@@ -128,6 +128,21 @@ Public Class FacturasTests
         Assert.Equal(722000D, Cuenta("SELECT SUM(haber) FROM libro_diario WHERE proceso_id = @p AND cuenta_id = 21100001", "@p", p))
     End Sub
 
+    ''' <summary>The AI import of a PDF (tests/data/facturas), as the screen calls it: header, both lines and the total.</summary>
+    <Fact>
+    Public Sub ImportarFacturaIA_LeeCabeceraLineasYTotalDelPdf()
+        Dim prov As New proveedor
+        prov.FillByproveedor(25, ClsVariablesSesion.Instancia.getConn)
+        Dim imp As New ClsImportarFacturaCompra With {.Proveedor = prov}
+        Dim pdf = IO.File.ReadAllBytes(IO.Path.Combine(BaseDatos.Raiz, "tests", "data", "facturas", "michelin_0012-00010500.pdf"))
+        Dim strError As String = ""
+        Dim fc = imp.GetDataFacturaCompraAsync(New List(Of String) From {Convert.ToBase64String(pdf)}, prov, True, strError)
+        Assert.Equal("", strError & imp.strAdvertencia)
+        Assert.Equal({"0012-00010500", "2026-12-10", "2027-01-09", "A", "1454420.00"}, {fc.nro_factura, fc.fecha, fc.vencimiento, fc.tipo, fc.total})
+        Assert.Equal({"106543 CUBIERTA 195/65 R15 ENERGY 8 90250.00 21 722000.00", "106544 CUBIERTA 205/55 R16 PRIMACY 4 120000.00 21 480000.00"},
+                     fc.lineas.Select(Function(l) String.Join(" ", l.codigo, l.descripcion, l.cantidad, l.importe, l.iva, l.subtotal)).ToArray())
+    End Sub
+
     ''' <summary>
     ''' Saving with "Actualizar Costos Productos": DlgProductosDetalle hands each line the components and
     ''' lists to update; the new cost is written to both root lists with the old rows in the history, and
