@@ -55,21 +55,6 @@ Public Class FacturasTests
         Assert.Equal(210D, Cuenta("SELECT SUM(debe) FROM libro_diario WHERE proceso_id = @p AND cuenta_id = 11500001", "@p", proc))
     End Sub
 
-    <Fact>
-    Public Sub NroFacturaValido_RechazaElNumeroYaRegistradoDelProveedor()
-        Dim cls = NuevaFacturaProveedor1("0001-00000502")
-        cls.IniciarTrn()
-        cls.PersistirFacturaCompra()
-        cls.getTrn.Commit()
-
-        Dim otra = NuevaFacturaProveedor1("0001-00000502")
-        Assert.False(otra.NroFacturaValido())
-        otra.Factura.nro_factura = "0001-00000503"
-        Assert.True(otra.NroFacturaValido())
-        ' Re-registering the saved invoice does not clash with itself.
-        Assert.True(cls.NroFacturaValido())
-    End Sub
-
     ''' <summary>A partial save keeps lines and remito links without journal entries (rolled back here so the
     ''' remito stays pending); the final one posts them balanced.</summary>
     <Fact>

@@ -124,8 +124,11 @@ Public Class GestionFacturasTests
 
     <Fact>
     Public Sub NroFacturaValido_RechazaElNumeroYaRegistradoDelProveedor()
-        Guardar(Nuevo(1, "COMPRA", "0009-00000001", 100))
+        Dim guardada = Nuevo(1, "COMPRA", "0009-00000001", 100)
+        Guardar(guardada)
         Assert.False(Nuevo(1, "COMPRA", "0009-00000001", 100).NroFacturaValido())
+        ' The saved invoice does not clash with itself.
+        Assert.True(guardada.NroFacturaValido())
         ' The same number of another supplier, or of a test voucher, is another voucher.
         Assert.True(Nuevo(3846, "COMPRA", "0009-00000001", 100).NroFacturaValido())
         Assert.True(Nuevo(1, "COMPRA", "0009-00000001", 100, conciliado:=False).NroFacturaValido())
