@@ -72,6 +72,8 @@ Public Class ClsEstilo
 
     Private Shared Sub EstiloControl(ctrl As Control)
         If TypeOf ctrl Is DataGridView Then EstiloGrilla(CType(ctrl, DataGridView))
+        ' Under Mono a fixed-size label lower than one line of its text draws nothing: it gets that height.
+        If TypeOf ctrl Is Label AndAlso Not ctrl.AutoSize AndAlso ctrl.Height < CType(ctrl, Label).PreferredHeight Then ctrl.Height = CType(ctrl, Label).PreferredHeight
         For Each hijo As Control In ctrl.Controls
             EstiloControl(hijo)
         Next
