@@ -1,4 +1,4 @@
-' Stand-in: the report viewer screen of modReportes. It hosts the viewer (helper M1's stand-in of
+' Stand-in: the report viewer screen of modReportes. It hosts the viewer (the stand-in of
 ' Telerik's ReportViewer, in stubs/), which shows the report it was handed and its data.
 Public Class FrmConsultaReports
     Inherits Form

@@ -2,7 +2,7 @@ Imports modEntities
 Imports Telerik.WinControls.UI
 
 ''' <summary>
-''' The constructor and handlers of DlgProductosDetalle that no copy of the first commit holds. Each acts on the
+''' The constructor and handlers of DlgProductosDetalle. Each acts on the
 ''' rows of dgvProductos through the properties their columns are bound to (vSeleccionadoAct,
 ''' vTipoPrecioAct, vPrecioVtaAct, vAdicUtilidad, vSeleccAplicarBonif, vSeleccAplicarTipoProdCalculo).
 ''' </summary>

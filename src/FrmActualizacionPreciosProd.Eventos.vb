@@ -2,8 +2,8 @@ Imports modEntities
 Imports modEntidad
 
 ''' <summary>
-''' Members of FrmActualizacionPreciosProd that its other pieces call or that its controls need and
-''' that no copy of the first commit holds: calculate, apply (now or scheduled), cancel, price-list
+''' Members of FrmActualizacionPreciosProd that its other pieces call or that its controls need:
+''' calculate, apply (now or scheduled), cancel, price-list
 ''' change, previous price, wholesale-price labels, supplier filter and the cost groups.
 ''' </summary>
 Partial Public Class FrmActualizacionPreciosProd

@@ -1,5 +1,5 @@
-' InitializeComponent of FrmAutorizarOrdenesCompraNuevo: no copy of the first commit holds it;
-' it is written here from the controls that the form's pieces declare.
+' InitializeComponent of FrmAutorizarOrdenesCompraNuevo: builds and lays out the controls that
+' the form's pieces declare.
 Partial Class FrmAutorizarOrdenesCompraNuevo
 
     <System.Diagnostics.DebuggerStepThrough()> _

@@ -1,5 +1,5 @@
-' FrmFacturaCompraCantidad: members that the kept pieces (4.vb, 5.2.vb, 6.vb) call or that the
-' designer's events need, and that no copy of the form holds: accept/cancel/partial save, the
+' FrmFacturaCompraCantidad: members that the form's other pieces call or that the designer's
+' events need: accept/cancel/partial save, the
 ' discount/subtotal pair, the cost-update permission, the pending-remito notice, the imports from
 ' a PDF and the small key/validation handlers.
 Imports System.IO

@@ -1,5 +1,5 @@
-' FrmFacturasCompra: handlers of the management screen's events that no copy of the form holds
-' (EVENTS.md): new invoice / petty cash / credit and debit notes (real, test, blue), modify,
+' FrmFacturasCompra: handlers of the management screen's events: new invoice / petty cash /
+' credit and debit notes (real, test, blue), modify,
 ' cancel, delete, mark, reconcile a test invoice, re-post, remitos from an invoice, cost update,
 ' the line menu (expense type, cost centre, labels) and the grid and filter events.
 Imports modEntities

@@ -1,5 +1,5 @@
-' FrmFacturasCompra: members that the kept pieces (2.vb, 3.vb) and FrmGestionBanco call and that
-' no copy of the form holds: Load, the search by dates/branch/number, the selected invoice and its
+' FrmFacturasCompra: members that the form's other pieces and FrmGestionBanco call: Load, the
+' search by dates/branch/number, the selected invoice and its
 ' lines, the hot keys of the tab, and the account filter.
 Imports modEntities
 

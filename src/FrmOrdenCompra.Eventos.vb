@@ -5,7 +5,7 @@ Imports modFunciones
 Imports modStock
 
 ''' <summary>
-''' The handlers of FrmOrdenCompra that no copy of the first commit holds: loading the order, the
+''' The handlers of FrmOrdenCompra: loading the order, the
 ''' line tabs (product, expense, concept, tax), the line menu, the header checks and saving.
 ''' </summary>
 Partial Public Class FrmOrdenCompra

@@ -1,5 +1,5 @@
 ' FrmRegistracionProv: the header and expense-search handlers of the screen, as FrmRegistracionProv_2015.3.2.vb
-' holds them for the same screen under its older name (EVENTS.md lists them for this form too).
+' holds them for the same screen under its older name.
 Imports modEntities
 
 Partial Public Class FrmRegistracionProv

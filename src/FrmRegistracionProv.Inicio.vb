@@ -1,7 +1,7 @@
 ' FrmRegistracionProv: the constructors that FrmAutorizarOrdenesCompraNuevo and FrmRemitosProveedor
 ' call, MostrarPestanias and SinPintar, ModificarImporte, and the start, colours, confirm and cancel
-' of the screen, which no copy of this form holds. They follow FrmRegistracionProv_2015 (the same
-' screen under its older name), which keeps its own copies.
+' of the screen. They follow FrmRegistracionProv_2015 (the same screen under its older name),
+' which has its own.
 Imports modEntities
 
 Partial Public Class FrmRegistracionProv

@@ -1,4 +1,4 @@
-' FrmRegistracionProv_2015: handlers of the screen's events that no copy of the form holds (EVENTS.md): taxes and
+' FrmRegistracionProv_2015: handlers of the screen's events: taxes and
 ' extras of the voucher, the lines' menu, the header fields, and the searches of remitos,
 ' cheques and repair orders. FrmRegistracionProv and FrmRegistracionProv_2015 are the same
 ' screen; each carries this same piece.

@@ -1,6 +1,5 @@
 ' FrmRegistracionProv_2015: the lines (goods, concepts, expenses) of the screen, as FrmRegistracionProv.2.vb
-' holds them for the same screen under its newer name (EVENTS.md lists them for this form too), and
-' ModificarImporte, which they call.
+' holds them for the same screen under its newer name, and ModificarImporte, which they call.
 Imports modEntities
 Imports modFunciones
 Imports modPermisos

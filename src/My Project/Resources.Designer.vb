@@ -1,7 +1,7 @@
 Option Strict On
 Option Explicit On
 
-' The images that the forms name: blank placeholders (the first commit holds none of them).
+' The images that the forms name: blank placeholders.
 Namespace My.Resources
 
     <Global.Microsoft.VisualBasic.HideModuleNameAttribute()> _
