@@ -108,8 +108,8 @@ Public Class entidad
                   " AND (@n = '' OR nombre LIKE CONCAT('%', @n, '%'))" &
                   " AND (@d = '' OR nro_documento = @d OR REPLACE(cuit, '-', '') = REPLACE(@d, '-', ''))" &
                   " AND (@c = '' OR REPLACE(cuit, '-', '') = REPLACE(@c, '-', ''))" &
-                  " AND (@t = 'TODOS' OR tipo = @t) ORDER BY apellido, nombre" & If(maximo > 0, " LIMIT " & maximo, "")
-        Return Listar(Of entidad)(sql, conn, "@a", If(apellido, ""), "@n", If(nombre, ""), "@d", If(nro_documento, ""), "@c", If(cuit, ""), "@t", If(tipo, "TODOS"))
+                  " AND (@t = 'TODOS' OR tipo = @t) ORDER BY apellido, nombre" & If(maximo > 0, " LIMIT @max", "")
+        Return Listar(Of entidad)(sql, conn, "@a", If(apellido, ""), "@n", If(nombre, ""), "@d", If(nro_documento, ""), "@c", If(cuit, ""), "@t", If(tipo, "TODOS"), "@max", maximo)
     End Function
 
     Public Shared Function FillListByEntidadIds(ids As List(Of Integer), conn As MySqlConnection) As List(Of entidad)

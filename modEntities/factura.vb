@@ -598,7 +598,7 @@ Public Class factura
         End If
         If observacion IsNot Nothing Then w.Add("f.observacion LIKE @obs") : p.Add("@obs") : p.Add("%" & CStr(observacion) & "%")
         Dim sql = "SELECT f.* FROM factura f WHERE " & String.Join(" AND ", w) & " ORDER BY f.fecha, f.id"
-        If limite IsNot Nothing Then sql &= " LIMIT " & CInt(limite)
+        If limite IsNot Nothing Then sql &= " LIMIT @lim" : p.Add("@lim") : p.Add(CInt(limite))
         Dim lst = Listar(Of factura)(sql, conn, p.ToArray)
         For Each f In lst
             f.marcado = f.getAdicional("marcado") <> ""
@@ -615,12 +615,14 @@ Public Class factura
         Dim ids = lst.Select(Function(f) f.id).Distinct.ToList
         Dim procIds = lst.Select(Function(f) f.proceso_id).Where(Function(x) x > 0).Distinct.ToList
         Dim entIds = lst.Select(Function(f) f.entidad_id).Where(Function(x) x > 0).Distinct.ToList
-        Dim procesos = Listar(Of proceso)("SELECT * FROM proceso WHERE id IN (" & ListaIds(procIds) & ")", conn)
-        Dim entidades = Listar(Of entidad)("SELECT * FROM entidad WHERE id IN (" & ListaIds(entIds) & ")", conn)
+        Dim pp As New List(Of Object), pe As New List(Of Object), pf As New List(Of Object)
+        Dim procesos = Listar(Of proceso)("SELECT * FROM proceso WHERE id " & EnIds(procIds, pp), conn, pp.ToArray)
+        Dim entidades = Listar(Of entidad)("SELECT * FROM entidad WHERE id " & EnIds(entIds, pe), conn, pe.ToArray)
         Dim lineas As List(Of factura_linea) = Nothing, impuestos As List(Of factura_impuesto) = Nothing
         If conLineas Then
-            lineas = Listar(Of factura_linea)("SELECT * FROM factura_linea WHERE factura_id IN (" & ListaIds(ids) & ") ORDER BY id", conn)
-            impuestos = Listar(Of factura_impuesto)("SELECT * FROM factura_impuesto WHERE factura_id IN (" & ListaIds(ids) & ") ORDER BY id", conn)
+            Dim enFacturas = EnIds(ids, pf)
+            lineas = Listar(Of factura_linea)("SELECT * FROM factura_linea WHERE factura_id " & enFacturas & " ORDER BY id", conn, pf.ToArray)
+            impuestos = Listar(Of factura_impuesto)("SELECT * FROM factura_impuesto WHERE factura_id " & enFacturas & " ORDER BY id", conn, pf.ToArray)
         End If
         For Each f In lst
             Dim fac = f
@@ -636,12 +638,6 @@ Public Class factura
             End If
         Next
     End Sub
-
-    ''' <summary>Integer ids as an IN list (0 when empty, which matches no row).</summary>
-    Private Shared Function ListaIds(ids As List(Of Integer)) As String
-        If ids.Count = 0 Then Return "0"
-        Return String.Join(",", ids.Select(Function(x) CInt(x).ToString))
-    End Function
 
 #End Region
 

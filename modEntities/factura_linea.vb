@@ -655,11 +655,12 @@ Public Class factura_linea
     ''' </summary>
     Public Shared Function FillListByCompraProductos(desde As Date, hasta As Date, lstProductos As List(Of producto), tipo_factura As String) As List(Of factura_linea)
         If lstProductos Is Nothing OrElse lstProductos.Count = 0 Then Return New List(Of factura_linea)
-        Dim ids = String.Join(",", lstProductos.Select(Function(p) CInt(p.id).ToString).Distinct)
+        Dim pars As New List(Of Object) From {"@tf", tipo_factura, "@desde", desde.Date, "@hasta", hasta.Date.AddDays(1)}
+        Dim ids = EnIds(lstProductos.Select(Function(p) CInt(p.id)).Distinct, pars)
         Return Listar(Of factura_linea)("SELECT fl.* FROM factura_linea fl JOIN factura f ON f.id = fl.factura_id " &
-                                        "WHERE fl.producto_id IN (" & ids & ") AND f.tipo_factura = @tf AND f.fecha >= @desde AND f.fecha < @hasta " &
+                                        "WHERE fl.producto_id " & ids & " AND f.tipo_factura = @tf AND f.fecha >= @desde AND f.fecha < @hasta " &
                                         "AND (f.anulado = 0 OR f.anulado IS NULL) ORDER BY f.fecha DESC, fl.id DESC",
-                                        Nothing, "@tf", tipo_factura, "@desde", desde.Date, "@hasta", hasta.Date.AddDays(1))
+                                        Nothing, pars.ToArray)
     End Function
 
     ''' <summary>
