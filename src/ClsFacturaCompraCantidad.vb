@@ -1632,7 +1632,7 @@ Public Class ClsFacturaCompraCantidad
                         If Factura.tipo = "A" Then
                             .iva = ol.iva
                         End If
-                        .precio = ol.importe
+                        .precio = ol.importe * (1 + ol.iva / 100)
                         .Producto.listaPrecioId = Entities.cfg_Configuracion.Param_LISTA_PRECIO_DEFECTO.id
                         .vCostoBrutoSinBonifAct = .vCostoBrutoAct
                         ' Utility comes from the company's component on the default price list; it
@@ -1652,14 +1652,17 @@ Public Class ClsFacturaCompraCantidad
                         If Factura.tipo = "A" Then
                             .iva = ol.iva
                         End If
-                        .precio = ol.importe
+                        .precio = ol.importe * (1 + ol.iva / 100)
 
                     ElseIf ol.servicio_id > 0 Then
                         If Factura.tipo = "A" Then
                             .iva = ol.iva
                         End If
-                        .precio = ol.importe
+                        .precio = ol.importe * (1 + ol.iva / 100)
                     End If
+                    ' The order's price is net and before its bonuses; the invoice's is VAT-inclusive,
+                    ' with the bonuses as the line's bonificacion.
+                    .bonificacion = (.precio - ol.v_PrecioFinal) * .cantidad
                     Factura.lst_FacturaLinea.Add(FacturaLinea)
                 End With
             Else

@@ -224,6 +224,7 @@ Partial Public Class FrmFacturaCompraCantidad
             If Cls.lstOrdenCompraLinea.Any Then
                 Cls.CargarOrdenEnFactura()
                 bgsLineas.DataSource = Cls.FacturaLineasSource(dgvLineas)
+                dgvLineas_DataBindingComplete(dgvLineas, Nothing)
                 bgsFacturaImpuesto.DataSource = Cls.Factura.lst_FacturaImpuesto _
                                 .Where(Function(fe) (fe.EstadoFila <> "D")).ToList
 

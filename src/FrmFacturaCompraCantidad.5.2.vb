@@ -142,6 +142,7 @@ Partial Public Class FrmFacturaCompraCantidad
             '---Manda el producto Agregado arriba de todo
             Cls.Factura.lst_FacturaLinea.Add(Cls.FacturaLinea) ' Agregamos objeto factura_linea a la coleccion de la factura
             bgsLineas.DataSource = Cls.ActualizarSource(dgvLineas, Cls.FacturaLinea, -1)
+            dgvLineas_DataBindingComplete(dgvLineas, Nothing)
             ActualizarTotalesFactura()
             ErrorProvider1.SetError(btnAgregarProducto, Nothing)
 
@@ -622,6 +623,7 @@ Partial Public Class FrmFacturaCompraCantidad
                     bgsLineas.RemoveAt(row.Index)
                 End If
             Next
+            dgvLineas_DataBindingComplete(dgvLineas, Nothing)
             MensajeAvisoRemitoPendiente()
             ActualizarTotalesFactura()
         End If

@@ -69,6 +69,7 @@ Partial Public Class FrmFacturaCompraCantidad
             If Not (modificar) Then
                 Cls.Factura.lst_FacturaLinea.Add(Cls.FacturaLinea)
                 bgsLineas.DataSource = Cls.ActualizarSource(dgvLineas, Cls.FacturaLinea, -1)
+                dgvLineas_DataBindingComplete(dgvLineas, Nothing)
                 Me.ActualizarTotalesFactura()
                 btnCancelarConcepto_Click(Nothing, Nothing)
                 ErrorProvider1.SetError(btnAgregarConcepto, Nothing)
@@ -172,6 +173,7 @@ Partial Public Class FrmFacturaCompraCantidad
             Cls.AgregarLineas(lstChqs)
 
             bgsLineas.DataSource = Cls.FacturaLineasSource(dgvLineas)
+            dgvLineas_DataBindingComplete(dgvLineas, Nothing)
             ActualizarTotalesFactura()
 
         End If
@@ -194,6 +196,7 @@ Partial Public Class FrmFacturaCompraCantidad
             Cls.lstRemito.Add(dlgForm.Tag)
             Cls.CargarRemitoEnFactura(False, False, False)
             bgsLineas.DataSource = Cls.FacturaLineasSource(dgvLineas)
+            dgvLineas_DataBindingComplete(dgvLineas, Nothing)
 
         End If
 
@@ -275,6 +278,7 @@ Partial Public Class FrmFacturaCompraCantidad
             If Not (modificar) Then
                 Cls.Factura.lst_FacturaLinea.Add(Cls.FacturaLinea)
                 bgsLineas.DataSource = Cls.ActualizarSource(dgvLineas, Cls.FacturaLinea, -1)
+                dgvLineas_DataBindingComplete(dgvLineas, Nothing)
                 Me.ActualizarTotalesFactura()
                 btnCancelarGasto_Click(Nothing, Nothing)
                 ErrorProvider1.SetError(btnAgregarGasto, Nothing)

@@ -269,6 +269,7 @@ Partial Public Class FrmFacturaCompraCantidad
             Cls.Factura.lst_FacturaLinea.Add(fl)
         Next
         bgsLineas.DataSource = Cls.FacturaLineasSource(dgvLineas)
+        dgvLineas_DataBindingComplete(dgvLineas, Nothing)
         ActualizarTotalesFactura()
         MensajeAvisoRemitoPendiente()
     End Sub

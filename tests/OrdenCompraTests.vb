@@ -119,7 +119,7 @@ Public Class OrdenCompraTests
         fc.lstOrdenCompraLinea.AddRange(cls.Ordencompra.lst_OrdencompraLinea)
         fc.CargarOrdenEnFactura()
         Dim fl = Assert.Single(fc.Factura.lst_FacturaLinea)
-        Assert.Equal("1|200|150", fl.producto_id & "|" & CInt(fl.cantidad) & "|" & CInt(fl.precio))
+        Assert.Equal("1|200|181.5", fl.producto_id & "|" & CInt(fl.cantidad) & "|" & fl.precio.ToString("0.##", Globalization.CultureInfo.InvariantCulture))
 
         ' Deleting removes the order and its lines and leaves the log.
         cls.Ordencompra.EstadoFila = "D"
@@ -129,6 +129,22 @@ Public Class OrdenCompraTests
         Assert.Equal(0, CInt(Escalar("SELECT COUNT(*) FROM ordencompra WHERE id = 20001")))
         Assert.Equal(0, CInt(Escalar("SELECT COUNT(*) FROM ordencompra_linea WHERE ordencompra_id = 20001")))
         Assert.Equal("id=20001", CStr(Escalar("SELECT adicionales FROM log WHERE accion = 'ELIMINA ORDEN COMPRA'")))
+    End Sub
+
+    <Fact>
+    Public Sub CargarFactura_OrdenConBonificacion_AceptarHabilitadoConElTotalYLosCostosDeLaOrden()
+        ' Autorizar OC, Cargar factura: the invoice screen with order 20002 (a line with a 10 % bonus).
+        Dim oc As New ordencompra
+        oc.FillByordencompra(20002, ClsVariablesSesion.Instancia.getConn)
+        Using f As New FrmFacturaCompraCantidad(New List(Of ordencompra) From {oc}, True, oc.Proveedor, ClsVariablesSesion.Instancia)
+            f.Show()
+            Assert.True(CType(Campo(f, "btnAceptar"), ToolStripItem).Enabled)
+            Dim fac = CType(f.GetType.GetField("Cls", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), ClsFacturaCompraCantidad).Factura
+            Assert.Equal(55176D, oc.v_total)
+            Assert.Equal(oc.v_total, fac.v_TotalFactura)
+            ' The net cost that a cost update takes from each line stays the order's (and the product's).
+            Assert.Equal({"2|8500", "1|150"}, fac.lst_FacturaLinea.Select(Function(l) l.producto_id & "|" & (l.precio / (1 + l.iva / 100)).ToString("0.##")).ToArray)
+        End Using
     End Sub
 
     ' ---- job 10 (host menu): reorder point → order ----
