@@ -232,8 +232,8 @@ Partial Public Class FrmOrdenCompra
             Case 1
                 CargarProducto(Cls.lstProducto(0))
             Case Else
-                Dim prod = ElegirProducto(Cls.lstProducto)
-                If prod IsNot Nothing Then IngresarLineaProducto(prod)
+                Dim dlg As New DlgProducto(ClsVariablesSesion.Instancia, Cls.lstProducto, False, Nothing, Nothing, "", False, "")
+                If dlg.ShowDialog = DialogResult.OK Then IngresarLineaProducto(dlg.Tag)
         End Select
     End Sub
 
@@ -254,19 +254,6 @@ Partial Public Class FrmOrdenCompra
             LineaGrabada()
         End Using
     End Sub
-
-    Private Function ElegirProducto(lst As List(Of producto)) As producto
-        Using dlg As New Form With {.Text = "Productos", .StartPosition = FormStartPosition.CenterParent, .ClientSize = New Size(520, 320), .MinimizeBox = False}
-            Dim lbx As New ListBox With {.Dock = DockStyle.Fill, .DisplayMember = "DescMarc", .DataSource = lst}
-            Dim ok As New Button With {.Text = "Aceptar", .DialogResult = DialogResult.OK, .Dock = DockStyle.Bottom}
-            dlg.Controls.Add(lbx)
-            dlg.Controls.Add(ok)
-            dlg.AcceptButton = ok
-            AddHandler lbx.DoubleClick, Sub() dlg.DialogResult = DialogResult.OK
-            If dlg.ShowDialog(Me) <> DialogResult.OK Then Return Nothing
-            Return CType(lbx.SelectedItem, producto)
-        End Using
-    End Function
 
     ''' <summary>Enter searches the product by its exact code.</summary>
     Private Sub txtCodigoProducto_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtCodigoProducto.KeyPress
@@ -361,7 +348,6 @@ Partial Public Class FrmOrdenCompra
         Dim linea = LineaSeleccionada()
         If linea Is Nothing Then Exit Sub
         LimpiarLinea()
-        lineaEnEdicion = linea
         If linea.impuesto_id > 0 Then
             tbcLinea.SelectedTab = tbpImpuesto
             cbxImpuesto.SelectedValue = linea.impuesto_id
@@ -394,6 +380,8 @@ Partial Public Class FrmOrdenCompra
             numCant.Value = linea.cantidad
             cbxIvaProducto.SelectedValue = linea.iva
         End If
+        ' Set once its tab is up: tbcLinea_Selecting keeps the tab while a line is being modified.
+        lineaEnEdicion = linea
     End Sub
 
     Private Sub btnEliminar_Click(sender As Object, e As EventArgs) Handles btnEliminar.Click

@@ -89,6 +89,29 @@ Public Class OrdenCompraTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub FrmOrdenCompra_ModificarLineaDeGasto_AbreSuPestanaYLaGuardaComoGasto()
+        Dim gasto As New ordencompra_linea With {.EstadoFila = "N", .gasto_tipo_id = 1, .entidad_id = 1101, .sucursal_id = 3, .descripcion = "FLETE",
+                                                 .cantidad = 1, .importe = 1000, .iva = 21, .vencimiento = ClsMain.FechaHoy}
+        Dim oc As New ordencompra With {.proveedor_id = 1, .sucursal_id = 3, .fecha = ClsMain.FechaHora, .lst_OrdencompraLinea = New List(Of ordencompra_linea) From {
+            gasto, New ordencompra_linea With {.EstadoFila = "N", .impuesto_id = 7, .descripcion = "IMPUESTOS INTERNOS", .cantidad = 1, .importe = 500}}}
+        Using f As New FrmOrdenCompra(oc, ClsVariablesSesion.Instancia)
+            f.Show()
+            Dim tbc = CType(Campo(f, "tbcLinea"), TabControl)
+            tbc.SelectedTab = CType(Campo(f, "tbpImpuesto"), TabPage)
+            Dim dgv = CType(Campo(f, "dgvOrdenCompraLinea"), DataGridView)
+            dgv.CurrentCell = dgv.Rows(0).Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
+            CType(Campo(f, "btnModificar"), ToolStripMenuItem).PerformClick()
+            Assert.Equal("tbpGasto", tbc.SelectedTab.Name)
+            ' While the line is modified the tab stays on it.
+            tbc.SelectedTab = CType(Campo(f, "tbpImpuesto"), TabPage)
+            Assert.Equal("tbpGasto", tbc.SelectedTab.Name)
+            CType(Campo(f, "txtImporteGasto"), TextBox).Text = "1500"
+            Pulsar(CType(Campo(f, "btnAgregarGasto"), Button))
+        End Using
+        Assert.Equal("1|0|1500", gasto.gasto_tipo_id & "|" & gasto.impuesto_id & "|" & CInt(gasto.importe))
+    End Sub
+
     ' ---- job 10: authorise, invoice and delete through the authorisation classes ----
 
     <Fact>
