@@ -89,6 +89,29 @@ Public Class OrdenCompraTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub FrmOrdenCompra_ModificarLineaDeGasto_AbreSuPestanaYLaGuardaComoGasto()
+        Dim gasto As New ordencompra_linea With {.EstadoFila = "N", .gasto_tipo_id = 1, .entidad_id = 1101, .sucursal_id = 3, .descripcion = "FLETE",
+                                                 .cantidad = 1, .importe = 1000, .iva = 21, .vencimiento = ClsMain.FechaHoy}
+        Dim oc As New ordencompra With {.proveedor_id = 1, .sucursal_id = 3, .fecha = ClsMain.FechaHora, .lst_OrdencompraLinea = New List(Of ordencompra_linea) From {
+            gasto, New ordencompra_linea With {.EstadoFila = "N", .impuesto_id = 7, .descripcion = "IMPUESTOS INTERNOS", .cantidad = 1, .importe = 500}}}
+        Using f As New FrmOrdenCompra(oc, ClsVariablesSesion.Instancia)
+            f.Show()
+            Dim tbc = CType(Campo(f, "tbcLinea"), TabControl)
+            tbc.SelectedTab = CType(Campo(f, "tbpImpuesto"), TabPage)
+            Dim dgv = CType(Campo(f, "dgvOrdenCompraLinea"), DataGridView)
+            dgv.CurrentCell = dgv.Rows(0).Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
+            CType(Campo(f, "btnModificar"), ToolStripMenuItem).PerformClick()
+            Assert.Equal("tbpGasto", tbc.SelectedTab.Name)
+            ' While the line is modified the tab stays on it.
+            tbc.SelectedTab = CType(Campo(f, "tbpImpuesto"), TabPage)
+            Assert.Equal("tbpGasto", tbc.SelectedTab.Name)
+            CType(Campo(f, "txtImporteGasto"), TextBox).Text = "1500"
+            Pulsar(CType(Campo(f, "btnAgregarGasto"), Button))
+        End Using
+        Assert.Equal("1|0|1500", gasto.gasto_tipo_id & "|" & gasto.impuesto_id & "|" & CInt(gasto.importe))
+    End Sub
+
     ' ---- job 10: authorise, invoice and delete through the authorisation classes ----
 
     <Fact>
@@ -119,7 +142,7 @@ Public Class OrdenCompraTests
         fc.lstOrdenCompraLinea.AddRange(cls.Ordencompra.lst_OrdencompraLinea)
         fc.CargarOrdenEnFactura()
         Dim fl = Assert.Single(fc.Factura.lst_FacturaLinea)
-        Assert.Equal("1|200|150", fl.producto_id & "|" & CInt(fl.cantidad) & "|" & CInt(fl.precio))
+        Assert.Equal("1|200|181.5", fl.producto_id & "|" & CInt(fl.cantidad) & "|" & fl.precio.ToString("0.##", Globalization.CultureInfo.InvariantCulture))
 
         ' Deleting removes the order and its lines and leaves the log.
         cls.Ordencompra.EstadoFila = "D"
@@ -129,6 +152,22 @@ Public Class OrdenCompraTests
         Assert.Equal(0, CInt(Escalar("SELECT COUNT(*) FROM ordencompra WHERE id = 20001")))
         Assert.Equal(0, CInt(Escalar("SELECT COUNT(*) FROM ordencompra_linea WHERE ordencompra_id = 20001")))
         Assert.Equal("id=20001", CStr(Escalar("SELECT adicionales FROM log WHERE accion = 'ELIMINA ORDEN COMPRA'")))
+    End Sub
+
+    <Fact>
+    Public Sub CargarFactura_OrdenConBonificacion_AceptarHabilitadoConElTotalYLosCostosDeLaOrden()
+        ' Autorizar OC, Cargar factura: the invoice screen with order 20002 (a line with a 10 % bonus).
+        Dim oc As New ordencompra
+        oc.FillByordencompra(20002, ClsVariablesSesion.Instancia.getConn)
+        Using f As New FrmFacturaCompraCantidad(New List(Of ordencompra) From {oc}, True, oc.Proveedor, ClsVariablesSesion.Instancia)
+            f.Show()
+            Assert.True(CType(Campo(f, "btnAceptar"), ToolStripItem).Enabled)
+            Dim fac = CType(f.GetType.GetField("Cls", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), ClsFacturaCompraCantidad).Factura
+            Assert.Equal(55176D, oc.v_total)
+            Assert.Equal(oc.v_total, fac.v_TotalFactura)
+            ' The net cost that a cost update takes from each line stays the order's (and the product's).
+            Assert.Equal({"2|8500", "1|150"}, fac.lst_FacturaLinea.Select(Function(l) l.producto_id & "|" & (l.precio / (1 + l.iva / 100)).ToString("0.##")).ToArray)
+        End Using
     End Sub
 
     ' ---- job 10 (host menu): reorder point → order ----
