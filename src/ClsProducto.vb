@@ -561,6 +561,8 @@ Public Class ClsProducto
 		FormMsg.Show()
 
 		Dim lstProductos As New List(Of producto)
+		' A selected product keeps the values of its own row: the group of another selected product does not reload it.
+		Dim lstSeleccionados = (From row As DataGridViewRow In filas Where row.Selected From pr In lstProducto Where pr.id = row.Cells("producto_id").Value Select pr).ToList
 		For Each row As DataGridViewRow In filas 'tiene que recorrer las filas de la grilla actual y no la lista de productos. 
 			'Se parece a FijarPrecioVenta
 			If row.Selected Then
@@ -575,8 +577,8 @@ Public Class ClsProducto
 					If Producto.vGrupoComponenteCosto.id > 0 Then 'si es un producto del grupo
 						Dim lstProdGrup As New List(Of modEntities.producto)
 						' Group members go into lstProductos too, so later rows from the same
-						' group are skipped.
-						lstProdGrup = modStock.ClsProductoGrupo.ObtenerProdParaActualizar(Producto, lstProductos, False)
+						' group are skipped; the selected ones are left to their own rows.
+						lstProdGrup = modStock.ClsProductoGrupo.ObtenerProdParaActualizar(Producto, lstProductos.Union(lstSeleccionados).ToList, False)
 						If lstProdGrup.Any() Then
 							lstProductosActMasGrup.AddRange(lstProdGrup)
 							lstProductos.AddRange(lstProdGrup)

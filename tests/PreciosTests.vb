@@ -81,6 +81,25 @@ Public Class PreciosTests
         Assert.Equal({200D}, Historial(sal.id, 1))
     End Sub
 
+    <Fact>
+    Public Sub ActualizacionProgramada_CadaProductoDelGrupoConservaSuFila()
+        Dim rubro As New rubro
+        rubro.Cargar(50001, ClsVariablesSesion.Instancia.getConn)
+        Dim cls As New ClsProducto
+        cls.FindProductos(Rubro:=rubro, idListaPrecio:=1, idProveedor:=21)
+        ' The screen's MODIFICAR Utilidad 40 on the olive oil and its group partner, both selected.
+        For Each p In cls.lstProducto.Where(Function(x) x.id <> 50002)
+            p.lstProductoCalculo.Single(Function(pc) pc.tipo_producto_calculo_id = 5).importe = 40
+        Next
+        Using g As New DataGridView With {.AllowUserToAddRows = False, .BindingContext = New BindingContext, .DataSource = Planilla({"producto_id"}, {50004}, {50001})}
+            g.Rows(0).Selected = True : g.Rows(1).Selected = True
+            cls.PersistirPreciosActualizados(g.Rows, 1, True, ClsMain.FechaHoy.AddDays(1))
+        End Using
+        Dim utilidades = EntidadBase.Listar(Of producto_calculo_programacion)("SELECT * FROM producto_calculo_programacion WHERE tipo_producto_calculo_id = 5 ORDER BY producto_id",
+                                                                             ClsVariablesSesion.Instancia.getConn)
+        Assert.Equal({"50001:40", "50004:40"}, utilidades.Select(Function(u) u.producto_id & ":" & u.importe.ToString("0")).ToArray)
+    End Sub
+
     ' ---- job 19: products bought, prices from a spreadsheet ----
 
     <Fact>
