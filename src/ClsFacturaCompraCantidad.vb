@@ -1026,7 +1026,7 @@ Public Class ClsFacturaCompraCantidad
                 cls.actualizarCostosProductosFabricados(lstProducto_tmp)
             End If
             For Each p In lstProducto_tmp
-                oProducto.ActualizarProductosCalculos(p, Entities.ClsMain.FechaHora, lpActualizar.id, True, False, Date.MinValue, 0)
+                oProducto.ActualizarProductosCalculos(p, Entities.ClsMain.FechaHora, lpActualizar.id, True, False, Date.MinValue, 0, False)
             Next
 
         Next

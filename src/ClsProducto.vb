@@ -659,7 +659,7 @@ Public Class ClsProducto
 	''' Persiste los calculos modificados y redondeados en los productos 
 	''' </summary>
 	''' <remarks></remarks>
-	Public Function ActualizarProductosCalculos(ByVal Prod As producto, ByVal fechaHora As Date, ByVal idListaPrecio As Integer, Optional ByVal forzarAct As Boolean = False, Optional ByVal programarAct As Boolean = False, Optional ByVal fechaProgramada As Date = Nothing, Optional ByVal empresa_id As Integer = 0) As Boolean
+	Public Function ActualizarProductosCalculos(ByVal Prod As producto, ByVal fechaHora As Date, ByVal idListaPrecio As Integer, Optional ByVal forzarAct As Boolean = False, Optional ByVal programarAct As Boolean = False, Optional ByVal fechaProgramada As Date = Nothing, Optional ByVal empresa_id As Integer = 0, Optional ByVal agregarEnTodasLasListas As Boolean = True) As Boolean
 
 		Dim lstProd As New List(Of producto)
 		Dim lstProdCalculo As New List(Of producto_calculo)
@@ -714,10 +714,11 @@ Public Class ClsProducto
 					' other type stays on its own list. The same component object is written once
 					' per company and list, and ActualizarProductoCalculo overwrites its empresa,
 					' list and id each time, so after the loop it holds the last pair written.
+					' Without agregarEnTodasLasListas the other root lists only get their existing rows updated.
 					If productoCalculo.Tipo_producto_calculo.tipo = "COSTO BRUTO" Or productoCalculo.Tipo_producto_calculo.tipo = "IVA" Or productoCalculo.Tipo_producto_calculo.tipo = "FLETE" Then
 						If modEntities.ClsEnumerados.Instancia.lstListaPrecioActivas.Count <> 0 Then
 							For Each l As lista_precio In modEntities.ClsEnumerados.Instancia.lstListaPrecioActivas.FindAll(Function(x) x.lista_precio_depende_id = 0)
-								ActualizarProductoCalculo(productoCalculo, Empresa, l.id, programarAct, fechaProgramada, fechaHora)
+								ActualizarProductoCalculo(productoCalculo, Empresa, l.id, programarAct, fechaProgramada, fechaHora, agregarEnTodasLasListas OrElse l.id = idListaPrecio)
 							Next
 						Else
 							ActualizarProductoCalculo(productoCalculo, Empresa, 0, programarAct, fechaProgramada, fechaHora)
@@ -741,7 +742,7 @@ Public Class ClsProducto
 	''' </summary>
 	''' <param name="ProductoCalculo">ProductoCalculo</param>
 	''' <remarks></remarks>
-	Private Sub ActualizarProductoCalculo(ByVal ProductoCalculo As producto_calculo, ByVal Empresa As empresa, Optional ByVal listaPrecioId As Integer = 0, Optional ByVal programarAct As Boolean = False, Optional ByVal fechaProgramada As Date = Nothing, Optional ByVal fechaHoraActual As Date = Nothing)
+	Private Sub ActualizarProductoCalculo(ByVal ProductoCalculo As producto_calculo, ByVal Empresa As empresa, Optional ByVal listaPrecioId As Integer = 0, Optional ByVal programarAct As Boolean = False, Optional ByVal fechaProgramada As Date = Nothing, Optional ByVal fechaHoraActual As Date = Nothing, Optional ByVal agregar As Boolean = True)
 
 		With ProductoCalculo
 			If programarAct = False Then
@@ -766,7 +767,7 @@ Public Class ClsProducto
 						.Update(getConn, gettrn)
 					End If
 				Else
-					If ProductoCalculo.EstadoFila <> "D" Then
+					If ProductoCalculo.EstadoFila <> "D" AndAlso agregar Then
 						' No stored row for this list and company: a new row, not the id of the last one written.
 						.id = 0
 						.Insert(getConn, gettrn)

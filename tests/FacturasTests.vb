@@ -130,7 +130,7 @@ Public Class FacturasTests
 
     ''' <summary>
     ''' Saving with "Actualizar Costos Productos": DlgProductosDetalle hands each line the components and
-    ''' lists to update; the new cost is written to both root lists with the old rows in the history, and
+    ''' lists to update; the new cost goes to the product's own row with the old rows in the history, and
     ''' a product with no PRECIO VENTA component set to a fixed price gets one that defines the price.
     ''' </summary>
     <Fact>
@@ -154,7 +154,9 @@ Public Class FacturasTests
         cls.PersistirFacturaCompra(True, 1, lstFlAct, False, 1)
         cls.getTrn.Commit()
 
-        Assert.Equal(2D, Cuenta("SELECT COUNT(*) FROM producto_calculo WHERE producto_id = 3 AND tipo_producto_calculo_id = 1 AND importe = 100000 AND lista_precio_id IN (1, 50002)"))
+        ' The product's rows are updated, not repeated in the other list: one per component, FLETE (it had none) added once.
+        Assert.Equal(100000D, Cuenta("SELECT importe FROM producto_calculo WHERE producto_id = 3 AND tipo_producto_calculo_id = 1"))
+        Assert.Equal(5D, Cuenta("SELECT COUNT(*) FROM producto_calculo WHERE producto_id = 3"))
         Assert.Equal(95000D, Cuenta("SELECT importe FROM producto_calculo_historico WHERE producto_id = 3 AND tipo_producto_calculo_id = 1 AND lista_precio_id = 1"))
         Assert.Equal(188760D, Cuenta("SELECT importe FROM producto_calculo WHERE producto_id = 10001 AND tipo_producto_calculo_id = 6 AND lista_precio_id = 1 AND define_precio = 1"))
         Assert.Equal(0D, Cuenta("SELECT define_precio FROM producto_calculo WHERE producto_id = 10001 AND tipo_producto_calculo_id = 5 AND lista_precio_id = 1"))
