@@ -116,7 +116,7 @@ Public Class ClsDisRegInfCompVtas
                 .ImpOperEx = alicuotas.Where(Function(a) a.Key = 0).Sum(Function(a) Math.Abs(a.Value.Item1))
                 .CdgoMon = "PES"
                 .TipoCamb = 1D
-                .CantAliIVA = Math.Max(1, conIva.Count)
+                .CantAliIVA = If(f.tipo = "A" OrElse f.tipo = "M", conIva.Count, 0)
                 .CdgoOper = If(conIva.Count = 0, "E", "0")
                 Dim ivaTotal = conIva.Sum(Function(a) Math.Abs(a.Value.Item2))
                 .CredFisComp = If(credFisComp = 0 OrElse f.tipo = "A" OrElse f.tipo = "M", ivaTotal, 0)

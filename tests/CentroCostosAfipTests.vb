@@ -116,6 +116,9 @@ Public Class CentroCostosAfipTests
 
         ' B voucher 60005: no rate row; its VAT (210) is credit only when computed as a whole.
         Assert.DoesNotContain(alic, Function(x) x.StartsWith("006"))
+        ' So the B voucher 0690 and the C voucher 0045 count no rate in the vouchers file.
+        Dim cbte = Archivo("REGINFO_CV_COMPRAS_CBTE_09-2026.txt")
+        Assert.All({"690", "45"}, Sub(n) Assert.Equal("0", cbte.Single(Function(x) x.Substring(16, 20) = n.PadLeft(20, "0"c)).Substring(237, 1)))
         Assert.Equal(0D, cls.lstAfipCompra.Single(Function(x) x.TipoComp = 6 AndAlso x.NroComp = 690).CredFisComp)
         cls.CargarCompras(#9/1/2026#, 0)
         Assert.Equal(210D, cls.lstAfipCompra.Single(Function(x) x.TipoComp = 6 AndAlso x.NroComp = 690).CredFisComp)
