@@ -275,16 +275,9 @@ Partial Public Class FrmActualizacionPreciosProd
             Exit Sub
         End If
         Dim grupo As producto_grupo
-        Using dlg As New Form With {.Text = "Asignar Grupo", .FormBorderStyle = FormBorderStyle.FixedDialog, .StartPosition = FormStartPosition.CenterParent,
-                                   .ClientSize = New Size(300, 90), .MinimizeBox = False, .MaximizeBox = False}
-            Dim cbx As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Location = New Point(10, 20), .Width = 280, .DisplayMember = "nombre", .DataSource = grupos}
-            Dim ok As New Button With {.Text = "Aceptar", .DialogResult = DialogResult.OK, .Location = New Point(130, 58)}
-            Dim cancel As New Button With {.Text = "Cancelar", .DialogResult = DialogResult.Cancel, .Location = New Point(215, 58)}
-            dlg.Controls.AddRange(New Control() {cbx, ok, cancel})
-            dlg.AcceptButton = ok
-            dlg.CancelButton = cancel
-            If dlg.ShowDialog(Me) <> DialogResult.OK OrElse cbx.SelectedItem Is Nothing Then Exit Sub
-            grupo = CType(cbx.SelectedItem, producto_grupo)
+        Using frm As New FrmIngresar("Seleccione el grupo", "Grupo", grupos, "id", "nombre", "")
+            If frm.ShowDialog(Me) <> DialogResult.OK OrElse frm.Tag Is Nothing Then Exit Sub
+            grupo = frm.Tag
         End Using
         Cls.IniciarTrn()
         Try
