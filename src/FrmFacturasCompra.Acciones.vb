@@ -96,8 +96,8 @@ Partial Public Class FrmFacturasCompra
         btnSeguirCargandoFactura.Enabled = activa AndAlso f.vFacturaParcialAdic = 1
         btnFacturaAsociada.Enabled = f.factura_id > 0
         btnActCostosProd.Enabled = activa AndAlso f.lst_FacturaLinea.Exists(Function(fl) fl.producto_id > 0)
-        btnGenerarRemitoIngr.Enabled = activa AndAlso f.tipo_factura <> "NC COMPRA"
-        btnGenerarRemitoEgr.Enabled = activa AndAlso f.tipo_factura = "NC COMPRA"
+        btnGenerarRemitoIngr.Enabled = Cls.PodemosGenerarRemitoDeVariasFacturas(dgvFacturas.SelectedRows)
+        btnGenerarRemitoEgr.Enabled = activa AndAlso f.tipo_factura = "NC COMPRA" AndAlso Cls.GenerarLstNrosRemitos(New List(Of factura) From {f}).Any
         btnExcluirControlRemitos.Text = If(f.excluir_control_remito, "Incluir en control de remitos pendientes", "Excluir del control de remitos pendientes")
     End Sub
 
@@ -191,19 +191,33 @@ Partial Public Class FrmFacturasCompra
                       End Sub, "No se pudieron actualizar los costos.")
     End Sub
 
-    ''' <summary>A remito (entry for an invoice, exit for a credit note) with the invoice's goods lines.</summary>
+    ''' <summary>
+    ''' A remito (entry for the selected invoices, exit for a credit note) with the goods still
+    ''' pending of the remito number chosen among the lines' numbers (all of them with TODOS).
+    ''' </summary>
     Private Sub btnGenerarRemito_Click(sender As Object, e As EventArgs) Handles btnGenerarRemitoIngr.Click, btnGenerarRemitoEgr.Click
         If Not HayFactura() Then Return
         Dim ingreso = sender Is btnGenerarRemitoIngr
+        Dim facturas = If(ingreso, Cls.FacturasSeleccionadas(dgvFacturas.SelectedRows), New List(Of factura) From {Cls.Factura})
+        Dim nros = Cls.GenerarLstNrosRemitos(facturas)
+        Dim nro = nros.FirstOrDefault
+        If nros.Count > 1 Then
+            Using frm As New FrmIngresar("Seleccione el remito a generar", "Remito", nros, "", "", nro)
+                If frm.ShowDialog(Me) <> DialogResult.OK OrElse frm.Tag Is Nothing Then Return
+                nro = CStr(frm.Tag)
+            End Using
+        End If
         Dim rem1 As New remito With {
             .tipo = If(ingreso, remito.EnumTipoRemito.INGRESO.ToString, remito.EnumTipoRemito.EGRESO.ToString),
-            .pertenece = "PROVEEDOR", .fechahora = ClsMain.FechaHora, .num_remito = Cls.Factura.nro_factura,
+            .pertenece = "PROVEEDOR", .fechahora = ClsMain.FechaHora, .num_remito = If(nro = "TODOS" OrElse nro = "SIN NRO.", Cls.Factura.nro_factura, nro),
             .sucursal_origen_id = ClsVariablesSesion.Instancia.Sucursal.id, .sucursal_destino_id = ClsVariablesSesion.Instancia.Sucursal.id,
             .entidad_origen_id = If(ingreso, Cls.Factura.entidad_id, 0), .entidad_destino_id = If(ingreso, 0, Cls.Factura.entidad_id),
-            .usuario_id = ClsVariablesSesion.Instancia.Usuario.id, .observaciones = "Desde comprobante " & Cls.Factura.nro_factura}
-        Dim lineas = Cls.Factura.lst_FacturaLinea.FindAll(Function(fl) fl.producto_id > 0 OrElse fl.producto_stk_id > 0).
+            .usuario_id = ClsVariablesSesion.Instancia.Usuario.id, .observaciones = "Desde comprobante " & String.Join(", ", facturas.Select(Function(f) f.nro_factura))}
+        Dim lineas = facturas.SelectMany(Function(f) f.lst_FacturaLinea).
+            Where(Function(fl) (fl.producto_id > 0 OrElse fl.producto_stk_id > 0) AndAlso fl.v_CantidadPendienteRemitoLinea > 0 AndAlso
+                               (nro = "TODOS" OrElse If(String.IsNullOrWhiteSpace(fl.nro_remito), "SIN NRO.", fl.nro_remito) = nro)).
             Select(Function(fl) New remito_linea With {.producto_id = fl.producto_id, .producto_stk_id = fl.producto_stk_id, .factura_linea_id = fl.id,
-                                                       .cod_bar = fl.cod_bar, .descripcion = fl.descripcion, .cantidad = Math.Abs(fl.cantidad),
+                                                       .cod_bar = fl.cod_bar, .descripcion = fl.descripcion, .cantidad = fl.v_CantidadPendienteRemitoLinea,
                                                        .costo = Math.Round(fl.precio / (1 + fl.iva / 100), 2)}).ToList
         If lineas.Count = 0 Then
             MessageBox.Show("El comprobante no tiene productos.", "Remito", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -277,13 +291,10 @@ Partial Public Class FrmFacturasCompra
     Private Sub btnEtiquetaCompra_Click(sender As Object, e As EventArgs) Handles btnEtiquetaCompra.Click
         Dim fl = LineaActual()
         If fl Is Nothing OrElse fl.producto_id = 0 Then Return
-        Dim texto = String.Join(vbNewLine, Enumerable.Repeat(fl.cod_bar & "  " & fl.descripcion, CInt(Math.Max(1, Math.Ceiling(Math.Abs(fl.cantidad))))))
-        Using pd As New Printing.PrintDocument
-            pd.DocumentName = "Etiquetas " & Cls.Factura.nro_factura
-            AddHandler pd.PrintPage, Sub(s, ev) ev.Graphics.DrawString(texto, dgvFacturaLinea.Font, Brushes.Black, ev.MarginBounds)
-            Using dlg As New PrintPreviewDialog With {.Document = pd}
-                dlg.ShowDialog(Me)
-            End Using
+        Dim etiqueta As New FrmEtiquetas.Etiqueta With {.codigo = fl.Producto.cod_bar, .descripcion = fl.Producto.DescMarc, .precio = fl.Producto.vPrecioVta}
+        Using frmE As New FrmEtiquetas()
+            frmE.CargarEtiquetas("Compra " & Cls.Factura.nro_factura, Enumerable.Repeat(etiqueta, CInt(Math.Max(1, Math.Ceiling(Math.Abs(fl.cantidad))))).ToList)
+            frmE.ShowDialog(Me)
         End Using
     End Sub
 
