@@ -343,7 +343,7 @@ Partial Public Class FrmRegistracionProv_2015
 
     ''' <summary>Pending received remitos of the supplier (or the one numbered in txtNroRecepcion) become lines.</summary>
     Private Sub btnBuscarRemito_Click(sender As Object, e As EventArgs) Handles btnBuscarRemito.Click
-        Using dlg As New modStock.DlgRemito("no", "recibidos", True, Cls.Proveedor.Entidad, Cls.lstRemitos)
+        Using dlg As New DlgRemito("no", "recibidos", Cls.Proveedor.Entidad, Cls.lstRemitos)
             If dlg.ShowDialog() <> DialogResult.OK OrElse dlg.Tag Is Nothing Then Return
             If TypeOf dlg.Tag Is remito Then
                 Cls.lstRemitos.Add(dlg.Tag)
