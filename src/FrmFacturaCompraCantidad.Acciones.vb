@@ -69,7 +69,9 @@ Partial Public Class FrmFacturaCompraCantidad
     End Sub
 
     Private Sub pbxAutorizarActualizarCostos_Click(sender As Object, e As EventArgs) Handles pbxAutorizarActualizarCostos.Click
-        HabilitarActualizarCostos(ClsPermisos.EstaAutorizadoPara(ClsVariablesSesion.Instancia.Usuario, "ACTUALIZAR COSTOS DESDE FACTURA COMPRA"))
+        Using frm As New FrmAutorizar(ClsVariablesSesion.Instancia, "ACTUALIZAR COSTOS DESDE FACTURA COMPRA", "")
+            HabilitarActualizarCostos(frm.ShowDialog(Me) = DialogResult.OK)
+        End Using
     End Sub
 
     ''' <summary>
