@@ -22,10 +22,12 @@ Public Class impuesto
         End Get
     End Property
 
-    ''' <summary>The tax's name, as the tax combos show it.</summary>
+    ''' <summary>The tax's name, as the tax combos show it; a VAT rate adds its rate and, when not the general one, its kind.</summary>
     Public ReadOnly Property v_nombre As String
         Get
-            Return nombre
+            If grupo.ToUpper <> "IVA" Then Return nombre
+            Dim t = vTipoIvaAdic
+            Return nombre & " " & valor.ToString("0.##") & "%" & If(t <> "" AndAlso t <> "G", " " & t, "")
         End Get
     End Property
 
