@@ -268,6 +268,29 @@ INSERT INTO remito (id, num_remito, fechahora, tipo, pertenece, sucursal_origen_
 INSERT INTO remito_linea (id, remito_id, producto_id, producto_stk_id, servicio_id, gasto_tipo_id, trabajo_precio_id, factura_linea_id, deposito_origen_id, deposito_destino_id, cod_bar, descripcion, cantidad, cantidad_recibida, costo, precio, adicionales) VALUES
  (10001, 372, 3, 0, 0, 0, 0, 0, 0, 0, '7790000000035', 'CUBIERTA 195/65 R15', 8, 0, 95000, 0, ''),
  (10002, 372, 10001, 0, 0, 0, 0, 0, 0, 0, '7790000100014', 'CUBIERTA 205/55 R16', 4, 0, 120000, 0, '');
+-- Invoice 0007-00020901 of supplier 3 (entity 1003) whose goods come in two remitos: the line of
+-- product 1 (50, remito 0003-00000501) is partly received (20, remito 20901), the one of product 2
+-- (2, remito 0003-00000502) not yet; for FrmFacturasCompra's "Generar Remito Ingr.". Ids 20901+.
+INSERT INTO proceso (id, tipo, comprobante, fechahora, fecha_operacion, observacion, caja_operacion_id, sucursal_id, usuario_id, proceso_id) VALUES
+ (20901, 'FACTURA COMPRA', '0007-00020901', '2026-12-08 00:00:00', '2026-12-08 00:00:00', '', 0, 3, 1, 0);
+INSERT INTO factura (id, nro_factura, fecha, vencimiento, tipo, tipo_factura, conciliado, entidad_id, proceso_id, sucursal_id, usuario_id, pto_vta_id, factura_id, observacion, anulado, entrega_local, excluir_control_remito, adicionales) VALUES
+ (20901, '0007-00020901', '2026-12-08', '2027-01-07', 'A', 'COMPRA', 1, 1003, 20901, 3, 1, 0, 0, 'Entrega en dos remitos', 0, 0, 0, 'real=True');
+INSERT INTO factura_linea (id, factura_id, cantidad, cod_bar, descripcion, nro_remito, precio, bonificacion, iva, suntuario, vencimiento, producto_id, producto_stk_id, servicio_id, gasto_tipo_id, orden_id, trabajo_precio_id, moneda_id, entidad_id, sucursal_id, adicionales) VALUES
+ (20901, 20901, 50, '7790000000011', 'TORNILLO HEXAGONAL 1/4 X 2', '0003-00000501', 181.5, 0, 21, 0, '1900-01-01', 1, 0, 0, 0, 0, 0, 1, 0, 3, ''),
+ (20902, 20901, 2, '7790000000028', 'MARTILLO CARPINTERO 500G', '0003-00000502', 10285, 0, 21, 0, '1900-01-01', 2, 0, 0, 0, 0, 0, 1, 0, 3, '');
+INSERT INTO libro_diario (id, fechahora, vencimiento, cuenta_id, debe, haber, conciliado, reg_real, proceso_id, entidad_id, moneda_id, sucursal_id, comprobante, cuota, cuotas, corte, adicional) VALUES
+ (20901, '2026-12-08 10:00:00', '2026-12-08', 62200001, 24500, 0, 1, 1, 20901, 1003, 1, 3, '0007-00020901', 0, 0, 0, ''),
+ (20902, '2026-12-08 10:00:00', '2026-12-08', 11500001, 5145, 0, 1, 1, 20901, 1003, 1, 3, '0007-00020901', 0, 0, 0, ''),
+ (20903, '2026-12-08 10:00:00', '2027-01-07', 21100001, 0, 29645, 1, 1, 20901, 1003, 1, 3, '0007-00020901', 0, 0, 0, '');
+INSERT INTO remito (id, num_remito, fechahora, tipo, pertenece, sucursal_origen_id, sucursal_destino_id, entidad_origen_id, entidad_destino_id, cliente_sucursal_id, pto_vta_id, usuario_id, comunicacion_linea_id, entregado, anulado, excluir_control_factura, observaciones, adicionales) VALUES
+ (20901, '0003-00000501', '2026-12-09 10:00:00', '', 'PROVEEDOR', 0, 3, 1003, 0, 0, 0, 1, 0, '2026-12-09 10:00:00', 0, 0, 'Primera entrega', '');
+INSERT INTO remito_linea (id, remito_id, producto_id, producto_stk_id, servicio_id, gasto_tipo_id, trabajo_precio_id, factura_linea_id, deposito_origen_id, deposito_destino_id, cod_bar, descripcion, cantidad, cantidad_recibida, costo, precio, adicionales) VALUES
+ (20901, 20901, 1, 0, 0, 0, 0, 20901, 0, 30001, '7790000000011', 'TORNILLO HEXAGONAL 1/4 X 2', 20, 20, 150, 0, '');
+INSERT INTO factura_linea_remito_linea (id, factura_linea_id, remito_linea_id, cantidad) VALUES (20901, 20901, 20901, 20);
+-- User 20901 (login marta, clave demo) holds no rights: with her as the session's user, FrmAutorizar
+-- asks a supervisor (luis/demo) for them, e.g. the cost update of FrmFacturaCompraCantidad.
+INSERT INTO usuario (id, nombre, apellido, login, clave, rol_id, sucursal_id) VALUES (20901, 'Marta', 'Díaz', 'marta', 'demo', 1, 3);
+INSERT INTO usuario_sucursal (id, usuario_id, sucursal_id) VALUES (20901, 20901, 3);
 -- == end facturas ==
 
 -- == notas y gestion de facturas ==
@@ -290,6 +313,18 @@ INSERT INTO ordencompra_linea (id, ordencompra_id, producto_id, servicio_id, gas
  (20001, 20001, 1, 0, 0, 0, 0, 0, 'TORNILLO HEXAGONAL 1/4 X 2', 200, 150, 21, 0, 0, 0, 0),
  (20002, 20002, 2, 0, 0, 0, 0, 0, 'MARTILLO CARPINTERO 500G', 4, 8500, 21, 10, 0, 0, 0),
  (20003, 20002, 1, 0, 0, 0, 0, 0, 'TORNILLO HEXAGONAL 1/4 X 2', 100, 150, 21, 0, 0, 0, 0);
+-- Concepts of the registration screens' Concepto tab (it lists the services whose tipo holds
+-- FACTURA, CREDITO or DEBITO by the voucher) and approved order 20901 of supplier 1 with only an
+-- expense line (no products), which Autorizar OC's "Cargar gasto de caja" invoices. Ids 20901+.
+INSERT INTO servicio (id, descripcion, tipo, aplicable, cuenta_id) VALUES
+ (20901, 'REPARACION DE EQUIPOS', 'FACTURA', 'PROVEEDOR', 63000003),
+ (20902, 'REINTEGRO POR SERVICIO NO PRESTADO', 'CREDITO', 'PROVEEDOR', 63000003),
+ (20903, 'RECARGO POR MORA', 'DEBITO', 'PROVEEDOR', 63000006);
+INSERT INTO ordencompra (id, proveedor_id, sucursal_id, usuario_id, fecha, fecha_entrega, estado, tipo, tipo_orden, factura_id, gasto_id, usuario_auth_id, usuario_compra_id, usuario_recibe_id, observaciones, adicionales) VALUES
+ (20901, 1, 3, 1, CURDATE() - INTERVAL 2 DAY, CURDATE() + INTERVAL 28 DAY, 'APROBADO', 'BIENES DE USO', 'COMPRA', 0, 0, 1, 0, 0, 'Mantenimiento del autoelevador', '');
+UPDATE ordencompra SET fechahora_auth = fecha + INTERVAL 1 DAY WHERE id = 20901;
+INSERT INTO ordencompra_linea (id, ordencompra_id, producto_id, servicio_id, gasto_tipo_id, impuesto_id, sucursal_id, entidad_id, descripcion, cantidad, importe, iva, bonif1, bonif2, bonif3, bonif4) VALUES
+ (20901, 20901, 0, 0, 3, 0, 0, 0, 'MANTENIMIENTO AUTOELEVADOR', 1, 50000, 21, 0, 0, 0, 0);
 -- == end ordenes de compra ==
 
 -- == remitos ==
@@ -455,6 +490,12 @@ INSERT INTO factura_linea (id, factura_id, cantidad, cod_bar, descripcion, nro_r
  (60011, 60011, 1, '', 'SERVICIO DE MANTENIMIENTO ELECTRICO', '', 60500, 0, 21, 0, '2026-09-15', 0, 0, 0, 0, 0, 0, 1, 0, 3, '');
 INSERT INTO factura_impuesto (id, factura_id, impuesto_id, importe) VALUES
  (60001, 60001, 6, 250), (60002, 60002, 5, 600);
+-- Vehicle brands and models for FrmRelacionCentroCostoGasto (it lists the models of VEHICULO
+-- brands and relates products to them); tyre 3 already fits the first model. Ids 20901+.
+INSERT INTO marca (id, descripcion, pertenece) VALUES (20901, 'FORD', 'VEHICULO'), (20902, 'FIAT', 'VEHICULO');
+INSERT INTO modelo (id, nombre, marca_id) VALUES
+ (20901, 'RANGER 2.2', 20901), (20902, 'RANGER 3.2', 20901), (20903, 'TORO 2.0', 20902);
+INSERT INTO producto_modelo (id, producto_id, modelo_id) VALUES (20901, 3, 20901);
 -- == end centros de costo y afip ==
 
 -- == inicio ==

@@ -59,14 +59,15 @@ Partial Public Class FrmRegistracionProv
         End If
     End Sub
 
-    ''' <summary>The invoice (or credit note) of received remitos; their lines are loaded at Load.</summary>
-    Public Sub New(proveedor As proveedor, ListaRemito As List(Of remito), conciliado As Boolean, NotaCredito As Boolean, agrupado As Boolean)
+    ''' <summary>The credit note of remitos sent back to the supplier (as FrmRegistracionProv_2015 does with one); their lines are loaded at Load.</summary>
+    Public Sub New(proveedor As proveedor, ListaRemito As List(Of remito), conciliado As Boolean, permitirCambiarColor As Boolean, agrupado As Boolean)
         InitializeComponent()
         InicializarCampos()
         Cls.Proveedor = proveedor
         Cls.lstRemitos = ListaRemito
         Agrupa = agrupado
-        Cls.Factura.tipo_factura = If(NotaCredito, "NC COMPRA", "COMPRA")
+        Cls.Factura.tipo_factura = "NC COMPRA"
+        permitirColores = permitirCambiarColor
         Cls.Factura.conciliado = conciliado
         Cls.Factura.v_real = True
     End Sub

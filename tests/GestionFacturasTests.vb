@@ -49,6 +49,26 @@ Public Class GestionFacturasTests
         Return CDec(EntidadBase.Escalar(sql, ClsVariablesSesion.Instancia.getConn, Nothing, p))
     End Function
 
+    ''' <summary>A control or field of a screen (WithEvents controls are properties).</summary>
+    Private Shared Function Campo(o As Object, nombre As String) As Object
+        Const b = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+        Dim p = o.GetType.GetProperty(nombre, b)
+        Return If(p IsNot Nothing, p.GetValue(o), o.GetType.GetField(nombre, b).GetValue(o))
+    End Function
+
+    ''' <summary>Runs the action, handing each dialog it opens to the handler, which closes it.</summary>
+    Private Shared Sub ConDialogos(accion As Action, manejador As Action(Of Windows.Forms.Form))
+        Dim t As New Windows.Forms.Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each d In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Where(Function(x) x.Modal).ToList
+                                   manejador(d)
+                               Next
+                           End Sub
+        t.Start()
+        accion()
+        t.Stop()
+    End Sub
+
     ' ---- job 6: registering an invoice saves it with its lines, taxes and journal entries ----
 
     <Fact>
@@ -61,6 +81,25 @@ Public Class GestionFacturasTests
         ' Expense 826.45 + VAT 173.55 + perception 30 against the supplier's 1030.
         Assert.Equal(1030D, Math.Round(Valor("SELECT SUM(debe) FROM libro_diario WHERE proceso_id = @p", "@p", cls.Factura.proceso_id), 2))
         Assert.Equal(1030D, Valor("SELECT SUM(haber) FROM libro_diario WHERE proceso_id = @p", "@p", cls.Factura.proceso_id))
+    End Sub
+
+    ' FrmRemitosProveedor's "Generar Nota de Crédito" on remito 30005 (goods sent back to supplier 1):
+    ' FrmRegistracionProv saves a credit note tied to the remito's line.
+    <Fact>
+    Public Sub RegistracionDesdeRemitoDeEgreso_GuardaNotaDeCreditoLigadaAlRemito()
+        Dim prv As New proveedor
+        prv.FillByproveedor(1, ClsVariablesSesion.Instancia.getConn)
+        Dim r As New remito
+        r.FillByremito(30005, ClsVariablesSesion.Instancia.getConn)
+        Using f As New FrmRegistracionProv(prv, New List(Of remito) From {r}, True, False, False)
+            f.Show()
+            CType(Campo(f, "txtComprobante1"), Windows.Forms.TextBox).Text = "0001"
+            CType(Campo(f, "txtComprobante2"), Windows.Forms.TextBox).Text = "00000901"
+            CType(Campo(f, "btnConfirmar"), Windows.Forms.Button).PerformClick()
+        End Using
+        Dim id = Valor("SELECT id FROM factura WHERE nro_factura = '0001-00000901'")
+        Assert.Equal("NC COMPRA", CStr(EntidadBase.Escalar("SELECT tipo_factura FROM factura WHERE id = @f", ClsVariablesSesion.Instancia.getConn, Nothing, "@f", id)))
+        Assert.Equal(1D, Valor("SELECT COUNT(*) FROM factura_linea_remito_linea x JOIN factura_linea l ON l.id = x.factura_linea_id WHERE l.factura_id = @f AND x.remito_linea_id = 30007", "@f", id))
     End Sub
 
     ' ---- job 5: the management screen finds it by number and dates, cancels and deletes it ----
@@ -86,6 +125,56 @@ Public Class GestionFacturasTests
         Assert.Equal(0D, Valor("SELECT COUNT(*) FROM factura WHERE id = @f", "@f", reg.Factura.id))
         Assert.Equal(0D, Valor("SELECT COUNT(*) FROM factura_linea WHERE factura_id = @f", "@f", reg.Factura.id))
         Assert.Equal(0D, Valor("SELECT COUNT(*) FROM libro_diario WHERE proceso_id = @p", "@p", reg.Factura.proceso_id))
+    End Sub
+
+    ' Invoice 0007-00020901 of supplier 3: 50 of product 1 (20 received with its remito 0003-00000501)
+    ' and 2 of product 2 (remito 0003-00000502). "Generar Remito Ingr." offers the numbers still open
+    ' and, for TODOS, hands the remito the quantities still pending.
+    <Fact>
+    Public Sub GenerarRemitoIngr_ConLasCantidadesPendientesDelRemitoElegido()
+        Dim prv As New proveedor
+        prv.FillByproveedor(3, ClsVariablesSesion.Instancia.getConn)
+        Using f As New FrmFacturasCompra(prv, ClsVariablesSesion.Instancia)
+            f.Show()
+            f.GetType.GetMethod("cmsFactura_Opening", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {Nothing, New ComponentModel.CancelEventArgs})
+            Dim item = CType(Campo(f, "btnGenerarRemitoIngr"), Windows.Forms.ToolStripMenuItem)
+            Assert.True(item.Enabled)
+            Dim nros As New List(Of String), lineas As New List(Of String)
+            ConDialogos(AddressOf item.PerformClick,
+                        Sub(d)
+                            If TypeOf d Is FrmIngresar Then
+                                Dim cbx = CType(Campo(d, "cbxDato"), Windows.Forms.ComboBox)
+                                nros = cbx.Items.Cast(Of String).ToList
+                                cbx.SelectedItem = "TODOS"
+                                d.DialogResult = Windows.Forms.DialogResult.OK
+                            ElseIf TypeOf d Is modStock.FrmRemito Then
+                                lineas = CType(CType(Campo(d, "dgvFilas"), Windows.Forms.DataGridView).DataSource, List(Of remito_linea)).Select(Function(l) l.producto_id & ":" & CInt(l.cantidad)).ToList
+                                d.DialogResult = Windows.Forms.DialogResult.Cancel
+                            End If
+                        End Sub)
+            Assert.Equal({"0003-00000502", "TODOS"}, nros)
+            Assert.Equal({"1:30", "2:2"}, lineas)
+        End Using
+    End Sub
+
+    ' The line menu's "Imprimir Etiqueta": one label per unit bought, handed to FrmEtiquetas.
+    <Fact>
+    Public Sub EtiquetaCompra_PasaUnaEtiquetaPorUnidadAFrmEtiquetas()
+        Dim prv As New proveedor
+        prv.FillByproveedor(3, ClsVariablesSesion.Instancia.getConn)
+        Using f As New FrmFacturasCompra(prv, ClsVariablesSesion.Instancia)
+            f.Show()
+            Dim dgv = CType(Campo(f, "dgvFacturaLinea"), Windows.Forms.DataGridView)
+            dgv.CurrentCell = dgv.Rows(0).Cells(1)
+            Dim etiquetas As New List(Of FrmEtiquetas.Etiqueta)
+            ConDialogos(AddressOf CType(Campo(f, "btnEtiquetaCompra"), Windows.Forms.ToolStripMenuItem).PerformClick,
+                        Sub(d)
+                            If TypeOf d Is FrmEtiquetas Then etiquetas = CType(Campo(d, "dgvEtiquetas"), Windows.Forms.DataGridView).DataSource
+                            d.Close()
+                        End Sub)
+            Assert.Equal(50, etiquetas.Count)
+            Assert.Equal("7790000000011", etiquetas.First.codigo)
+        End Using
     End Sub
 
     ' ---- job 7: a credit note (amounts negative) reverses the supplier's debt ----
