@@ -381,6 +381,32 @@ INSERT INTO libro_diario (id, fechahora, vencimiento, cuenta_id, debe, haber, co
  (40016, '2026-12-05 10:00:00', '2026-12-02', 21100101, 800, 0, 1, 1, 40008, 1001, 1, 3, 'FC A 0003-00001201', 0, 0, 0, '');
 -- The company's credit card (FrmPagoTarjetaProv), paid from bank account 1.
 INSERT INTO tarjeta_plastico (id, descripcion, nro, banco_sucursal_cuenta_id, dia_cierre, dia_vencimiento, activo) VALUES (40001, 'VISA EMPRESA', '4509', 1, 25, 10, 1);
+-- The demo bank as a supplier (FrmGestionBanco, bank account 1), ids 15001+: its branch is entity
+-- 15001, supplier 15001, whose account is the bank account's 11100003; a debit note of this month
+-- (bank charges 350) is debited from that account.
+INSERT INTO entidad (id, apellido, nombre, tipo_documento, nro_documento, cuit, iva, direccion, localidad_id, tipo) VALUES
+ (15001, 'Banco de la Nación Argentina', '', 'CUIT', '30500010912', '30-50001091-2', 'RESPONSABLE INSCRIPTO', 'Av. Luro 2700', 1, 'PROVEEDOR');
+INSERT INTO proveedor (id, entidad_id, razon_social, condicioniva, legajo, proveedor_categoria_id, observaciones, baja) VALUES
+ (15001, 15001, 'Banco de la Nación Argentina', 'RESPONSABLE INSCRIPTO', 'P15001', 2, 'Cuenta 11100003', NULL);
+UPDATE banco_sucursal SET entidad_id = 15001 WHERE id = 1;
+INSERT INTO proceso (id, tipo, comprobante, fechahora, fecha_operacion, observacion, sucursal_id, usuario_id) VALUES
+ (15001, 'NOTA DEBITO COMPRA', 'ND A 0001-00001501', CURDATE(), CURDATE(), '', 3, 1);
+INSERT INTO factura (id, nro_factura, fecha, vencimiento, tipo, tipo_factura, conciliado, entidad_id, proceso_id, sucursal_id, usuario_id, anulado) VALUES
+ (15001, '0001-00001501', CURDATE(), CURDATE(), 'A', 'ND COMPRA', 1, 15001, 15001, 3, 1, 0);
+INSERT INTO factura_linea (id, factura_id, cantidad, cod_bar, descripcion, nro_remito, precio, bonificacion, iva, suntuario, vencimiento, producto_id, producto_stk_id, servicio_id, gasto_tipo_id, orden_id, trabajo_precio_id, moneda_id, entidad_id, sucursal_id, adicionales) VALUES
+ (15001, 15001, 1, '', 'GASTOS BANCARIOS', '', 350, 0, 0, 0, CURDATE(), 0, 0, 0, 4, 0, 0, 1, 0, 3, '');
+INSERT INTO libro_diario (id, fechahora, vencimiento, cuenta_id, debe, haber, conciliado, reg_real, proceso_id, entidad_id, moneda_id, sucursal_id, comprobante, cuota, cuotas, corte, adicional) VALUES
+ (15001, CURDATE(), CURDATE(), 63000004, 350, 0, 1, 1, 15001, 15001, 1, 3, 'ND A 0001-00001501', 0, 0, 0, ''),
+ (15002, CURDATE(), CURDATE(), 11100003, 0, 350, 1, 1, 15001, 15001, 1, 3, 'ND A 0001-00001501', 0, 0, 0, '');
+-- Two third-party cheques given to supplier 1 (entity 1001) from branch 3; 15002 came back
+-- rejected (the rejected ones are what FrmFacturasCompra returns and a debit note charges).
+INSERT INTO movimiento_estado (id, nombre, efecto) VALUES (15001, 'EGRESO', 'EGRESO');
+INSERT INTO cheque (id, nro_cheque, banco, banco_sucursal_cuenta_id, importe, fecha_emision, vencimiento, pertenece, e_cheq, rechazado, conciliado, entidad_id) VALUES
+ (15001, '71500001', 'Banco Galicia', 0, 420, '2026-11-01', '2026-11-15', 'TERCERO', 0, '1900-01-01', 1, 0),
+ (15002, '71500002', 'Banco Provincia', 0, 630, '2026-11-03', '2026-11-20', 'TERCERO', 0, '2026-11-22', 1, 0);
+INSERT INTO cheque_movimiento (id, cheque_id, movimiento_estado_id, fechahora, sucursal_id, entidad_id, pago_prov_id, pago_id, libro_diario_id, factura_linea_id, caja_operacion_id) VALUES
+ (15001, 15001, 15001, '2026-11-10 10:00:00', 3, 1001, 0, 0, 0, 0, 0),
+ (15002, 15002, 15001, '2026-11-10 10:00:00', 3, 1001, 0, 0, 0, 0, 0);
 -- == end pagos ==
 
 -- == precios ==

@@ -329,10 +329,12 @@ Public Class libro_diario
     ''' <summary>
     ''' Entries on the given accounts, filtered by each argument that is given (dates on the due
     ''' date, entity, process, conciliado, reg_real, voucher, processes), leaving out the ids in
-    ''' lstIdsExcluidos. agrupado sums the entries of one voucher (process, voucher, account,
-    ''' instalment, flags, currency) into one row whose id is the first and group_concat_id lists
-    ''' them all. soloConSaldo keeps rows whose balance is not zero; soloSaldoAcreedor those with
-    ''' haber over debe, soloSaldoDeudor those with debe over haber. soloConProceso and
+    ''' lstIdsExcluidos. agrupado sums the entries of one voucher (voucher, account, instalment,
+    ''' flags, currency, entity) into one row whose id is the first and group_concat_id lists
+    ''' them all, whatever process posted them: the line that applies an advance is posted under
+    ''' the payment order's process with the advance's voucher, and nets against it. soloConSaldo
+    ''' keeps rows whose balance is not zero; soloSaldoAcreedor those with haber over debe,
+    ''' soloSaldoDeudor those with debe over haber. soloConProceso and
     ''' soloSinProceso filter on proceso_id; ordenDescendente sorts newest due date first.
     ''' </summary>
     Public Shared Function FillListGenerico(conn As MySqlConnection, lstCuentaIds As List(Of Integer), Optional desde As Date? = Nothing, Optional hasta As Date? = Nothing,
@@ -360,9 +362,9 @@ Public Class libro_diario
         Dim sql As String
         If agrupado Then
             sql = "SELECT MIN(id) AS id, GROUP_CONCAT(id ORDER BY id) AS group_concat_id, MIN(fechahora) AS fechahora, MIN(vencimiento) AS vencimiento, cuenta_id, " &
-                  "SUM(debe) AS debe, SUM(haber) AS haber, conciliado, reg_real, proceso_id, entidad_id, moneda_id, MIN(sucursal_id) AS sucursal_id, comprobante, cuota, " &
+                  "SUM(debe) AS debe, SUM(haber) AS haber, conciliado, reg_real, MIN(proceso_id) AS proceso_id, entidad_id, moneda_id, MIN(sucursal_id) AS sucursal_id, comprobante, cuota, " &
                   "MAX(cuotas) AS cuotas, MIN(corte) AS corte, MIN(adicional) AS adicional FROM libro_diario" & donde &
-                  " GROUP BY proceso_id, comprobante, cuenta_id, cuota, conciliado, reg_real, moneda_id, entidad_id"
+                  " GROUP BY comprobante, cuenta_id, cuota, conciliado, reg_real, moneda_id, entidad_id"
         Else
             sql = "SELECT *, '' AS group_concat_id FROM libro_diario" & donde
         End If

@@ -42,6 +42,31 @@ Public Class pago_prov
         End Get
     End Property
 
+    ''' <summary>The cheque's number, bank, issue and payment dates (cheque payments' grid).</summary>
+    Public ReadOnly Property v_NroCheque As String
+        Get
+            Return ChequeMovimiento.Cheque.nro_cheque
+        End Get
+    End Property
+
+    Public ReadOnly Property v_BancoCheque As String
+        Get
+            Return ChequeMovimiento.Cheque.v_Banco
+        End Get
+    End Property
+
+    Public ReadOnly Property v_EmisionCheque As Date
+        Get
+            Return ChequeMovimiento.Cheque.fecha_emision
+        End Get
+    End Property
+
+    Public ReadOnly Property v_FechaPagoCheque As Date
+        Get
+            Return ChequeMovimiento.Cheque.vencimiento
+        End Get
+    End Property
+
     Public Function FillBypago_prov(id As Integer, conn As MySqlConnection) As Boolean
         Return Cargar(id, conn)
     End Function

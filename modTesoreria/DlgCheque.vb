@@ -6,14 +6,15 @@ Public Class DlgCheque
 
     ''' <summary>
     ''' Picks among the cheques given to the supplier (their latest movement went to it), leaving
-    ''' out <paramref name="lstExcluir"/>. The flags propios/terceros/soloRechazados are the real
-    ''' screen's filters; this stand-in lists all the supplier's cheques and does not use them.
+    ''' out <paramref name="lstExcluir"/>, only the rejected ones when soloRechazados. The flags
+    ''' propios/terceros are the real screen's filters; this stand-in does not use them.
     ''' </summary>
     Public Sub New(proveedor As proveedor, lstExcluir As List(Of cheque), propios As Boolean, terceros As Boolean, soloRechazados As Boolean, sesion As ClsVariablesSesion, multiple As Boolean)
         esSelector = True
         seleccionMultiple = multiple
         Dim lst = EntidadBase.Listar(Of cheque)("SELECT c.* FROM cheque c WHERE (SELECT m.entidad_id FROM cheque_movimiento m WHERE m.cheque_id = c.id ORDER BY m.fechahora DESC, m.id DESC LIMIT 1) = @ent ORDER BY c.vencimiento, c.nro_cheque",
                                                 sesion.getConn, "@ent", proveedor.entidad_id)
+        If soloRechazados Then lst = lst.FindAll(Function(c) c.vRechazado)
         Excluir(lst, lstExcluir)
         MostrarDatos("Cheques entregados al proveedor", "Proveedor", proveedor, "Ya cargados", lstExcluir)
         MostrarFilas(lst, "nro_cheque", "v_Banco", "importe", "vencimiento", "id")

@@ -43,6 +43,8 @@ Partial Public Class ClsLiquidacionProv
                     Dim lstCtaAnticipoPago As New List(Of Integer)
                     lstCtaAnticipoPago.Add(PagoProv.Forma_pago.cuenta_id)
                     lstLdGP = modEntities.libro_diario.FillListGenerico(getConn, lstCtaAnticipoPago, Nothing, Nothing, OrdenPago.Proveedor.entidad_id, 0, Nothing, Nothing, True, True, False, True, Nothing, "", False, False, False, Nothing)
+                    ' Only what is left of the supplier's advances can be applied.
+                    If lstLdGP.Sum(Function(x) x.v_Importe) < PagoProv.importe Then Throw New Exception("El proveedor no tiene anticipos disponibles por " & PagoProv.importe.ToString("N2") & ".")
                 End If
             ElseIf PagoProv.PagoProvTarjeta.tarjeta_plastico_id > 0 Then
                 NroCuenta = PagoProv.PagoProvTarjeta.TarjetaPlastico.BancoSucursalCuenta.cuenta_id

@@ -46,8 +46,10 @@ Public Class DlgPagoProveedor
         dgvPagoProvCheques.AutoGenerateColumns = False
 
         Cls.getPagosOrden()
-        dgvPagoProvCheques.DataSource = bgsPagoProv
+        ' The source gets its list before the grid gets the source: Mono binds the designer
+        ' columns to the properties it sees when the grid's DataSource is set, and never again.
         bgsPagoProv.DataSource = Cls.lst_PagoProv
+        dgvPagoProvCheques.DataSource = bgsPagoProv
 
         With cbxFormaPago
             .DisplayMember = "nombre"

@@ -86,6 +86,21 @@ Public Class PagosTests
         Assert.Equal(antes, Numero("SELECT COUNT(*) FROM pago_prov"))
     End Sub
 
+    <Fact>
+    Public Sub PagoProveedor_LaGrillaMuestraLosChequesPropios()
+        Using dlg As New DlgPagoProveedor(New orden_pago, Nothing)
+            dlg.Show()
+            Dim forma = CType(dlg.Controls.Find("cbxFormaPago", True)(0), ComboBox)
+            forma.SelectedItem = forma.Items.Cast(Of forma_pago).First(Function(f) f.tipo = "CHEQUE PROPIO")
+            dlg.Controls.Find("txtImporte", True)(0).Text = "150"
+            CType(dlg.Controls.Find("btnAgregarCheque", True)(0), Button).PerformClick()
+            Dim fila = CType(dlg.Controls.Find("dgvPagoProvCheques", True)(0), DataGridView).Rows(0)
+            Assert.Equal(150D, CDec(fila.Cells("colChImporte").Value))
+            Assert.Equal("Banco de la Nación Argentina", fila.Cells("colChBanco").Value)
+            Assert.Equal(ClsMain.FechaHoy, CDate(fila.Cells("colChPago").Value))
+        End Using
+    End Sub
+
     ' ---- job 14: FrmPagosProv loads the payments of the order ----
 
     <Fact>
@@ -145,6 +160,30 @@ Public Class PagosTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub LiquidacionSimple_ElAnticipoAplicadoNoSeOfreceDeNuevo()
+        Dim liq = Liquidar(991, 200D, Pago(8, 200D))
+        Try
+            Confirmar(liq)
+            Assert.Equal(0D, Numero("SELECT SUM(debe - haber) FROM libro_diario WHERE cuenta_id = 11400001 AND entidad_id = 1991"))
+            Dim cls As New ClsPagosProveedores With {.Proveedor = Proveedor(991)}
+            cls.CargarAnticipos(ClsEnumerados.Instancia.Formas_Pago.Find(Function(f) f.tipo = "ANTICIPO").Cuenta, True, True)
+            Assert.Empty(cls.lst_LibroDiario)
+        Finally
+            liq.getTrn.Rollback()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LiquidacionSimple_NoAplicaMasQueLoQueQuedaDeLosAnticipos()
+        Dim liq = Liquidar(991, 300D, Pago(8, 300D))
+        Try
+            Assert.ThrowsAny(Of Exception)(Sub() Confirmar(liq))
+        Finally
+            liq.getTrn.Rollback()
+        End Try
+    End Sub
+
     ' ---- job 17: DlgAnticiposProv lists the supplier's advances ----
 
     <Fact>
@@ -152,6 +191,37 @@ Public Class PagosTests
         Dim cls As New ClsPagosProveedores With {.Proveedor = Proveedor(991)}
         cls.CargarAnticipos(ClsEnumerados.Instancia.Formas_Pago.Find(Function(f) f.tipo = "ANTICIPO").Cuenta, True, True)
         Assert.Equal(200D, cls.lst_LibroDiario.Single.v_Importe)
+    End Sub
+
+    ' FrmCuentaProveedor and FrmGestionBanco: the statement is the account's movements with the balance.
+
+    Private Shared Function Estado(frm As Control) As System.Data.DataTable
+        Return CType(CType(frm.Controls.Find("rvCuenta", True)(0), Telerik.ReportViewer.WinForms.ReportViewer).Report.DataSource, System.Data.DataTable)
+    End Function
+
+    <Fact>
+    Public Sub CuentaProveedor_MuestraLosMovimientosConElSaldo()
+        Using frm As New FrmCuentaProveedor(ClsVariablesSesion.Instancia, Proveedor(991), New Date(2026, 11, 21), New Date(2026, 12, 31))
+            frm.CargarReporte()
+            ' Only the credit note falls in the dates; the balance counts the two invoices before them.
+            Dim fila = Estado(frm).Rows.Cast(Of System.Data.DataRow).Single
+            Assert.Equal("NC A 0001-00000401", fila("Comprobante"))
+            Assert.Equal(1650D, CDec(fila("Saldo")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GestionBanco_MuestraLaCuentaDelBancoComoProveedor()
+        Dim cuenta As New banco_sucursal_cuenta
+        cuenta.FillBybanco_sucursal_cuenta(1, ClsVariablesSesion.Instancia.getConn)
+        Using frm As New FrmGestionBanco(cuenta)
+            frm.Show()
+            Dim tbc = CType(frm.Controls.Find("tbcBanco", True)(0), TabControl)
+            tbc.SelectedIndex = tbc.TabCount - 1
+            Dim fila = Estado(tbc.SelectedTab).Rows.Cast(Of System.Data.DataRow).Single
+            Assert.Equal("ND A 0001-00001501", fila("Comprobante"))
+            Assert.Equal(350D, CDec(fila("Haber")))
+        End Using
     End Sub
 
     ' ---- the rules ----
