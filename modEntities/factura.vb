@@ -111,6 +111,13 @@ Public Class factura
         End Get
     End Property
 
+    ''' <summary>Name of the currency the invoice was typed in (empty when unset).</summary>
+    Public ReadOnly Property vMonedaCargaNombreAdic As String
+        Get
+            Return vMonedaCargaAdic.nombre
+        End Get
+    End Property
+
     ''' <summary>Whether the voucher posts real accounting (see vRealAdic).</summary>
     <NoColumna> Public Property v_real As Boolean
         Get
@@ -344,6 +351,28 @@ Public Class factura
         End Get
     End Property
 
+    Private _Usuario As usuario
+    ''' <summary>The user who registered the invoice.</summary>
+    Public ReadOnly Property v_Registro As String
+        Get
+            Return Adic.Relacion(_Usuario, usuario_id).AyN
+        End Get
+    End Property
+
+    ''' <summary>Who marked the invoice and when (empty when it is not marked).</summary>
+    Public ReadOnly Property v_Marcado As String
+        Get
+            Return getAdicional("marcado")
+        End Get
+    End Property
+
+    ''' <summary>"SI" when the invoice is left out of the pending-remitos control.</summary>
+    Public ReadOnly Property vExcluirControl As String
+        Get
+            Return If(excluir_control_remito, "SI", "NO")
+        End Get
+    End Property
+
     ''' <summary>The entity's CUIT, else its document number (the sales grid of FrmRegInfCompVentas).</summary>
     Public ReadOnly Property v_cuitOdni As String
         Get
@@ -421,19 +450,28 @@ Public Class factura
         End Get
     End Property
 
+    ''' <summary>Total of the invoice in pesos, lines plus taxes (the grids' Total column).</summary>
+    Public ReadOnly Property v_TotalFactura As Decimal
+        Get
+            Return v_TotalFactura(Nothing)
+        End Get
+    End Property
+
     ''' <summary>
     ''' Total of the invoice in pesos (lines plus taxes); with M, the part of the lines in M's
     ''' currency base, in M (taxes, kept in pesos, count only for pesos). With concilAzul only the
     ''' prices of that state count.
     ''' </summary>
-    Public Function v_TotalFactura(Optional M As moneda = Nothing, Optional concilAzul As Nullable(Of Boolean) = Nothing) As Decimal
-        Dim lineas = lst_FacturaLinea.FindAll(Function(x) x.EstadoFila <> "D")
-        If M Is Nothing OrElse M.id = 1 Then
-            ' The invoice's taxes are posted with its conciliated side only (ClsCompraContable).
-            Return lineas.Sum(Function(x) x.v_Subtotal(concilAzul)) + If(concilAzul Is Nothing OrElse concilAzul.Value, v_TotalImpuestos, 0D)
-        End If
-        Return lineas.Sum(Function(x) x.v_Subtotal(M, concilAzul))
-    End Function
+    Public ReadOnly Property v_TotalFactura(M As moneda, Optional concilAzul As Nullable(Of Boolean) = Nothing) As Decimal
+        Get
+            Dim lineas = lst_FacturaLinea.FindAll(Function(x) x.EstadoFila <> "D")
+            If M Is Nothing OrElse M.id = 1 Then
+                ' The invoice's taxes are posted with its conciliated side only (ClsCompraContable).
+                Return lineas.Sum(Function(x) x.v_Subtotal(concilAzul)) + If(concilAzul Is Nothing OrElse concilAzul.Value, v_TotalImpuestos, 0D)
+            End If
+            Return lineas.Sum(Function(x) x.v_Subtotal(M, concilAzul))
+        End Get
+    End Property
 
     ''' <summary>Total in pesos with the exchange rates of the given date.</summary>
     Public Function vTotalFacturaAFecha(fecha As Date) As Decimal

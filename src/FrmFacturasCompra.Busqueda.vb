@@ -19,6 +19,9 @@ Partial Public Class FrmFacturasCompra
         dgvFacturas.AutoGenerateColumns = False
         dgvFacturaLinea.AutoGenerateColumns = False
         dgvFacturaImpuesto.AutoGenerateColumns = False
+        ' Mono maps a grid's columns only when it is bound, so each source holds its item type first.
+        bgsFacturas.DataSource = GetType(factura)
+        bgsDetalleF.DataSource = GetType(factura_linea)
         dgvFacturas.DataSource = bgsFacturas
         dgvFacturaLinea.DataSource = bgsDetalleF
         ' The first call (by Iniciar or by Load) leaves the dates set; a later call keeps them.
@@ -60,6 +63,8 @@ Partial Public Class FrmFacturasCompra
             Return
         End If
         Cls.Factura = CType(dgvFacturas.CurrentRow.DataBoundItem, factura)
+        ' As with the invoices: the current line must not lie past the end of the new list.
+        bgsDetalleF.Position = 0
         bgsDetalleF.DataSource = Cls.Factura.lst_FacturaLinea.FindAll(Function(fl) fl.EstadoFila <> "D")
         dgvFacturaImpuesto.DataSource = Cls.Factura.lst_FacturaImpuesto.FindAll(Function(fi) fi.EstadoFila <> "D")
     End Sub

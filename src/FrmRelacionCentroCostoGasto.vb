@@ -20,7 +20,11 @@ Public Class FrmRelacionCentroCostoGasto
         clsEst.AplicarEstilo(Me, False)
 
         ' The grids are bound before the data loads, so the first filter pass has somewhere to put
-        ' its results.
+        ' its results. Mono maps a grid's columns only when it is bound, so each source holds its
+        ' item type first.
+        bgsModelo1.DataSource = GetType(modelo)
+        bgsModelo2.DataSource = GetType(modelo)
+        bgsProducto.DataSource = GetType(producto)
         dgvCentroCosto1.DataSource = bgsModelo1
         dgvGastos.DataSource = bgsModelo2
         dgvProducto.DataSource = bgsProducto

@@ -49,6 +49,10 @@ Public Class GestionFacturasTests
         Return CDec(EntidadBase.Escalar(sql, ClsVariablesSesion.Instancia.getConn, Nothing, p))
     End Function
 
+    Private Shared Function Ctl(f As System.Windows.Forms.Form, nombre As String) As Object
+        Return f.Controls.Find(nombre, True)(0)
+    End Function
+
     ' ---- job 6: registering an invoice saves it with its lines, taxes and journal entries ----
 
     <Fact>
@@ -86,6 +90,29 @@ Public Class GestionFacturasTests
         Assert.Equal(0D, Valor("SELECT COUNT(*) FROM factura WHERE id = @f", "@f", reg.Factura.id))
         Assert.Equal(0D, Valor("SELECT COUNT(*) FROM factura_linea WHERE factura_id = @f", "@f", reg.Factura.id))
         Assert.Equal(0D, Valor("SELECT COUNT(*) FROM libro_diario WHERE proceso_id = @p", "@p", reg.Factura.proceso_id))
+    End Sub
+
+    ''' <summary>
+    ''' FrmFacturasCompra shows what a search by number finds (the total and the lines), and a search
+    ''' that finds fewer lines than the current line's row replaces them.
+    ''' </summary>
+    <Fact>
+    Public Sub FrmFacturasCompra_BuscarPorNumeroMuestraTotalYLineas()
+        Dim prv As New proveedor
+        prv.FillByproveedor(1, ClsVariablesSesion.Instancia.getConn)
+        Using f As New FrmFacturasCompra(prv, ClsVariablesSesion.Instancia)
+            f.Show()
+            Dim lineas = Ctl(f, "dgvFacturaLinea")
+            Ctl(f, "txtNumero").Text = "0003-00001234"
+            Ctl(f, "btnBuscarFacturas").PerformClick()
+            ' Demo invoice 60001: 100 x 121 + 10 x 110.50 and an IIBB perception of 250.
+            Assert.Equal(13455D, CDec(Ctl(f, "dgvFacturas").Rows(0).Cells("colTotalFactura").Value))
+            Assert.Equal("CABLE UNIPOLAR 2,5MM", lineas.Rows(1).Cells("colDescripcion").Value)
+            lineas.CurrentCell = lineas.Rows(1).Cells("colDescripcion")
+            Ctl(f, "txtNumero").Text = "0001-00010001"
+            Ctl(f, "btnBuscarFacturas").PerformClick()
+            Assert.Equal(1, lineas.RowCount)
+        End Using
     End Sub
 
     ' ---- job 7: a credit note (amounts negative) reverses the supplier's debt ----
