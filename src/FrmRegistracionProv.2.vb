@@ -22,6 +22,7 @@ Partial Public Class FrmRegistracionProv
         End If
         ' The grid is refreshed even when the dialog is cancelled.
         bgsLineas.DataSource = Cls.ActualizarSource(dgvLineas, Cls.FacturaLinea)
+        dgvLineas_DataBindingComplete(dgvLineas, Nothing) ' Mono raises none when the source's list changes
 
     End Sub
     ''' <summary>
@@ -177,6 +178,7 @@ Partial Public Class FrmRegistracionProv
 
             dgvLineas_CurrentRow().Cells(colCantidad.Name).ErrorText = Nothing
             bgsLineas.DataSource = Cls.ActualizarSource(dgvLineas, Cls.FacturaLinea)
+            dgvLineas_DataBindingComplete(dgvLineas, Nothing)
             modificar = False
             dgvLineas.Enabled = True
             btnCancelarLinea_Click(Nothing, Nothing)
@@ -191,6 +193,7 @@ Partial Public Class FrmRegistracionProv
                     Cls.FacturaLinea.lst_Factura_Linea_Precio.Add(frm.Tag)
                     CType(frm.Tag, factura_linea_precio).Factura_linea = Cls.FacturaLinea
                     bgsLineas.DataSource = Cls.ActualizarSource(dgvLineas, frm.Tag)
+                    dgvLineas_DataBindingComplete(dgvLineas, Nothing)
                     btnCancelarLinea_Click(Nothing, Nothing)
                     Me.ErrorProvider1.SetError(Me.btnAgregarLinea, Nothing)
                 End If
@@ -199,6 +202,7 @@ Partial Public Class FrmRegistracionProv
                 ' totals row added again.
                 bgsLineas.DataSource = Cls.FacturaLineasSource(dgvLineas, True)
                 Cls.AgragarFilaTotales(dgvLineas)
+                dgvLineas_DataBindingComplete(dgvLineas, Nothing)
                 btnCancelarLinea_Click(Nothing, Nothing)
                 Me.ErrorProvider1.SetError(Me.btnAgregarLinea, Nothing)
             End If
@@ -230,6 +234,7 @@ Partial Public Class FrmRegistracionProv
 
             ' -1 is passed when the position is on the totals row, otherwise the current position.
             bgsLineas.DataSource = Cls.ActualizarSource(dgvLineas, fp, IIf(bgsLineas.Position = bgsLineas.Count - 1, -1, bgsLineas.Position))
+            dgvLineas_DataBindingComplete(dgvLineas, Nothing)
         End If
     End Sub
     Private Function ProductoValido() As Boolean
@@ -302,8 +307,9 @@ Partial Public Class FrmRegistracionProv
         If Cls.Producto.id > 0 Then
             btnBuscarProducto.Image = My.Resources.cross
             ToolTip1.SetToolTip(btnBuscarProducto, "Quitar producto")
-            ' A chosen product takes the first department and locks the combo.
-            cbxServicioMerc.SelectedIndex = 0
+            ' A chosen product takes the first department and locks the combo (an empty, hidden
+            ' combo has none to take).
+            If cbxServicioMerc.Items.Count > 0 Then cbxServicioMerc.SelectedIndex = 0
             cbxServicioMerc.Enabled = False
         Else
             btnBuscarProducto.Image = My.Resources.buscar
@@ -323,6 +329,8 @@ Partial Public Class FrmRegistracionProv
                     txtCodigoProducto.Text = .cod_bar
                     txtDescProd.Text = .descripcion
                 End With
+                ' Writing the code clears the product (TextChanged), so the product found is kept after it.
+                Cls.Producto = Clp.lst_Producto(0)
                 MostrarProducto()
             Else
                 btnBuscarProducto_Click(Nothing, Nothing)
@@ -384,6 +392,7 @@ Partial Public Class FrmRegistracionProv
             If modificar Then
                 dgvLineas_CurrentRow().Cells(colCantidad.Name).ErrorText = Nothing
                 bgsLineas.DataSource = Cls.ActualizarSource(dgvLineas, Cls.FacturaLinea)
+                dgvLineas_DataBindingComplete(dgvLineas, Nothing)
                 modificar = False
                 dgvLineas.Enabled = True
                 btnCancelarConcepto_Click(Nothing, Nothing)
@@ -397,6 +406,7 @@ Partial Public Class FrmRegistracionProv
                     Cls.FacturaLinea.lst_Factura_Linea_Precio.Add(frmPre.Tag)
                     CType(frmPre.Tag, factura_linea_precio).Factura_linea = Cls.FacturaLinea
                     bgsLineas.DataSource = Cls.ActualizarSource(dgvLineas, frmPre.Tag)
+                    dgvLineas_DataBindingComplete(dgvLineas, Nothing)
                     btnCancelarConcepto_Click(Nothing, Nothing)
                     Me.ErrorProvider1.SetError(Me.btnAgregarConcepto, Nothing)
                 End If
@@ -482,6 +492,7 @@ Partial Public Class FrmRegistracionProv
             If modificar Then
                 dgvLineas_CurrentRow().Cells(colCantidad.Name).ErrorText = Nothing
                 bgsLineas.DataSource = Cls.ActualizarSource(dgvLineas, Cls.FacturaLinea)
+                dgvLineas_DataBindingComplete(dgvLineas, Nothing)
                 modificar = False
                 dgvLineas.Enabled = True
                 btnCancelarGasto_Click(Nothing, Nothing)
@@ -494,6 +505,7 @@ Partial Public Class FrmRegistracionProv
                         Cls.FacturaLinea.lst_Factura_Linea_Precio.Add(frm.Tag)
                         CType(frm.Tag, factura_linea_precio).Factura_linea = Cls.FacturaLinea
                         bgsLineas.DataSource = Cls.ActualizarSource(dgvLineas, frm.Tag)
+                        dgvLineas_DataBindingComplete(dgvLineas, Nothing)
                     End If
                 End If
                 ' Runs whether or not the price dialog was accepted.

@@ -126,6 +126,10 @@ Partial Public Class FrmRegistracionProv
         dgvLineas.AutoGenerateColumns = False
         dgvFacturaExtra.AutoGenerateColumns = False
         dgvFacturaImpuesto.AutoGenerateColumns = False
+        ' Mono maps a grid's columns only when it is bound, so each source holds its table or item type first.
+        bgsLineas.DataSource = Cls.FacturaLineasSource(dgvLineas)
+        bgsFacturaExtra.DataSource = GetType(factura_extra)
+        bgsFacturaImpueso.DataSource = GetType(factura_impuesto)
         dgvLineas.DataSource = bgsLineas
         dgvFacturaExtra.DataSource = bgsFacturaExtra
         dgvFacturaImpuesto.DataSource = bgsFacturaImpueso
@@ -252,6 +256,7 @@ Partial Public Class FrmRegistracionProv
             txtObservaciones.Text = .observacion
             bgsLineas.DataSource = Cls.FacturaLineasSource(dgvLineas)
             Cls.AgragarFilaTotales(dgvLineas)
+            dgvLineas_DataBindingComplete(dgvLineas, Nothing) ' Mono raises none when the source's list changes
             bgsFacturaExtra.DataSource = .lst_FacturaExtra.FindAll(Function(x) x.EstadoFila <> "D")
             bgsFacturaImpueso.DataSource = .lst_FacturaImpuesto.FindAll(Function(x) x.EstadoFila <> "D")
         End With
@@ -274,6 +279,7 @@ Partial Public Class FrmRegistracionProv
             fp.EstadoFila = "U"c
         End If
         bgsLineas.DataSource = Cls.ActualizarSource(dgvLineas, fp, bgsLineas.Position)
+        dgvLineas_DataBindingComplete(dgvLineas, Nothing)
     End Sub
 
     Private Sub btnConfirmar_Click(sender As Object, e As EventArgs) Handles btnConfirmar.Click
@@ -356,6 +362,7 @@ Partial Public Class FrmRegistracionProv
             If fp.id > 0 Then fp.EstadoFila = "U"c
         End Using
         bgsLineas.DataSource = Cls.FacturaLineasSource(dgvLineas)
+        dgvLineas_DataBindingComplete(dgvLineas, Nothing)
     End Sub
 
     ''' <summary>When the goods received are shown, they must match the parcel total.</summary>

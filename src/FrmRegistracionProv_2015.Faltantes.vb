@@ -64,6 +64,7 @@ Partial Public Class FrmRegistracionProv_2015
             txtObservaciones.Text = .observacion
             bgsLineas.DataSource = Cls.FacturaLineasSource(dgvLineas)
             Cls.AgragarFilaTotales(dgvLineas)
+            dgvLineas_DataBindingComplete(dgvLineas, Nothing) ' Mono raises none when the source's list changes
             bgsFacturaExtra.DataSource = .lst_FacturaExtra.FindAll(Function(x) x.EstadoFila <> "D")
             bgsFacturaImpueso.DataSource = .lst_FacturaImpuesto.FindAll(Function(x) x.EstadoFila <> "D")
         End With

@@ -67,6 +67,27 @@ Public Class GestionFacturasTests
         Assert.Equal(1030D, Valor("SELECT SUM(haber) FROM libro_diario WHERE proceso_id = @p", "@p", cls.Factura.proceso_id))
     End Sub
 
+    ''' <summary>
+    ''' FrmRegistracionProv: a product typed by its code (Enter) and its amount make a line that keeps
+    ''' the product, and the totals box follows it.
+    ''' </summary>
+    <Fact>
+    Public Sub FrmRegistracionProv_ProductoPorCodigo_LineaConProductoYTotales()
+        Dim prv As New proveedor
+        prv.FillByproveedor(1, ClsVariablesSesion.Instancia.getConn)
+        Using f As New FrmRegistracionProv(prv, New List(Of remito), True, False, False)
+            f.Show()
+            Ctl(f, "txtCodigoProducto").Text = "7790000000028"
+            f.GetType.GetMethod("txtCodigoProducto_KeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                Invoke(f, {Ctl(f, "txtCodigoProducto"), New System.Windows.Forms.KeyPressEventArgs(ChrW(13))})
+            Ctl(f, "txtImporteMercaderia").Text = "1000"
+            Ctl(f, "btnAgregarLinea").PerformClick()
+            Dim cls = CType(f.GetType.GetField("Cls", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), ClsFacturas)
+            Assert.Equal(2, cls.Factura.lst_FacturaLinea.Single.producto_id)
+            Assert.Equal(cls.Factura.v_TotalFactura.ToString("C2"), Ctl(f, "lblTotalFactura").Text)
+        End Using
+    End Sub
+
     ' ---- job 5: the management screen finds it by number and dates, cancels and deletes it ----
 
     <Fact>
