@@ -102,6 +102,27 @@ Public Class GestionFacturasTests
         Assert.Equal(1D, Valor("SELECT COUNT(*) FROM factura_linea_remito_linea x JOIN factura_linea l ON l.id = x.factura_linea_id WHERE l.factura_id = @f AND x.remito_linea_id = 30007", "@f", id))
     End Sub
 
+    ''' <summary>
+    ''' FrmRegistracionProv: a product typed by its code (Enter) and its amount make a line that keeps
+    ''' the product, and the totals box follows it.
+    ''' </summary>
+    <Fact>
+    Public Sub FrmRegistracionProv_ProductoPorCodigo_LineaConProductoYTotales()
+        Dim prv As New proveedor
+        prv.FillByproveedor(1, ClsVariablesSesion.Instancia.getConn)
+        Using f As New FrmRegistracionProv(prv, New List(Of remito), True, False, False)
+            f.Show()
+            Campo(f, "txtCodigoProducto").Text = "7790000000028"
+            f.GetType.GetMethod("txtCodigoProducto_KeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                Invoke(f, {Campo(f, "txtCodigoProducto"), New System.Windows.Forms.KeyPressEventArgs(ChrW(13))})
+            Campo(f, "txtImporteMercaderia").Text = "1000"
+            Campo(f, "btnAgregarLinea").PerformClick()
+            Dim cls = CType(f.GetType.GetField("Cls", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), ClsFacturas)
+            Assert.Equal(2, cls.Factura.lst_FacturaLinea.Single.producto_id)
+            Assert.Equal(cls.Factura.v_TotalFactura.ToString("C2"), Campo(f, "lblTotalFactura").Text)
+        End Using
+    End Sub
+
     ' ---- job 5: the management screen finds it by number and dates, cancels and deletes it ----
 
     <Fact>
@@ -174,6 +195,29 @@ Public Class GestionFacturasTests
                         End Sub)
             Assert.Equal(50, etiquetas.Count)
             Assert.Equal("7790000000011", etiquetas.First.codigo)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' FrmFacturasCompra shows what a search by number finds (the total and the lines), and a search
+    ''' that finds fewer lines than the current line's row replaces them.
+    ''' </summary>
+    <Fact>
+    Public Sub FrmFacturasCompra_BuscarPorNumeroMuestraTotalYLineas()
+        Dim prv As New proveedor
+        prv.FillByproveedor(1, ClsVariablesSesion.Instancia.getConn)
+        Using f As New FrmFacturasCompra(prv, ClsVariablesSesion.Instancia)
+            f.Show()
+            Dim lineas = Campo(f, "dgvFacturaLinea")
+            Campo(f, "txtNumero").Text = "0003-00001234"
+            Campo(f, "btnBuscarFacturas").PerformClick()
+            ' Demo invoice 60001: 100 x 121 + 10 x 110.50 and an IIBB perception of 250.
+            Assert.Equal(13455D, CDec(Campo(f, "dgvFacturas").Rows(0).Cells("colTotalFactura").Value))
+            Assert.Equal("CABLE UNIPOLAR 2,5MM", lineas.Rows(1).Cells("colDescripcion").Value)
+            lineas.CurrentCell = lineas.Rows(1).Cells("colDescripcion")
+            Campo(f, "txtNumero").Text = "0001-00010001"
+            Campo(f, "btnBuscarFacturas").PerformClick()
+            Assert.Equal(1, lineas.RowCount)
         End Using
     End Sub
 
