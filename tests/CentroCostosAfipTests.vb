@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Windows.Forms
 Imports modCompras
 
-''' <summary>Jobs 20-22: cost centres, the AFIP purchase/sales files, importing AFIP's received invoices.</summary>
+''' <summary>Cost centres, the AFIP purchase/sales files, importing AFIP's received invoices.</summary>
 Public Class CentroCostosAfipTests
     Implements IClassFixture(Of BaseDatos)
 
@@ -24,7 +24,7 @@ Public Class CentroCostosAfipTests
         cls.getTrn.Commit()
     End Sub
 
-    ' ---- job 20 ----
+    ' ---- FrmCentroCostos: cost centres ----
 
     <Fact>
     Public Sub CentroCostos_SeCreaYSeLista()
@@ -58,7 +58,7 @@ Public Class CentroCostosAfipTests
         Assert.Equal(0, Sql("SELECT * FROM centro_costo WHERE id = " & cls.CentroCostos.id).Rows.Count)
     End Sub
 
-    ' ---- job 21 (demo vouchers of September 2026, db/demo.sql) ----
+    ' ---- FrmRegInfCompVentas: the AFIP files (demo vouchers of September 2026, db/demo.sql) ----
 
     Private Shared Function Archivo(nombre As String) As String()
         Return File.ReadAllLines(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "AFIP", nombre), Text.Encoding.GetEncoding(1252))
@@ -151,7 +151,7 @@ Public Class CentroCostosAfipTests
         Assert.Empty(cls.lstFacturaVenta)
     End Sub
 
-    ' ---- job 22 (tests/data/afip/MisComprobantesRecibidos.csv: two invoices of suppliers 3 and 3846) ----
+    ' ---- FrmImportarComprobantesAfip (tests/data/afip/MisComprobantesRecibidos.csv: two invoices of suppliers 3 and 3846) ----
 
     Private Shared ReadOnly Property Muestra As String
         Get

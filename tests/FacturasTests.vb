@@ -1,7 +1,7 @@
 Imports modCompras
 
 ''' <summary>
-''' Jobs 3 (FrmFacturaCompra over ClsFacturas) and 4 (FrmFacturaCompraCantidad over
+''' Purchase invoices: FrmFacturaCompra over ClsFacturas, and FrmFacturaCompraCantidad over
 ''' ClsFacturaCompraCantidad, from remito 372 of supplier 25), as the screens join the classes.
 ''' </summary>
 Public Class FacturasTests

@@ -1,7 +1,7 @@
 Imports modCompras
 
 ''' <summary>
-''' Jobs 5-8 (invoice management, registration, credit notes, note types) through the classes the
+''' Invoice management, registration, credit notes and note types through the classes the
 ''' screens call, then the rules they rest on: balanced journal entries with taxes, the duplicate
 ''' number check and the reconciliation of a test invoice.
 ''' </summary>
@@ -69,7 +69,7 @@ Public Class GestionFacturasTests
         t.Stop()
     End Sub
 
-    ' ---- job 6: registering an invoice saves it with its lines, taxes and journal entries ----
+    ' ---- FrmRegistracionProv: registering an invoice saves it with its lines, taxes and journal entries ----
 
     <Fact>
     Public Sub Registrar_GuardaFacturaLineaImpuestoYAsientoBalanceado()
@@ -123,7 +123,7 @@ Public Class GestionFacturasTests
         End Using
     End Sub
 
-    ' ---- job 5: the management screen finds it by number and dates, cancels and deletes it ----
+    ' ---- FrmFacturasCompra: the management screen finds it by number and dates, cancels and deletes it ----
 
     <Fact>
     Public Sub Gestion_BuscaAnulaYElimina()
@@ -221,7 +221,7 @@ Public Class GestionFacturasTests
         End Using
     End Sub
 
-    ' ---- job 7: a credit note (amounts negative) reverses the supplier's debt ----
+    ' ---- FrmNotaCredDebProv: a credit note (amounts negative) reverses the supplier's debt ----
 
     <Fact>
     Public Sub NotaCredito_DisminuyeLaDeudaDelProveedor()
@@ -233,7 +233,7 @@ Public Class GestionFacturasTests
         Assert.Equal(0D, Math.Round(Valor("SELECT SUM(debe - haber) FROM libro_diario WHERE proceso_id = @p", "@p", p), 2))
     End Sub
 
-    ' ---- job 8: the credit/debit note types: add, modify, delete ----
+    ' ---- frmCred_deb_tipo: the credit/debit note types: add, modify, delete ----
 
     <Fact>
     Public Sub TiposCredDeb_AltaModificacionYBaja()

@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports modCompras
 
 ''' <summary>
-''' Jobs 9-10 (purchase orders: the order screen, their authorisation, invoicing and the reorder
+''' Purchase orders (the order screen, their authorisation, invoicing and the reorder
 ''' point) on the rows of the ordenes de compra section, then the rules of totals and states.
 ''' </summary>
 Public Class OrdenCompraTests
@@ -49,7 +49,7 @@ Public Class OrdenCompraTests
         Return textos
     End Function
 
-    ' ---- job 9: Form1's new order for supplier 1 ----
+    ' ---- FrmOrdenCompra: Form1's new order for supplier 1 ----
 
     <Fact>
     Public Sub FrmOrdenCompra_VaciaOSinCantidadAvisa_ConLineasGuardaOrdenYLineas()
@@ -112,7 +112,7 @@ Public Class OrdenCompraTests
         Assert.Equal("1|0|1500", gasto.gasto_tipo_id & "|" & gasto.impuesto_id & "|" & CInt(gasto.importe))
     End Sub
 
-    ' ---- job 10: authorise, invoice and delete through the authorisation classes ----
+    ' ---- FrmAutorizarOrdenesCompra: authorise, invoice and delete through the authorisation classes ----
 
     <Fact>
     Public Sub AutorizarOrdenes_ListaAutorizaFacturaYElimina()
@@ -170,7 +170,7 @@ Public Class OrdenCompraTests
         End Using
     End Sub
 
-    ' ---- job 10 (host menu): reorder point → order ----
+    ' ---- FrmPuntoPedido: reorder point → order ----
 
     <Fact>
     Public Sub PuntoPedido_GeneraOrdenConLosProductosBajoElPunto()

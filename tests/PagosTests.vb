@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports modCompras
 
 ''' <summary>
-''' Jobs 13-17 (payments to suppliers) on the demo rows of the pagos section: supplier 991 owes
+''' Payments to suppliers on the demo rows of the pagos section: supplier 991 owes
 ''' invoices of 1000 and 800, has a credit note of 150 and an advance of 200; supplier 1 has the
 ''' confirmed order 40001 (800 of an invoice of 1200). Tests that save roll back at their end.
 ''' </summary>
@@ -65,7 +65,7 @@ Public Class PagosTests
         Return libro_diario.FillListDeudaPendienteProv(entidadId, Date.MinValue, Date.MaxValue, Nothing, Nothing, 0).Sum(Function(l) l.v_ImporteAcreedor)
     End Function
 
-    ' ---- job 13: DlgPagoProveedor specifies a payment and saves nothing ----
+    ' ---- DlgPagoProveedor specifies a payment and saves nothing ----
 
     <Fact>
     Public Sub PagoProveedor_DevuelveElPagoYRechazaImporteCero()
@@ -101,7 +101,7 @@ Public Class PagosTests
         End Using
     End Sub
 
-    ' ---- job 14: FrmPagosProv loads the payments of the order ----
+    ' ---- FrmPagosProv loads the payments of the order ----
 
     <Fact>
     Public Sub PagosProv_CargaLosPagosDeLaOrden()
@@ -113,7 +113,7 @@ Public Class PagosTests
         Assert.Equal("TRF-0100", cls.lst_PagoProv.Single.Pago_prov_cuenta.nro_referencia)
     End Sub
 
-    ' ---- job 15: FrmOrdenesDePago lists, voids and deletes an order ----
+    ' ---- FrmOrdenesDePago lists, voids and deletes an order ----
 
     <Fact>
     Public Sub OrdenesDePago_AnularYEliminarDeshacenLaOrden()
@@ -141,7 +141,7 @@ Public Class PagosTests
         End Try
     End Sub
 
-    ' ---- job 16: Pago Simple: debts, selection, two payments, lines, confirmation ----
+    ' ---- Pago Simple (FrmLiquidacionSimple): debts, selection, two payments, lines, confirmation ----
 
     <Fact>
     Public Sub LiquidacionSimple_ConfirmaLaOrdenConSusLineasPagosYAsientos()
@@ -184,7 +184,7 @@ Public Class PagosTests
         End Try
     End Sub
 
-    ' ---- job 17: DlgAnticiposProv lists the supplier's advances ----
+    ' ---- DlgAnticiposProv lists the supplier's advances ----
 
     <Fact>
     Public Sub AnticiposProv_ListaElAnticipoDelProveedor()

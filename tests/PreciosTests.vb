@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports modCompras
 
 ''' <summary>
-''' Jobs 18-19 (product prices, products bought, prices from a spreadsheet) on the demo rows of the
+''' Product prices, products bought and prices from a spreadsheet, on the demo rows of the
 ''' precios section, then the rules of the price calculation.
 ''' </summary>
 Public Class PreciosTests
@@ -27,7 +27,7 @@ Public Class PreciosTests
                                                                  ClsVariablesSesion.Instancia.getConn, "@p", productoId, "@t", tipoId).Select(Function(h) h.importe).ToList
     End Function
 
-    ' ---- job 18: search a supplier's products, raise a cost, apply, go back ----
+    ' ---- FrmActualizacionPreciosProd: search a supplier's products, raise a cost, apply, go back ----
 
     <Fact>
     Public Sub ActualizarPrecios_AplicaConHistorialYVuelveAlAnterior()
@@ -100,7 +100,7 @@ Public Class PreciosTests
         Assert.Equal({"50001:40", "50004:40"}, utilidades.Select(Function(u) u.producto_id & ":" & u.importe.ToString("0")).ToArray)
     End Sub
 
-    ' ---- job 19: products bought, prices from a spreadsheet ----
+    ' ---- FrmProductosComprados and ClsImportar: products bought, prices from a spreadsheet ----
 
     <Fact>
     Public Sub ProductosComprados_EncuentraLasLineasDeCompraDelProducto()

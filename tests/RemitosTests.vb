@@ -1,7 +1,7 @@
 Imports modCompras
 
 ''' <summary>
-''' Job 11: the supplier remitos (FrmRemitosProveedor through ClsRemitosProveedor, invoicing them
+''' The supplier remitos (FrmRemitosProveedor through ClsRemitosProveedor, invoicing them
 ''' through ClsFacturaCompraCantidad, annulling one; DlgRemito through ClsRemito). Supplier 1's
 ''' remitos 30001-30005 of db/demo.sql (30001: product 1 on two lines, 100 + 20, and product 2 x 5).
 ''' </summary>

@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
 
-''' <summary>Jobs 1-2 (Conectar, Desconectar) and Form1's id checks.</summary>
+''' <summary>Form1's Conectar and Desconectar, and its id checks.</summary>
 Public Class SesionTests
     Implements IClassFixture(Of BaseDatos)
 
