@@ -459,6 +459,13 @@ Public Class factura_linea
         End Get
     End Property
 
+    ''' <summary>The discount's percentage, as the invoices' lines grid binds it.</summary>
+    Public ReadOnly Property vBonificacionPorcentaje As Decimal
+        Get
+            Return v_BonificacionPorcentaje
+        End Get
+    End Property
+
     ''' <summary>Price times quantity, before the discount.</summary>
     Public ReadOnly Property v_SubtotalBruto As Decimal
         Get
@@ -515,23 +522,34 @@ Public Class factura_linea
         Return l
     End Function
 
+    ''' <summary>Subtotal in pesos (VAT-inclusive) of every price (the grids' subtotal column).</summary>
+    Public ReadOnly Property v_Subtotal As Decimal
+        Get
+            Return v_Subtotal(CType(Nothing, Nullable(Of Boolean)))
+        End Get
+    End Property
+
     ''' <summary>Subtotal in pesos (VAT-inclusive); with concilAzul only the prices of that state.</summary>
-    Public Function v_Subtotal(Optional concilAzul As Nullable(Of Boolean) = Nothing) As Decimal
-        Return Importes(concilAzul).Sum(Function(t) If(t.Item3 <= 1, t.Item1, t.Item2.Cotizar(t.Item1)))
-    End Function
+    Public ReadOnly Property v_Subtotal(concilAzul As Nullable(Of Boolean)) As Decimal
+        Get
+            Return Importes(concilAzul).Sum(Function(t) If(t.Item3 <= 1, t.Item1, t.Item2.Cotizar(t.Item1)))
+        End Get
+    End Property
 
     ''' <summary>Subtotal of the prices in M's currency base, in M.</summary>
-    Public Function v_Subtotal(M As moneda, Optional concilAzul As Nullable(Of Boolean) = Nothing) As Decimal
-        Dim total As Decimal = 0
-        For Each t In Importes(concilAzul)
-            If t.Item3 = M.id Then
-                total += t.Item1
-            ElseIf t.Item3 > 0 AndAlso t.Item2.TienenMismaBase(M) Then
-                total += M.CotizarDePeso(t.Item2.Cotizar(t.Item1))
-            End If
-        Next
-        Return total
-    End Function
+    Public ReadOnly Property v_Subtotal(M As moneda, Optional concilAzul As Nullable(Of Boolean) = Nothing) As Decimal
+        Get
+            Dim total As Decimal = 0
+            For Each t In Importes(concilAzul)
+                If t.Item3 = M.id Then
+                    total += t.Item1
+                ElseIf t.Item3 > 0 AndAlso t.Item2.TienenMismaBase(M) Then
+                    total += M.CotizarDePeso(t.Item2.Cotizar(t.Item1))
+                End If
+            Next
+            Return total
+        End Get
+    End Property
 
     ''' <summary>Subtotal in pesos at the rates of fecha (current rates for Date.MinValue).</summary>
     Public Function v_SubtotalCotizadoAFecha(concilAzul As Nullable(Of Boolean), fecha As Date) As Decimal
@@ -582,6 +600,13 @@ Public Class factura_linea
     Public ReadOnly Property v_CantidadPendienteRemitoLinea As Decimal
         Get
             Return cantidad - lst_factura_Linea_Remito_Linea.FindAll(Function(x) x.EstadoFila <> "D").Sum(Function(x) x.cantidad)
+        End Get
+    End Property
+
+    ''' <summary>The quantity still to be received, as the invoices' lines grid binds it.</summary>
+    Public ReadOnly Property vCantPendiente As Decimal
+        Get
+            Return v_CantidadPendienteRemitoLinea
         End Get
     End Property
 
