@@ -214,6 +214,7 @@ Public Class GestionFacturasTests
             ' Demo invoice 60001: 100 x 121 + 10 x 110.50 and an IIBB perception of 250.
             Assert.Equal(13455D, CDec(Campo(f, "dgvFacturas").Rows(0).Cells("colTotalFactura").Value))
             Assert.Equal("CABLE UNIPOLAR 2,5MM", lineas.Rows(1).Cells("colDescripcion").Value)
+            Assert.Equal(12100D, CDec(lineas.Rows(0).Cells("colSubTotalNeto").Value))
             lineas.CurrentCell = lineas.Rows(1).Cells("colDescripcion")
             Campo(f, "txtNumero").Text = "0001-00010001"
             Campo(f, "btnBuscarFacturas").PerformClick()
