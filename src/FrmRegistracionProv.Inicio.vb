@@ -106,6 +106,7 @@ Partial Public Class FrmRegistracionProv
     End Sub
 
     Private Sub FrmRegistracionProv_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        modEstilos.ClsEstilo.AplicarEstilo(Me, ClsVariablesSesion.Instancia)
         ClsServ.Proveedor = Cls.Proveedor
         With Cls.Factura
             .Entidad = Cls.Proveedor.Entidad
