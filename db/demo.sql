@@ -519,8 +519,8 @@ INSERT INTO factura_impuesto (id, factura_id, impuesto_id, importe) VALUES
 -- Vehicle brands and models for FrmRelacionCentroCostoGasto (it lists the models of VEHICULO
 -- brands and relates products to them); tyre 3 already fits the first model. Ids 20901+.
 INSERT INTO marca (id, descripcion, pertenece) VALUES (20901, 'FORD', 'VEHICULO'), (20902, 'FIAT', 'VEHICULO');
-INSERT INTO modelo (id, nombre, marca_id) VALUES
- (20901, 'RANGER 2.2', 20901), (20902, 'RANGER 3.2', 20901), (20903, 'TORO 2.0', 20902);
+INSERT INTO modelo (id, nombre, descripcion, marca_id) VALUES
+ (20901, 'RANGER 2.2', 'Pick-up diésel 2.2', 20901), (20902, 'RANGER 3.2', 'Pick-up diésel 3.2', 20901), (20903, 'TORO 2.0', 'Pick-up diésel 2.0', 20902);
 INSERT INTO producto_modelo (id, producto_id, modelo_id) VALUES (20901, 3, 20901);
 -- == end centros de costo y afip ==
 

@@ -536,6 +536,7 @@ CREATE TABLE IF NOT EXISTS `mesa_entrada_seguimiento` (
 CREATE TABLE IF NOT EXISTS `modelo` (
   `id` INT NOT NULL AUTO_INCREMENT PRIMARY KEY,
   `nombre` TEXT NULL,
+  `descripcion` TEXT NULL,
   `marca_id` INT NULL
 ) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
 

@@ -4,6 +4,7 @@ Public Class modelo
 
     Public Property id As Integer
     Public Property nombre As String = ""
+    Public Property descripcion As String = ""
     Public Property marca_id As Integer
 
     Private _v_lstProductos As List(Of producto)
