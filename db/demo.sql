@@ -434,14 +434,24 @@ INSERT INTO libro_diario (id, fechahora, vencimiento, cuenta_id, debe, haber, co
  (15001, CURDATE(), CURDATE(), 63000004, 350, 0, 1, 1, 15001, 15001, 1, 3, 'ND A 0001-00001501', 0, 0, 0, ''),
  (15002, CURDATE(), CURDATE(), 11100003, 0, 350, 1, 1, 15001, 15001, 1, 3, 'ND A 0001-00001501', 0, 0, 0, '');
 -- Two third-party cheques given to supplier 1 (entity 1001) from branch 3; 15002 came back
--- rejected (the rejected ones are what FrmFacturasCompra returns and a debit note charges).
+-- rejected (the rejected ones are what FrmFacturasCompra returns): the supplier's debit note
+-- 0001-00000630 charges it, and the cheque's movement is tied to that note's line.
+INSERT INTO proceso (id, tipo, comprobante, fechahora, fecha_operacion, observacion, sucursal_id, usuario_id) VALUES
+ (15002, 'NOTA DEBITO COMPRA', 'ND A 0001-00000630', '2026-11-22 10:00:00', '2026-11-22', '', 3, 1);
+INSERT INTO factura (id, nro_factura, fecha, vencimiento, tipo, tipo_factura, conciliado, entidad_id, proceso_id, sucursal_id, usuario_id, anulado) VALUES
+ (15002, '0001-00000630', '2026-11-22', '2026-11-22', 'A', 'ND COMPRA', 1, 1001, 15002, 3, 1, 0);
+INSERT INTO factura_linea (id, factura_id, cantidad, cod_bar, descripcion, nro_remito, precio, bonificacion, iva, suntuario, vencimiento, producto_id, producto_stk_id, servicio_id, gasto_tipo_id, orden_id, trabajo_precio_id, moneda_id, entidad_id, sucursal_id, adicionales) VALUES
+ (15002, 15002, 1, '', 'CHEQUE RECHAZADO 71500002', '', 630, 0, 0, 0, '2026-11-22', 0, 0, 0, 0, 0, 0, 1, 0, 3, '');
+INSERT INTO libro_diario (id, fechahora, vencimiento, cuenta_id, debe, haber, conciliado, reg_real, proceso_id, entidad_id, moneda_id, sucursal_id, comprobante, cuota, cuotas, corte, adicional) VALUES
+ (15003, '2026-11-22 10:00:00', '2026-11-22', 11100004, 630, 0, 1, 1, 15002, 1001, 1, 3, 'ND A 0001-00000630', 0, 0, 0, ''),
+ (15004, '2026-11-22 10:00:00', '2026-11-22', 21100001, 0, 630, 1, 1, 15002, 1001, 1, 3, 'ND A 0001-00000630', 0, 0, 0, '');
 INSERT INTO movimiento_estado (id, nombre, efecto) VALUES (15001, 'EGRESO', 'EGRESO');
 INSERT INTO cheque (id, nro_cheque, banco, banco_sucursal_cuenta_id, importe, fecha_emision, vencimiento, pertenece, e_cheq, rechazado, conciliado, entidad_id) VALUES
  (15001, '71500001', 'Banco Galicia', 0, 420, '2026-11-01', '2026-11-15', 'TERCERO', 0, '1900-01-01', 1, 0),
  (15002, '71500002', 'Banco Provincia', 0, 630, '2026-11-03', '2026-11-20', 'TERCERO', 0, '2026-11-22', 1, 0);
 INSERT INTO cheque_movimiento (id, cheque_id, movimiento_estado_id, fechahora, sucursal_id, entidad_id, pago_prov_id, pago_id, libro_diario_id, factura_linea_id, caja_operacion_id) VALUES
  (15001, 15001, 15001, '2026-11-10 10:00:00', 3, 1001, 0, 0, 0, 0, 0),
- (15002, 15002, 15001, '2026-11-10 10:00:00', 3, 1001, 0, 0, 0, 0, 0);
+ (15002, 15002, 15001, '2026-11-10 10:00:00', 3, 1001, 0, 0, 0, 15002, 0);
 -- == end pagos ==
 
 -- == precios ==

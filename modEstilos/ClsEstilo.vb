@@ -10,8 +10,7 @@ Public Class ClsEstilo
 
     ''' <summary>The named values of the style that AplicarPropiedad hands to a control.</summary>
     Private Shared ReadOnly Paleta As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase) From {
-        {"ColorResaltado", Color.DarkRed},
-        {"ColorFondo", Color.WhiteSmoke},
+        {"ColorResaltado", Color.OrangeRed},
         {"ColorEncabezado", Color.SteelBlue},
         {"ColorTextoEncabezado", Color.White},
         {"ColorFilaAlterna", Color.AliceBlue},
@@ -47,15 +46,28 @@ Public Class ClsEstilo
 
 #Region "Estilo"
 
-    ''' <summary>Gives the form (or any control) and every control in it the look of the system.</summary>
+    ''' <summary>
+    ''' Gives the form (or any control) and every control in it the look of the system; the form
+    ''' keeps the colours of its design.
+    ''' </summary>
     Public Shared Sub AplicarEstilo(ctrl As Control, sesion As ClsVariablesSesion)
         If ctrl Is Nothing Then Return
         If TypeOf ctrl Is Form Then
             Dim frm = CType(ctrl, Form)
-            frm.BackColor = CType(Paleta("ColorFondo"), Color)
             If frm.StartPosition = FormStartPosition.WindowsDefaultLocation Then frm.StartPosition = FormStartPosition.CenterParent
+            RemoveHandler frm.Closing, AddressOf Form_Closing
+            AddHandler frm.Closing, AddressOf Form_Closing
         End If
         EstiloControl(ctrl)
+    End Sub
+
+    ''' <summary>
+    ''' A form whose AutoValidate lets the focus leave a field that fails its Validating closes all
+    ''' the same, as on .NET (Mono cancels the close). Closing runs before FormClosing, so a cancel
+    ''' that the form's own FormClosing makes stands.
+    ''' </summary>
+    Private Shared Sub Form_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs)
+        If CType(sender, Form).AutoValidate = AutoValidate.EnableAllowFocusChange Then e.Cancel = False
     End Sub
 
     ''' <summary>

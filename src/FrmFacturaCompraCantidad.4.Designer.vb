@@ -1413,7 +1413,7 @@ Partial Class FrmFacturaCompraCantidad
         Me.lblTotalBruto.BackColor = System.Drawing.Color.Transparent
         Me.lblTotalBruto.Dock = System.Windows.Forms.DockStyle.Fill
         Me.lblTotalBruto.Font = New System.Drawing.Font("Verdana", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.lblTotalBruto.ForeColor = System.Drawing.Color.Transparent
+        Me.lblTotalBruto.ForeColor = System.Drawing.Color.White
         Me.lblTotalBruto.Location = New System.Drawing.Point(95, 0)
         Me.lblTotalBruto.Name = "lblTotalBruto"
         Me.lblTotalBruto.Size = New System.Drawing.Size(132, 26)
@@ -1441,7 +1441,7 @@ Partial Class FrmFacturaCompraCantidad
         Me.lblTotIva.BackColor = System.Drawing.Color.Transparent
         Me.lblTotIva.Dock = System.Windows.Forms.DockStyle.Fill
         Me.lblTotIva.Font = New System.Drawing.Font("Verdana", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.lblTotIva.ForeColor = System.Drawing.Color.Transparent
+        Me.lblTotIva.ForeColor = System.Drawing.Color.White
         Me.lblTotIva.Location = New System.Drawing.Point(95, 26)
         Me.lblTotIva.Name = "lblTotIva"
         Me.lblTotIva.Size = New System.Drawing.Size(132, 26)
@@ -1469,7 +1469,7 @@ Partial Class FrmFacturaCompraCantidad
         Me.lblTotImpuestos.BackColor = System.Drawing.Color.Transparent
         Me.lblTotImpuestos.Dock = System.Windows.Forms.DockStyle.Fill
         Me.lblTotImpuestos.Font = New System.Drawing.Font("Verdana", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.lblTotImpuestos.ForeColor = System.Drawing.Color.Transparent
+        Me.lblTotImpuestos.ForeColor = System.Drawing.Color.White
         Me.lblTotImpuestos.Location = New System.Drawing.Point(95, 52)
         Me.lblTotImpuestos.Name = "lblTotImpuestos"
         Me.lblTotImpuestos.Size = New System.Drawing.Size(132, 27)

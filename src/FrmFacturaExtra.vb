@@ -15,6 +15,7 @@ Public Class FrmFacturaExtra
     End Sub
 
     Private Sub FrmFacturaExtra_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        modEstilos.ClsEstilo.AplicarEstilo(Me, ClsVariablesSesion.Instancia)
         With cbxMoneda
             .ValueMember = "id"
             .DisplayMember = "nombre"

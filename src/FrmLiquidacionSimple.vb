@@ -41,7 +41,7 @@ Public Class FrmLiquidacionSimple
     Private Sub btnBuscar_Click(sender As Object, e As EventArgs) Handles btnBuscar.Click
         Cls.lstLibroDiarioSel.Clear()
         Cls.CargarComprobantesDisponibles(dtpDesde.Value.Date, dtpHasta.Value.Date)
-        txtMonto.Text = Cls.lstLibroDiarioDisp.Where(Function(l) l.v_ImporteAcreedor > 0).Sum(Function(l) CDec(l.v_ImporteAcreedor)).ToString("N2")
+        txtMonto.Text = Cls.lstLibroDiarioDisp.Sum(Function(l) CDec(l.v_ImporteAcreedor)).ToString("N2")
         Mostrar()
     End Sub
 
@@ -81,6 +81,13 @@ Public Class FrmLiquidacionSimple
     End Sub
 
     Private Sub btnConfirmar_Click(sender As Object, e As EventArgs) Handles btnConfirmar.Click
+        ' The payments must cover exactly what is selected, so that the entry written balances.
+        Dim aPagar = Cls.lstLibroDiarioSel.Sum(Function(l) CDec(l.vImporteModificado))
+        Dim pagado = Cls.OrdenPago.lst_PagoProv.Sum(Function(p) CDec(p.importe))
+        If pagado <> aPagar Then
+            MessageBox.Show("Los pagos (" & pagado.ToString("N2") & ") deben sumar el importe seleccionado (" & aPagar.ToString("N2") & ").", "Atención")
+            Exit Sub
+        End If
         If MessageBox.Show("¿Confirma el pago?", "Atención", MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Exit Sub
         Cls.CrearOrdenPagoSeleccion()
         ' The payments are linked (VincularPagoADedua) to the selected debts, each for the amount

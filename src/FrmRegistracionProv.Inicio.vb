@@ -161,7 +161,7 @@ Partial Public Class FrmRegistracionProv
         End With
         With cbxSucursalGasto
             .ValueMember = "id"
-            .DisplayMember = "descripcion"
+            .DisplayMember = "nombre"
             .DataSource = ClsEnumerados.Instancia.lst_Sucursal.Where(Function(s) s.empresa_id = ClsVariablesSesion.Instancia.Empresa.id).ToList
             .SelectedValue = ClsVariablesSesion.Instancia.Sucursal.id
         End With

@@ -321,7 +321,7 @@ Partial Public Class FrmRegistracionProv_2015
 
         With Me.cbxSucursalGasto
             .ValueMember = "id"
-            .DisplayMember = "descripcion"
+            .DisplayMember = "nombre"
             ' Only branches of the session's company are offered, with the session branch
             ' preselected.
             .DataSource = ClsEnumerados.Instancia.lst_Sucursal.Where(Function(s) s.empresa_id = ClsVariablesSesion.Instancia.Empresa.id).ToList

@@ -341,7 +341,6 @@ Partial Class FrmRelacionCentroCostoGasto
         '
         Me.SplitModelo2.Panel1.Controls.Add(Me.dgvGastos)
         Me.SplitModelo2.Panel1.Controls.Add(Me.gbxModelo2)
-        Me.SplitModelo2.Panel1.Controls.Add(Me.dgvProducto)
         '
         'SplitModelo2.Panel2
         '
@@ -511,6 +510,7 @@ Partial Class FrmRelacionCentroCostoGasto
         'splitProducto.Panel1
         '
         Me.splitProducto.Panel1.Controls.Add(Me.gbxProducto)
+        Me.splitProducto.Panel1.Controls.Add(Me.dgvProducto)
         '
         'splitProducto.Panel2
         '

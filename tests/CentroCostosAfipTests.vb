@@ -58,6 +58,25 @@ Public Class CentroCostosAfipTests
         Assert.Equal(0, Sql("SELECT * FROM centro_costo WHERE id = " & cls.CentroCostos.id).Rows.Count)
     End Sub
 
+    ' ---- FrmRelacionCentroCostoGasto: vehicle models and their products ----
+
+    ''' <summary>
+    ''' In the mode it starts in, the products grid stands on screen under its filters: the two oils
+    ''' found by their description are related to the first model.
+    ''' </summary>
+    <Fact>
+    Public Sub RelacionCentroCostoGasto_FiltraDosProductosYLosRelacionaConElModelo()
+        Using f As New FrmRelacionCentroCostoGasto(ClsVariablesSesion.Instancia)
+            f.Show()
+            Dim dgv = CType(f.Controls.Find("dgvProducto", True).Single, DataGridView)
+            Assert.True(f.Controls.Find("pnlProducto", True).Single.Contains(dgv))
+            f.Controls.Find("txtProductoDescripcion", True).Single.Text = "ACEITE"
+            dgv.SelectAll()
+            CType(f.Controls.Find("btnRelacionarHeradarArriba", True).Single, Button).PerformClick()
+        End Using
+        Assert.Equal("3,50001,50004", Sql("SELECT GROUP_CONCAT(producto_id ORDER BY producto_id) FROM producto_modelo WHERE modelo_id = 20901").Rows(0)(0))
+    End Sub
+
     ' ---- FrmRegInfCompVentas: the AFIP files (demo vouchers of September 2026, db/demo.sql) ----
 
     Private Shared Function Archivo(nombre As String) As String()

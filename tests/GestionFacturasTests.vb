@@ -120,7 +120,32 @@ Public Class GestionFacturasTests
             Dim cls = CType(f.GetType.GetField("Cls", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), ClsFacturas)
             Assert.Equal(2, cls.Factura.lst_FacturaLinea.Single.producto_id)
             Assert.Equal(cls.Factura.v_TotalFactura.ToString("C2"), Campo(f, "lblTotalFactura").Text)
+            ' The expense tab offers the branches by their names.
+            Assert.Equal("Casa Central", Campo(f, "cbxSucursalGasto").Text)
         End Using
+    End Sub
+
+    ' "Devolver Cheques": the rejected cheque 71500002, which supplier 1's debit note 0001-00000630
+    ' charges, goes back to the portfolio as rejected on the movement tied to that note's line.
+    <Fact>
+    Public Sub DevolverCheques_ElRechazadoVuelveACarteraPorSuNotaDeDebito()
+        Dim prv As New proveedor
+        prv.FillByproveedor(1, ClsVariablesSesion.Instancia.getConn)
+        Using f As New FrmFacturasCompra(prv, ClsVariablesSesion.Instancia)
+            f.Show()
+            Dim mensajes As New List(Of String)
+            ConDialogos(AddressOf CType(Campo(f, "btnDevolverCheques"), Windows.Forms.ToolStripMenuItem).PerformClick,
+                        Sub(d)
+                            If TypeOf d Is modTesoreria.DlgCheque Then
+                                CType(Campo(d, "btnAceptar"), Windows.Forms.Button).PerformClick()
+                            Else
+                                mensajes.Add(d.Text)
+                                d.Close()
+                            End If
+                        End Sub)
+            Assert.Empty(mensajes)
+        End Using
+        Assert.Equal("EN CARTERA - RECHAZADO|15002", CStr(EntidadBase.Escalar("SELECT CONCAT(e.nombre, '|', m.factura_linea_id) FROM cheque_movimiento m JOIN movimiento_estado e ON e.id = m.movimiento_estado_id WHERE m.cheque_id = 15002", ClsVariablesSesion.Instancia.getConn, Nothing)))
     End Sub
 
     ' ---- FrmFacturasCompra: the management screen finds it by number and dates, cancels and deletes it ----

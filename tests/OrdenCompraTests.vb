@@ -112,6 +112,27 @@ Public Class OrdenCompraTests
         Assert.Equal("1|0|1500", gasto.gasto_tipo_id & "|" & gasto.impuesto_id & "|" & CInt(gasto.importe))
     End Sub
 
+    ''' <summary>
+    ''' A screen whose AutoValidate lets the focus leave closes though a field fails its Validating
+    ''' (the empty order's lines); a cancel of the screen's own FormClosing (FrmIngresar's number over
+    ''' its limit) keeps it open.
+    ''' </summary>
+    <Fact>
+    Public Sub Cerrar_ConCamposInvalidosCierra_SalvoQueElFormularioLoCancele()
+        Dim f As New FrmOrdenCompra(Proveedor1(), ClsVariablesSesion.Instancia)
+        f.Show()
+        Assert.False(f.ValidateChildren)
+        Pulsar(CType(Campo(f, "btnCancelar"), Button))
+        Assert.True(f.IsDisposed)
+        Using ing As New FrmIngresar("Importe", "Importe", "", "D"c, 100, True, True)
+            ing.Show()
+            CType(Campo(ing, "txtDato"), TextBox).Text = "500"
+            ing.DialogResult = DialogResult.OK
+            ing.Close()
+            Assert.False(ing.IsDisposed)
+        End Using
+    End Sub
+
     ' ---- FrmAutorizarOrdenesCompra: authorise, invoice and delete through the authorisation classes ----
 
     <Fact>
@@ -161,6 +182,8 @@ Public Class OrdenCompraTests
         oc.FillByordencompra(20002, ClsVariablesSesion.Instancia.getConn)
         Using f As New FrmFacturaCompraCantidad(New List(Of ordencompra) From {oc}, True, oc.Proveedor, ClsVariablesSesion.Instancia)
             f.Show()
+            ' The screen keeps its dark design, on which its white totals read.
+            Assert.Equal(Drawing.Color.FromArgb(48, 48, 48).ToArgb, f.BackColor.ToArgb)
             Assert.True(CType(Campo(f, "btnAceptar"), ToolStripItem).Enabled)
             Dim fac = CType(f.GetType.GetField("Cls", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), ClsFacturaCompraCantidad).Factura
             Assert.Equal(55176D, oc.v_total)

@@ -160,6 +160,41 @@ Public Class PagosTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Pago Simple proposes what the pending debts come to (the credit note included), and refuses
+    ''' payments that don't add up to the amount selected, writing nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub LiquidacionSimple_ProponeLaDeudaYNoConfirmaPagosDistintosDeLoSeleccionado()
+        Dim antes = Numero("SELECT COUNT(*) FROM orden_pago")
+        Using f As New FrmLiquidacionSimple(Proveedor(991))
+            f.Show()
+            Dim monto = f.Controls.Find("txtMonto", True)(0)
+            Assert.Equal(1650D, CDec(monto.Text))
+            monto.Text = "150"
+            CType(f.Controls.Find("btnSeleccionar", True)(0), Button).PerformClick()
+            Dim mensajes As New List(Of String)
+            Dim t As New Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub()
+                                   For Each d In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList
+                                       If TypeOf d Is DlgPagoProveedor Then
+                                           d.Controls.Find("txtImporte", True)(0).Text = "100"
+                                           CType(d.Controls.Find("btnAceptar", True)(0), Button).PerformClick()
+                                       Else
+                                           mensajes.Add(CStr(d.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(d)))
+                                           d.Close()
+                                       End If
+                                   Next
+                               End Sub
+            t.Start()
+            CType(f.Controls.Find("btnAgregarPago", True)(0), Button).PerformClick()
+            CType(f.Controls.Find("btnConfirmar", True)(0), Button).PerformClick()
+            t.Stop()
+            Assert.Equal({"Los pagos (" & 100D.ToString("N2") & ") deben sumar el importe seleccionado (" & 150D.ToString("N2") & ")."}, mensajes)
+        End Using
+        Assert.Equal(antes, Numero("SELECT COUNT(*) FROM orden_pago"))
+    End Sub
+
     <Fact>
     Public Sub LiquidacionSimple_ElAnticipoAplicadoNoSeOfreceDeNuevo()
         Dim liq = Liquidar(991, 200D, Pago(8, 200D))
