@@ -94,6 +94,8 @@ Public Class FrmRelacionCentroCostoGasto
         If marcaId > 0 Then
             lista = lista.FindAll(Function(x) x.marca_id = marcaId)
         End If
+        ' Mono keeps the position through a new list, so the first row is made current first.
+        BGS.Position = 0
         ' The first 100 models are shown only when no name or brand is set. For example, with 350
         ' models and no filter, the first 100 by name are listed.
         If nombreModelo.Length = 0 And marcaId = 0 And lista.Count > 100 Then
@@ -132,6 +134,7 @@ Public Class FrmRelacionCentroCostoGasto
             lista = lista.FindAll(Function(x) x.rubro_id = cbxRubro.SelectedValue)
         End If
 
+        bgsProducto.Position = 0
         ' This applies the same 100-row cap as the models, but only when code, description and
         ' category are all unset.
         If txtProductoDescripcion.TextLength = 0 And txtProductoCodigo.TextLength = 0 And (cbxRubro.SelectedItem Is Nothing Or cbxRubro.SelectedValue = 0) And lista.Count > 100 Then
