@@ -21,4 +21,13 @@ Public Class modelo
         End Set
     End Property
 
+    ''' <summary>Two models are the same model when their ids are equal (Intersect and Contains compare so).</summary>
+    Public Overrides Function Equals(obj As Object) As Boolean
+        Return TypeOf obj Is modelo AndAlso CType(obj, modelo).id = id
+    End Function
+
+    Public Overrides Function GetHashCode() As Integer
+        Return id
+    End Function
+
 End Class
