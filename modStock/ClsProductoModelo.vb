@@ -54,6 +54,9 @@ Public Class ClsProductoModelo
         For Each p In productos
             p.v_lstModelos = Nothing
         Next
+        ' The grids show the objects of LstModelo and LstProducto, which may not be the ones handed in.
+        LstModelo.FindAll(Function(x) modelos.Exists(Function(m) m.id = x.id)).ForEach(Sub(x) x.v_lstProductos = Nothing)
+        LstProducto.FindAll(Function(x) productos.Exists(Function(p) p.id = x.id)).ForEach(Sub(x) x.v_lstModelos = Nothing)
     End Sub
 
     ''' <summary>Removes the relations between the selected models and the selected products.</summary>
@@ -74,6 +77,8 @@ Public Class ClsProductoModelo
         For Each p In LstProductosSeleccionados
             p.v_lstModelos = Nothing
         Next
+        LstModelo.FindAll(Function(x) LstModelosSeleccionados.Exists(Function(m) m.id = x.id)).ForEach(Sub(x) x.v_lstProductos = Nothing)
+        LstProducto.FindAll(Function(x) LstProductosSeleccionados.Exists(Function(p) p.id = x.id)).ForEach(Sub(x) x.v_lstModelos = Nothing)
     End Sub
 
 End Class
