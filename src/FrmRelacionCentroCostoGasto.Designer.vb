@@ -720,7 +720,7 @@ Partial Class FrmRelacionCentroCostoGasto
         Me.lklModelosProductos.TabIndex = 5
         Me.lklModelosProductos.TabStop = True
         Me.lklModelosProductos.Text = "Relacionar:" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "Modelos y Productos"
-        Me.lklModelosProductos.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.lklModelosProductos.TextAlign = System.Drawing.ContentAlignment.TopLeft
         '
         'lklModelosModelos
         '
@@ -735,7 +735,7 @@ Partial Class FrmRelacionCentroCostoGasto
         Me.lklModelosModelos.TabIndex = 7
         Me.lklModelosModelos.TabStop = True
         Me.lklModelosModelos.Text = "Heredar:" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "Modelos de Modelos"
-        Me.lklModelosModelos.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.lklModelosModelos.TextAlign = System.Drawing.ContentAlignment.TopLeft
         '
         'TableLayoutPanel1
         '
