@@ -61,8 +61,9 @@ Public Class CentroCostosAfipTests
     ' ---- FrmRelacionCentroCostoGasto: vehicle models and their products ----
 
     ''' <summary>
-    ''' In the mode it starts in, the products grid stands on screen under its filters: the two oils
-    ''' found by their description are related to the first model.
+    ''' In the mode it starts in, the products grid stands on screen under its filters: with VINAGRE
+    ''' (4th row) current, the two oils found by their description are related to the first model;
+    ''' selected together, they then have that model in common.
     ''' </summary>
     <Fact>
     Public Sub RelacionCentroCostoGasto_FiltraDosProductosYLosRelacionaConElModelo()
@@ -70,11 +71,59 @@ Public Class CentroCostosAfipTests
             f.Show()
             Dim dgv = CType(f.Controls.Find("dgvProducto", True).Single, DataGridView)
             Assert.True(f.Controls.Find("pnlProducto", True).Single.Contains(dgv))
+            dgv.CurrentCell = dgv.Rows(3).Cells(0)
             f.Controls.Find("txtProductoDescripcion", True).Single.Text = "ACEITE"
             dgv.SelectAll()
             CType(f.Controls.Find("btnRelacionarHeradarArriba", True).Single, Button).PerformClick()
+            dgv.SelectAll()
+            Assert.Equal("# Modelos Común: 1", f.Controls.Find("lblCantidadModelosEnComun", True).Single.Text)
         End Using
         Assert.Equal("3,50001,50004", Sql("SELECT GROUP_CONCAT(producto_id ORDER BY producto_id) FROM producto_modelo WHERE modelo_id = 20901").Rows(0)(0))
+    End Sub
+
+    ''' <summary>
+    ''' VINAGRE related to RANGER 3.2 (after a name filter with TORO 2.0 current) and then taken off
+    ''' with "Quitar Modelo/s" from VINAGRE's models is no longer among RANGER 3.2's products.
+    ''' </summary>
+    <Fact>
+    Public Sub RelacionCentroCostoGasto_QuitarModeloLoSacaDeLosProductosDelModelo()
+        Using f As New FrmRelacionCentroCostoGasto(ClsVariablesSesion.Instancia)
+            f.Show()
+            Dim g = Function(n As String) CType(f.Controls.Find(n, True).Single, DataGridView)
+            Dim productosDeRanger = Function() g("dgvModeloProducto1").Rows.Cast(Of DataGridViewRow).Select(Function(r) CType(r.DataBoundItem, producto).descripcion).ToList
+            g("dgvCentroCosto1").CurrentCell = g("dgvCentroCosto1").Rows(2).Cells(0)
+            f.Controls.Find("txtNombreModelo1", True).Single.Text = "RANGER"
+            g("dgvCentroCosto1").CurrentCell = g("dgvCentroCosto1").Rows(1).Cells(0)
+            g("dgvProducto").CurrentCell = g("dgvProducto").Rows(3).Cells(0)
+            CType(f.Controls.Find("btnRelacionarHeradarArriba", True).Single, Button).PerformClick()
+            g("dgvCentroCosto1").CurrentCell = g("dgvCentroCosto1").Rows(1).Cells(0)
+            Assert.Contains("VINAGRE DE VINO 1 L", productosDeRanger())
+
+            g("dgvProducto").CurrentCell = g("dgvProducto").Rows(3).Cells(0)
+            g("dgvProductoModelo").Rows(0).Selected = True
+            g("dgvProductoModelo").ContextMenuStrip.Items("btnQuitarModelo").PerformClick()
+            g("dgvCentroCosto1").CurrentCell = g("dgvCentroCosto1").Rows(1).Cells(0)
+            Assert.DoesNotContain("VINAGRE DE VINO 1 L", productosDeRanger())
+        End Using
+        Assert.Equal(0, Sql("SELECT * FROM producto_modelo WHERE modelo_id = 20902").Rows.Count)
+    End Sub
+
+    ''' <summary>Each mode link draws the whole of its two-line text: as much ink as the text itself.</summary>
+    <Fact>
+    Public Sub RelacionCentroCostoGasto_LosVinculosDeModoMuestranTodoSuTexto()
+        Dim tinta = Function(b As Drawing.Bitmap) Enumerable.Range(0, b.Width * b.Height).Count(Function(i) b.GetPixel(i Mod b.Width, i \ b.Width).GetBrightness < 0.5)
+        Using f As New FrmRelacionCentroCostoGasto(ClsVariablesSesion.Instancia)
+            f.Show()
+            For Each n In {"lklModelosProductos", "lklModelosModelos"}
+                Dim l = CType(f.Controls.Find(n, True).Single, LinkLabel)
+                Using dibujado As New Drawing.Bitmap(l.Width, l.Height), texto As New Drawing.Bitmap(l.Width, l.Height), g = Drawing.Graphics.FromImage(texto)
+                    l.DrawToBitmap(dibujado, New Drawing.Rectangle(0, 0, l.Width, l.Height))
+                    g.Clear(Drawing.Color.White)
+                    g.DrawString(l.Text, New Drawing.Font(l.Font, l.Font.Style Or Drawing.FontStyle.Underline), Drawing.Brushes.Black, 0, 0)
+                    Assert.True(tinta(dibujado) > 0.9 * tinta(texto), n & ": " & tinta(dibujado) & " / " & tinta(texto))
+                End Using
+            Next
+        End Using
     End Sub
 
     ' ---- FrmRegInfCompVentas: the AFIP files (demo vouchers of September 2026, db/demo.sql) ----
