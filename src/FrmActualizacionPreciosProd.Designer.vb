@@ -788,7 +788,7 @@ Partial Class FrmActualizacionPreciosProd
         '
         'chklListasPrecio
         '
-        Me.chklListasPrecio.Anchor = CType(((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left) _
+        Me.chklListasPrecio.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.chklListasPrecio.FormattingEnabled = True
         Me.chklListasPrecio.Location = New System.Drawing.Point(0, 18)

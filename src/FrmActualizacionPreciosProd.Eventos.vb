@@ -28,7 +28,7 @@ Partial Public Class FrmActualizacionPreciosProd
     ''' </summary>
     Private Sub redimensionarControles()
         If altoFlpTodoOriginal = 0 Then altoFlpTodoOriginal = flpTodo.Height
-        distancia = pnlListasPrecios.Height - chklListasPrecio.Height
+        If distancia = 0 Then distancia = pnlListasPrecios.Height - chklListasPrecio.Height
         Dim renglones = Math.Max(1, Math.Min(chklListasPrecio.Items.Count, MAX_RENGLONES_LISTAS_PRECIO))
         pnlListasPrecios.Height = distancia + renglones * chklListasPrecio.ItemHeight + 4
         flpModificarPrecios.Height = flpModificarPrecios.GetPreferredSize(New Size(flpModificarPrecios.Width, 0)).Height
@@ -77,10 +77,8 @@ Partial Public Class FrmActualizacionPreciosProd
         End If
         ErrorProvider2.Clear()
         lstProdSinComponente = New List(Of producto)
+        ComponentesDeOtrasListas(rbtnProducoCalculo.Checked)
         ReCalcular(CInt(cbxListaPrecio.SelectedValue))
-        For Each l As lista_precio In chklListasPrecio.CheckedItems
-            ReCalcular(l.id)
-        Next
         If ErrorProvider2.GetError(cbxOperacion) <> "" Then Exit Sub
 
         flag_calcular = True
@@ -95,6 +93,22 @@ Partial Public Class FrmActualizacionPreciosProd
     End Sub
 
     ''' <summary>
+    ''' Gives the products the components of each other list checked, in turn (recalculated on them
+    ''' when asked), keeps them by list for Actualizar, and gives back those of the list shown.
+    ''' </summary>
+    Private Sub ComponentesDeOtrasListas(calcular As Boolean)
+        componentesPorLista.Clear()
+        For Each l As lista_precio In chklListasPrecio.CheckedItems
+            Cls.AsignarComponentesDeLista(l.id)
+            If calcular Then ReCalcular(l.id)
+            componentesPorLista(l.id) = Cls.lstProducto.ToDictionary(Function(p) p.id, Function(p) p.lstProductoCalculo)
+        Next
+        If componentesPorLista.Any Then Cls.AsignarComponentesDeLista(CInt(cbxListaPrecio.SelectedValue))
+    End Sub
+
+    Private componentesPorLista As New Dictionary(Of Integer, Dictionary(Of Integer, List(Of producto_calculo)))
+
+    ''' <summary>
     ''' Saves the calculated prices (or fixes/calculates the sale price) of the selected products,
     ''' now or, with ProgramarActualizacion, on FechaAActualizar.
     ''' </summary>
@@ -106,9 +120,11 @@ Partial Public Class FrmActualizacionPreciosProd
         For Each l As lista_precio In chklListasPrecio.CheckedItems
             listas.Add(l.id)
         Next
+        If operacion = "FIJAR PRECIO VTA" OrElse operacion = "CALCULAR PRECIO VTA" Then ComponentesDeOtrasListas(False)
         Me.Enabled = False
         Try
             For Each idLista In listas
+                If componentesPorLista.ContainsKey(idLista) Then Cls.lstProducto.ForEach(Sub(p) p.lstProductoCalculo = componentesPorLista(idLista)(p.id))
                 If operacion = "FIJAR PRECIO VTA" OrElse operacion = "CALCULAR PRECIO VTA" Then
                     Cls.FijarPrecioVenta(dgvProductos.SelectedRows, idLista, operacion = "FIJAR PRECIO VTA", ProgramarActualizacion, FechaAActualizar)
                 Else

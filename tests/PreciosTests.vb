@@ -100,6 +100,52 @@ Public Class PreciosTests
         Assert.Equal({"50001:40", "50004:40"}, utilidades.Select(Function(u) u.producto_id & ":" & u.importe.ToString("0")).ToArray)
     End Sub
 
+    ''' <summary>Runs the action answering Yes to each message box it shows.</summary>
+    Private Shared Sub Confirmando(accion As Action)
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each m In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name.Contains("MessageBox")).ToList
+                                   m.DialogResult = DialogResult.Yes
+                               Next
+                           End Sub
+        t.Start()
+        accion()
+        t.Stop()
+    End Sub
+
+    ''' <summary>
+    ''' LISTA GENERAL shown and LISTA MAYORISTA ticked: each list gets the operation once, on its own
+    ''' components. DISMINUIR Costo bruto 20 % on SAL and VINAGRE (none in MAYORISTA) keeps VINAGRE's
+    ''' fixed price; INCREMENTAR Utilidad 10 on GIRASOL raises its general utility and gives MAYORISTA its own.
+    ''' </summary>
+    <Fact>
+    Public Sub ActualizarPrecios_OtraListaTildada_CadaListaUnaVezConSusComponentes()
+        Dim costoSal = Importe(50003, 1, 1), utilSal = {Importe(50003, 5, 1), Importe(50003, 5, 50002)}
+        Dim precioVinagre = Importe(50002, 6, 1), utilGirasol = Importe(50004, 5, 1)
+        Using f As New FrmActualizacionPreciosProd
+            f.Show()
+            Dim c = Function(n As String) f.GetType.GetProperty(n, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(f)
+            Dim aplicar = Sub(operacion As String, tipo As Integer, valor As String, ids As Integer())
+                              CType(c("btnBuscar"), Button).PerformClick()
+                              CType(c("cbxOperacion"), ComboBox).SelectedItem = operacion
+                              CType(c("cbxTipoCalculo"), ComboBox).SelectedValue = tipo
+                              CType(c("txtImporte"), TextBox).Text = valor
+                              CType(c("chklListasPrecio"), CheckedListBox).SetItemChecked(0, True)
+                              For Each r As DataGridViewRow In CType(c("dgvProductos"), DataGridView).Rows
+                                  r.Selected = ids.Contains(CInt(r.Cells("producto_id").Value))
+                              Next
+                              Confirmando(Sub() CType(c("tsbCalcular"), ToolStripButton).PerformClick())
+                              Confirmando(Sub() CType(c("tsbActualizar"), ToolStripSplitButton).PerformButtonClick())
+                          End Sub
+            aplicar("DISMINUIR", 1, "20", {50003, 50002})
+            aplicar("INCREMENTAR", 5, "10", {50004})
+        End Using
+        Assert.Equal({costoSal * 0.8D, costoSal * 0.8D}, {Importe(50003, 1, 1), Importe(50003, 1, 50002)})
+        Assert.Equal(utilSal, {Importe(50003, 5, 1), Importe(50003, 5, 50002)})
+        Assert.Equal(precioVinagre, Importe(50002, 6, 1))
+        Assert.Equal({utilGirasol + 10, 10D}, {Importe(50004, 5, 1), Importe(50004, 5, 50002)})
+    End Sub
+
     ' ---- FrmProductosComprados and ClsImportar: products bought, prices from a spreadsheet ----
 
     <Fact>
