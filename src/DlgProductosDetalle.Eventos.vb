@@ -87,6 +87,16 @@ Partial Public Class DlgProductosDetalle
         Return False
     End Function
 
+    ''' <summary>
+    ''' The legend's colours: previous values, current values, and a current value that differs from
+    ''' its previous one.
+    ''' </summary>
+    Private Sub dgvProductos_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles dgvProductos.CellFormatting
+        Dim nombre = dgvProductos.Columns(e.ColumnIndex).Name
+        If nombre.EndsWith("Ant") Then e.CellStyle.BackColor = pnlValAnt.BackColor
+        If nombre.EndsWith("Act") Then e.CellStyle.BackColor = If(Equals(e.Value, dgvProductos(nombre.Replace("Act", "Ant"), e.RowIndex).Value), pnlValAct.BackColor, pnlRefVerde.BackColor)
+    End Sub
+
     ''' <summary>Marks rows per the choice: Todos, Ninguno or Solo Cambios.</summary>
     Private Sub Marcar(propiedad As String, opcion As String)
         For Each fila In FilasTodas()

@@ -146,6 +146,29 @@ Public Class PreciosTests
         Assert.Equal({utilGirasol + 10, 10D}, {Importe(50004, 5, 1), Importe(50004, 5, 50002)})
     End Sub
 
+    ''' <summary>
+    ''' DlgProductosDetalle: each cell's text reads on its back; the previous and current columns and a
+    ''' changed value (the new gross cost) take the colours of the legend under the grid.
+    ''' </summary>
+    <Fact>
+    Public Sub ProductosDetalle_FilasLegiblesConLosColoresDeLaLeyenda()
+        Dim cls As New ClsFacturaCompraCantidad
+        cls.Factura.lst_FacturaLinea.Add(New factura_linea With {.EstadoFila = "N"c, .producto_id = 3, .cantidad = 8, .iva = 21, .vCostoBrutoAct = 100000})
+        Using dlg As New DlgProductosDetalle(cls, ClsEnumerados.Instancia.lst_Moneda.First)
+            dlg.Show()
+            Dim g = CType(dlg.Controls.Find("dgvProductos", True)(0), DataGridView)
+            Dim colores As New Dictionary(Of String, Drawing.Color())
+            AddHandler g.CellFormatting, Sub(s, e) colores(g.Columns(e.ColumnIndex).Name) = {e.CellStyle.BackColor, e.CellStyle.ForeColor}
+            For Each c As DataGridViewCell In g.Rows(0).Cells
+                Assert.NotNull(c.FormattedValue)
+            Next
+            Assert.All(colores.Values, Sub(bf) Assert.NotEqual(bf(0), bf(1)))
+            Dim leyenda = Function(n As String) dlg.Controls.Find(n, True)(0).BackColor
+            Assert.Equal({leyenda("pnlValAnt"), leyenda("pnlValAnt"), leyenda("pnlRefVerde"), leyenda("pnlValAct")},
+                         {"colCostoBrutoAnt", "colIvaAnt", "colCostoBrutoAct", "colIvaAct"}.Select(Function(n) colores(n)(0)))
+        End Using
+    End Sub
+
     ' ---- FrmProductosComprados and ClsImportar: products bought, prices from a spreadsheet ----
 
     <Fact>
