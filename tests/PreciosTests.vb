@@ -114,37 +114,49 @@ Public Class PreciosTests
     End Sub
 
     ''' <summary>
-    ''' LISTA GENERAL shown and LISTA MAYORISTA ticked: each list gets the operation once, on its own
-    ''' components. DISMINUIR Costo bruto 20 % on SAL and VINAGRE (none in MAYORISTA) keeps VINAGRE's
-    ''' fixed price; INCREMENTAR Utilidad 10 on GIRASOL raises its general utility and gives MAYORISTA its own.
+    ''' LISTA GENERAL shown and LISTA MAYORISTA ticked, on a demo of its own (the tests above start
+    ''' from these products' prices): each list gets the operation once, on its own components.
     ''' </summary>
-    <Fact>
-    Public Sub ActualizarPrecios_OtraListaTildada_CadaListaUnaVezConSusComponentes()
-        Dim costoSal = Importe(50003, 1, 1), utilSal = {Importe(50003, 5, 1), Importe(50003, 5, 50002)}
-        Dim precioVinagre = Importe(50002, 6, 1), utilGirasol = Importe(50004, 5, 1)
-        Using f As New FrmActualizacionPreciosProd
-            f.Show()
-            Dim c = Function(n As String) f.GetType.GetProperty(n, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(f)
-            Dim aplicar = Sub(operacion As String, tipo As Integer, valor As String, ids As Integer())
-                              CType(c("btnBuscar"), Button).PerformClick()
-                              CType(c("cbxOperacion"), ComboBox).SelectedItem = operacion
-                              CType(c("cbxTipoCalculo"), ComboBox).SelectedValue = tipo
-                              CType(c("txtImporte"), TextBox).Text = valor
-                              CType(c("chklListasPrecio"), CheckedListBox).SetItemChecked(0, True)
-                              For Each r As DataGridViewRow In CType(c("dgvProductos"), DataGridView).Rows
-                                  r.Selected = ids.Contains(CInt(r.Cells("producto_id").Value))
-                              Next
-                              Confirmando(Sub() CType(c("tsbCalcular"), ToolStripButton).PerformClick())
-                              Confirmando(Sub() CType(c("tsbActualizar"), ToolStripSplitButton).PerformButtonClick())
-                          End Sub
-            aplicar("DISMINUIR", 1, "20", {50003, 50002})
-            aplicar("INCREMENTAR", 5, "10", {50004})
-        End Using
-        Assert.Equal({costoSal * 0.8D, costoSal * 0.8D}, {Importe(50003, 1, 1), Importe(50003, 1, 50002)})
-        Assert.Equal(utilSal, {Importe(50003, 5, 1), Importe(50003, 5, 50002)})
-        Assert.Equal(precioVinagre, Importe(50002, 6, 1))
-        Assert.Equal({utilGirasol + 10, 10D}, {Importe(50004, 5, 1), Importe(50004, 5, 50002)})
-    End Sub
+    Public Class OtraListaTildada
+        Implements IClassFixture(Of BaseDatos)
+
+        Public Sub New(bd As BaseDatos)
+            With ClsVariablesSesion.Instancia
+                .Sucursal.FillBysucursal(3, .getConn)
+                .Usuario.FillByUsuario(1, .getConn)
+                .Empresa.FillByempresa(.Sucursal.empresa_id, .getConn)
+            End With
+        End Sub
+
+        ''' <summary>
+        ''' DISMINUIR Costo bruto 20 % on SAL and VINAGRE (none in MAYORISTA) cuts SAL's 200 once and keeps
+        ''' VINAGRE's fixed 800; INCREMENTAR Utilidad 10 on GIRASOL takes its 25 to 35 and gives MAYORISTA its own.
+        ''' </summary>
+        <Fact>
+        Public Sub ActualizarPrecios_CadaListaUnaVezConSusComponentes()
+            Using f As New FrmActualizacionPreciosProd
+                f.Show()
+                Dim c = Function(n As String) f.GetType.GetProperty(n, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(f)
+                Dim aplicar = Sub(operacion As String, tipo As Integer, valor As String, ids As Integer())
+                                  CType(c("btnBuscar"), Button).PerformClick()
+                                  CType(c("cbxOperacion"), ComboBox).SelectedItem = operacion
+                                  CType(c("cbxTipoCalculo"), ComboBox).SelectedValue = tipo
+                                  CType(c("txtImporte"), TextBox).Text = valor
+                                  CType(c("chklListasPrecio"), CheckedListBox).SetItemChecked(0, True)
+                                  For Each r As DataGridViewRow In CType(c("dgvProductos"), DataGridView).Rows
+                                      r.Selected = ids.Contains(CInt(r.Cells("producto_id").Value))
+                                  Next
+                                  Confirmando(Sub() CType(c("tsbCalcular"), ToolStripButton).PerformClick())
+                                  Confirmando(Sub() CType(c("tsbActualizar"), ToolStripSplitButton).PerformButtonClick())
+                              End Sub
+                aplicar("DISMINUIR", 1, "20", {50003, 50002})
+                aplicar("INCREMENTAR", 5, "10", {50004})
+            End Using
+            Assert.Equal({160D, 160D, 50D, 40D}, {Importe(50003, 1, 1), Importe(50003, 1, 50002), Importe(50003, 5, 1), Importe(50003, 5, 50002)})
+            Assert.Equal(800D, Importe(50002, 6, 1))
+            Assert.Equal({35D, 10D}, {Importe(50004, 5, 1), Importe(50004, 5, 50002)})
+        End Sub
+    End Class
 
     ''' <summary>
     ''' DlgProductosDetalle: each cell's text reads on its back; the previous and current columns and a
