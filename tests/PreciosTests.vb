@@ -100,6 +100,87 @@ Public Class PreciosTests
         Assert.Equal({"50001:40", "50004:40"}, utilidades.Select(Function(u) u.producto_id & ":" & u.importe.ToString("0")).ToArray)
     End Sub
 
+    ''' <summary>Runs the action answering Yes to each message box it shows.</summary>
+    Private Shared Sub Confirmando(accion As Action)
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each m In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name.Contains("MessageBox")).ToList
+                                   m.DialogResult = DialogResult.Yes
+                               Next
+                           End Sub
+        t.Start()
+        accion()
+        t.Stop()
+    End Sub
+
+    ''' <summary>
+    ''' LISTA GENERAL shown and LISTA MAYORISTA ticked, on a demo of its own (the tests above start
+    ''' from these products' prices): each list gets the operation once, on its own components.
+    ''' </summary>
+    Public Class OtraListaTildada
+        Implements IClassFixture(Of BaseDatos)
+
+        Public Sub New(bd As BaseDatos)
+            With ClsVariablesSesion.Instancia
+                .Sucursal.FillBysucursal(3, .getConn)
+                .Usuario.FillByUsuario(1, .getConn)
+                .Empresa.FillByempresa(.Sucursal.empresa_id, .getConn)
+            End With
+        End Sub
+
+        ''' <summary>
+        ''' DISMINUIR Costo bruto 20 % on SAL and VINAGRE (none in MAYORISTA) cuts SAL's 200 once and keeps
+        ''' VINAGRE's fixed 800; INCREMENTAR Utilidad 10 on GIRASOL takes its 25 to 35 and gives MAYORISTA its own.
+        ''' </summary>
+        <Fact>
+        Public Sub ActualizarPrecios_CadaListaUnaVezConSusComponentes()
+            Using f As New FrmActualizacionPreciosProd
+                f.Show()
+                Dim c = Function(n As String) f.GetType.GetProperty(n, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(f)
+                Dim aplicar = Sub(operacion As String, tipo As Integer, valor As String, ids As Integer())
+                                  CType(c("btnBuscar"), Button).PerformClick()
+                                  CType(c("cbxOperacion"), ComboBox).SelectedItem = operacion
+                                  CType(c("cbxTipoCalculo"), ComboBox).SelectedValue = tipo
+                                  CType(c("txtImporte"), TextBox).Text = valor
+                                  CType(c("chklListasPrecio"), CheckedListBox).SetItemChecked(0, True)
+                                  For Each r As DataGridViewRow In CType(c("dgvProductos"), DataGridView).Rows
+                                      r.Selected = ids.Contains(CInt(r.Cells("producto_id").Value))
+                                  Next
+                                  Confirmando(Sub() CType(c("tsbCalcular"), ToolStripButton).PerformClick())
+                                  Confirmando(Sub() CType(c("tsbActualizar"), ToolStripSplitButton).PerformButtonClick())
+                              End Sub
+                aplicar("DISMINUIR", 1, "20", {50003, 50002})
+                aplicar("INCREMENTAR", 5, "10", {50004})
+            End Using
+            Assert.Equal({160D, 160D, 50D, 40D}, {Importe(50003, 1, 1), Importe(50003, 1, 50002), Importe(50003, 5, 1), Importe(50003, 5, 50002)})
+            Assert.Equal(800D, Importe(50002, 6, 1))
+            Assert.Equal({35D, 10D}, {Importe(50004, 5, 1), Importe(50004, 5, 50002)})
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' DlgProductosDetalle: each cell's text reads on its back; the previous and current columns and a
+    ''' changed value (the new gross cost) take the colours of the legend under the grid.
+    ''' </summary>
+    <Fact>
+    Public Sub ProductosDetalle_FilasLegiblesConLosColoresDeLaLeyenda()
+        Dim cls As New ClsFacturaCompraCantidad
+        cls.Factura.lst_FacturaLinea.Add(New factura_linea With {.EstadoFila = "N"c, .producto_id = 3, .cantidad = 8, .iva = 21, .vCostoBrutoAct = 100000})
+        Using dlg As New DlgProductosDetalle(cls, ClsEnumerados.Instancia.lst_Moneda.First)
+            dlg.Show()
+            Dim g = CType(dlg.Controls.Find("dgvProductos", True)(0), DataGridView)
+            Dim colores As New Dictionary(Of String, Drawing.Color())
+            AddHandler g.CellFormatting, Sub(s, e) colores(g.Columns(e.ColumnIndex).Name) = {e.CellStyle.BackColor, e.CellStyle.ForeColor}
+            For Each c As DataGridViewCell In g.Rows(0).Cells
+                Assert.NotNull(c.FormattedValue)
+            Next
+            Assert.All(colores.Values, Sub(bf) Assert.NotEqual(bf(0), bf(1)))
+            Dim leyenda = Function(n As String) dlg.Controls.Find(n, True)(0).BackColor
+            Assert.Equal({leyenda("pnlValAnt"), leyenda("pnlValAnt"), leyenda("pnlRefVerde"), leyenda("pnlValAct")},
+                         {"colCostoBrutoAnt", "colIvaAnt", "colCostoBrutoAct", "colIvaAct"}.Select(Function(n) colores(n)(0)))
+        End Using
+    End Sub
+
     ' ---- FrmProductosComprados and ClsImportar: products bought, prices from a spreadsheet ----
 
     <Fact>
