@@ -49,6 +49,7 @@ Namespace Telerik.ReportViewer.WinForms
             Else
                 _titulo.Text = "Reporte: " & Report.ToString() & " (vista previa no disponible)"
                 _grilla.DataSource = Report.DataSource
+                _grilla.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.AllCells)
             End If
         End Sub
     End Class
