@@ -50,11 +50,12 @@ Public Class DlgRemito
         Me.Close()
     End Sub
     ''' <summary>
-    ''' Returns Nothing when the binding list has no current item, which is Position -1.
+    ''' The note of the grid's current row, in the list the grid shows (the full one or a filter's);
+    ''' Nothing when the grid has no current row.
     ''' </summary>
     Private Function RemitoSeleccionado() As remito
-        If bgsRemito.Position <> -1 Then
-            Return bgsRemito(bgsRemito.Position)
+        If dgvRemitos.CurrentRow IsNot Nothing Then
+            Return dgvRemitos.CurrentRow.DataBoundItem
         Else
             Return Nothing
         End If

@@ -91,4 +91,19 @@ Public Class RemitosTests
         Assert.True(ids.Intersect({30003, 30004, 30005, 30006}).Count = 0)
     End Sub
 
+    ''' <summary>Filtered by its number, the remito shown is the one whose lines the dialog shows and Aceptar hands back.</summary>
+    <Fact>
+    Public Sub DlgRemito_FiltradoDevuelveElRemitoQueMuestra()
+        Dim prov As New proveedor
+        prov.FillByproveedor(1, ClsVariablesSesion.Instancia.getConn)
+        Using dlg As New DlgRemito("no", "recibidos", prov.Entidad, New List(Of remito))
+            dlg.Show()
+            dlg.Controls.Find("txtNroPedido", True)(0).Text = "00030001"
+            Dim lineas = CType(CType(dlg.Controls.Find("dgvLineas", True)(0), Windows.Forms.DataGridView).DataSource, IEnumerable(Of remito_linea))
+            Assert.All(lineas, Sub(l) Assert.Equal(30001, l.remito_id))
+            CType(dlg.Controls.Find("btnAceptar", True)(0), Windows.Forms.Button).PerformClick()
+            Assert.Equal(30001, CType(dlg.Tag, remito).id)
+        End Using
+    End Sub
+
 End Class
