@@ -73,6 +73,14 @@ Public Class FrmPagosProv
             ' payments add up to; the payments are then linked to those debts.
             Liq.CargarComprobantesDisponibles(Date.MinValue, Date.MaxValue)
             Liq.SeleccionarComprobantes(Cls.OrdenPago.lst_PagoProv.Sum(Function(p) CDec(p.importe)))
+            ' The payments must not go beyond what is pending, so that the entry written balances.
+            Dim aPagar = Liq.lstLibroDiarioSel.Sum(Function(l) CDec(l.vImporteModificado))
+            Dim pagado = Cls.OrdenPago.lst_PagoProv.Sum(Function(p) CDec(p.importe))
+            If pagado <> aPagar Then
+                MessageBox.Show("Los pagos (" & pagado.ToString("N2") & ") superan lo pendiente del proveedor (" & aPagar.ToString("N2") & ").", "Atención")
+                Cls.OrdenPago.lst_PagoProv = Nothing
+                Exit Sub
+            End If
             Liq.CrearOrdenPagoSeleccion()
             Liq.lstLibroDiario = Liq.lstLibroDiarioSel.Select(Function(l)
                                                                    Dim ld As libro_diario = l.Clone

@@ -113,6 +113,35 @@ Public Class PagosTests
         Assert.Equal("TRF-0100", cls.lst_PagoProv.Single.Pago_prov_cuenta.nro_referencia)
     End Sub
 
+    ''' <summary>Supplier 21 owes 1,200: a payment of 1,300 is refused with a message and nothing is written.</summary>
+    <Fact>
+    Public Sub PagosProv_NoConfirmaPagosMayoresQueLaDeuda()
+        Dim antes = Numero("SELECT COUNT(*) FROM orden_pago") + Numero("SELECT COUNT(*) FROM libro_diario")
+        Using f As New FrmPagosProv(New orden_pago With {.Proveedor = Proveedor(21)})
+            f.Show()
+            Dim mensajes As New List(Of String)
+            Dim t As New Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub()
+                                   For Each d In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList
+                                       If TypeOf d Is DlgPagoProveedor Then
+                                           d.Controls.Find("txtImporte", True)(0).Text = "1300"
+                                           CType(d.Controls.Find("btnAceptar", True)(0), Button).PerformClick()
+                                       Else
+                                           mensajes.Add(CStr(d.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(d)))
+                                           Dim si = d.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text = "Yes")
+                                           If si Is Nothing Then d.Close() Else si.PerformClick()
+                                       End If
+                                   Next
+                               End Sub
+            t.Start()
+            CType(f.Controls.Find("btnAgregar", True)(0), Button).PerformClick()
+            CType(f.Controls.Find("btnConfirmar", True)(0), Button).PerformClick()
+            t.Stop()
+            Assert.Equal({"¿Confirma los pagos?", "Los pagos (" & 1300D.ToString("N2") & ") superan lo pendiente del proveedor (" & 1200D.ToString("N2") & ")."}, mensajes)
+        End Using
+        Assert.Equal(antes, Numero("SELECT COUNT(*) FROM orden_pago") + Numero("SELECT COUNT(*) FROM libro_diario"))
+    End Sub
+
     ' ---- FrmOrdenesDePago lists, voids and deletes an order ----
 
     <Fact>
