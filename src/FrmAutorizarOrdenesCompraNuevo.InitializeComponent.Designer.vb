@@ -767,6 +767,7 @@ Partial Class FrmAutorizarOrdenesCompraNuevo
         Me.DataGridViewTextBoxColumn7.HeaderText = "Descripción"
         Me.DataGridViewTextBoxColumn7.ReadOnly = True
         Me.DataGridViewTextBoxColumn7.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.Fill
+        Me.DataGridViewTextBoxColumn7.MinimumWidth = 200
         '
         'colGasto
         '

@@ -175,6 +175,20 @@ Public Class OrdenCompraTests
         Assert.Equal("id=20001", CStr(Escalar("SELECT adicionales FROM log WHERE accion = 'ELIMINA ORDEN COMPRA'")))
     End Sub
 
+    ''' <summary>The lines of the expense order 20901, with its extra columns, still show their description whole.</summary>
+    <Fact>
+    Public Sub AutorizarOrdenes_LasLineasMuestranLaDescripcion()
+        Using f As New FrmAutorizarOrdenesCompraNuevo
+            f.Show()
+            Dim ordenes = CType(Campo(f, "dgvOrdenesCompra"), DataGridView)
+            ordenes.CurrentCell = ordenes.Rows.Cast(Of DataGridViewRow).Single(Function(r) CType(r.DataBoundItem, ordencompra).id = 20901).Cells(0)
+            Dim col = CType(Campo(f, "dgvOrdenCompraLinea"), DataGridView).Columns("DataGridViewTextBoxColumn7")
+            Assert.Equal("MANTENIMIENTO AUTOELEVADOR", CStr(col.DataGridView.Rows(0).Cells(col.Index).Value))
+            Application.DoEvents()
+            Assert.True(col.Width > TextRenderer.MeasureText("MANTENIMIENTO AUTOELEVADOR", col.DataGridView.Font).Width, "Descripción: " & col.Width & " px")
+        End Using
+    End Sub
+
     <Fact>
     Public Sub CargarFactura_OrdenConBonificacion_AceptarHabilitadoConElTotalYLosCostosDeLaOrden()
         ' Autorizar OC, Cargar factura: the invoice screen with order 20002 (a line with a 10 % bonus).
