@@ -71,6 +71,17 @@ Public Class ClsEstilo
     End Sub
 
     ''' <summary>
+    ''' Under Mono a field that fails its Validating holds the focus; where the form's AutoValidate lets
+    ''' the focus leave, the focus change goes on, as on .NET. The field keeps its error icon, and
+    ''' ValidateChildren (Aceptar) still refuses it. Added after the form's own handlers (on Load).
+    ''' </summary>
+    Private Shared Sub Control_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs)
+        Dim frm = CType(sender, Control).FindForm()
+        If e.Cancel AndAlso frm IsNot Nothing AndAlso frm.AutoValidate = AutoValidate.EnableAllowFocusChange AndAlso
+            New Diagnostics.StackTrace().GetFrames().Any(Function(f) f.GetMethod().Name = "set_ActiveControl") Then e.Cancel = False
+    End Sub
+
+    ''' <summary>
     ''' Gives the form the look of the system; with <paramref name="conHotKeys"/> its basic hot keys
     ''' are also installed (the screens that add their own keys later pass False).
     ''' </summary>
@@ -84,6 +95,8 @@ Public Class ClsEstilo
 
     Private Shared Sub EstiloControl(ctrl As Control)
         If TypeOf ctrl Is DataGridView Then EstiloGrilla(CType(ctrl, DataGridView))
+        RemoveHandler ctrl.Validating, AddressOf Control_Validating
+        AddHandler ctrl.Validating, AddressOf Control_Validating
         ' Under Mono a fixed-size label lower than one line of its text draws nothing: it gets that height.
         If TypeOf ctrl Is Label AndAlso Not ctrl.AutoSize AndAlso ctrl.Height < CType(ctrl, Label).PreferredHeight Then ctrl.Height = CType(ctrl, Label).PreferredHeight
         For Each hijo As Control In ctrl.Controls

@@ -113,14 +113,20 @@ Public Class OrdenCompraTests
     End Sub
 
     ''' <summary>
-    ''' A screen whose AutoValidate lets the focus leave closes though a field fails its Validating
-    ''' (the empty order's lines); a cancel of the screen's own FormClosing (FrmIngresar's number over
-    ''' its limit) keeps it open.
+    ''' A screen whose AutoValidate lets the focus leave lets it go from a field that fails its
+    ''' Validating (the empty order's lines; its error stays and Aceptar's check still fails) and closes
+    ''' all the same; a cancel of the screen's own FormClosing (FrmIngresar's number over its limit)
+    ''' keeps it open.
     ''' </summary>
     <Fact>
-    Public Sub Cerrar_ConCamposInvalidosCierra_SalvoQueElFormularioLoCancele()
+    Public Sub CampoInvalido_DejaIrElFocoYCerrar_SalvoQueElFormularioLoCancele()
         Dim f As New FrmOrdenCompra(Proveedor1(), ClsVariablesSesion.Instancia)
         f.Show()
+        Dim dgv = CType(Campo(f, "dgvOrdenCompraLinea"), Control)
+        f.ActiveControl = dgv
+        f.ActiveControl = CType(Campo(f, "txtCodigoProducto"), Control)
+        Assert.Same(Campo(f, "txtCodigoProducto"), f.ActiveControl)
+        Assert.Equal("Cargue al menos una línea", CType(Campo(f, "ErrorProvider1"), ErrorProvider).GetError(dgv))
         Assert.False(f.ValidateChildren)
         Pulsar(CType(Campo(f, "btnCancelar"), Button))
         Assert.True(f.IsDisposed)
