@@ -97,6 +97,7 @@ Public Class ClsEstilo
         If TypeOf ctrl Is DataGridView Then EstiloGrilla(CType(ctrl, DataGridView))
         RemoveHandler ctrl.Validating, AddressOf Control_Validating
         AddHandler ctrl.Validating, AddressOf Control_Validating
+        If TypeOf ctrl Is ButtonBase AndAlso ColorLegible(ctrl.ForeColor, ctrl.BackColor) <> ctrl.ForeColor Then ctrl.ForeColor = ColorLegible(ctrl.ForeColor, ctrl.BackColor)
         ' Under Mono a fixed-size label lower than one line of its text draws nothing: it gets that height.
         If TypeOf ctrl Is Label AndAlso Not ctrl.AutoSize AndAlso ctrl.Height < CType(ctrl, Label).PreferredHeight Then ctrl.Height = CType(ctrl, Label).PreferredHeight
         For Each hijo As Control In ctrl.Controls
@@ -104,7 +105,7 @@ Public Class ClsEstilo
         Next
     End Sub
 
-    ''' <summary>Grid look: coloured bold headers, alternate rows shaded, whole-row selection colour.</summary>
+    ''' <summary>Grid look: coloured bold headers, alternate rows shaded, whole-row selection colour, text that reads.</summary>
     Private Shared Sub EstiloGrilla(dgv As DataGridView)
         dgv.EnableHeadersVisualStyles = False
         dgv.BackgroundColor = Color.White
@@ -116,7 +117,25 @@ Public Class ClsEstilo
         dgv.AlternatingRowsDefaultCellStyle.BackColor = CType(Paleta("ColorFilaAlterna"), Color)
         dgv.DefaultCellStyle.SelectionBackColor = CType(Paleta("ColorSeleccion"), Color)
         dgv.DefaultCellStyle.SelectionForeColor = Color.Black
+        RemoveHandler dgv.CellFormatting, AddressOf Grilla_CellFormatting
+        AddHandler dgv.CellFormatting, AddressOf Grilla_CellFormatting
     End Sub
+
+    ''' <summary>
+    ''' Each cell, selected or not, in a plain or an alternate row, shows its text in a colour that
+    ''' reads on its background (after the screen's own formatting).
+    ''' </summary>
+    Private Shared Sub Grilla_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs)
+        e.CellStyle.ForeColor = ColorLegible(e.CellStyle.ForeColor, e.CellStyle.BackColor)
+        e.CellStyle.SelectionForeColor = ColorLegible(e.CellStyle.SelectionForeColor, e.CellStyle.SelectionBackColor)
+    End Sub
+
+    ''' <summary>The text colour when it reads on the background; otherwise white on a dark background, black on a light one.</summary>
+    Private Shared Function ColorLegible(texto As Color, fondo As Color) As Color
+        Dim luz As Func(Of Color, Double) = Function(c) (0.299 * c.R + 0.587 * c.G + 0.114 * c.B) / 255
+        If fondo.A = 0 OrElse Math.Abs(luz(texto) - luz(fondo)) >= 0.3 Then Return texto
+        Return If(luz(fondo) < 0.5, Color.White, Color.Black)
+    End Function
 
     ''' <summary>
     ''' Sets the property <paramref name="propiedad"/> of the control (e.g. "ForeColor") to the style

@@ -91,4 +91,34 @@ Public Class RemitosTests
         Assert.True(ids.Intersect({30003, 30004, 30005, 30006}).Count = 0)
     End Sub
 
+    ''' <summary>DlgRemito for supplier 1's entity (received remitos), shown.</summary>
+    Private Shared Function DlgRemitoRecibidos() As DlgRemito
+        Dim ent As New entidad
+        ent.Cargar(1001, ClsVariablesSesion.Instancia.getConn)
+        Dim dlg As New DlgRemito("no", "recibidos", ent)
+        dlg.Show()
+        Return dlg
+    End Function
+
+    ''' <summary>
+    ''' DlgRemito's dark design keeps its gold text on the plain rows; the shaded alternate rows, the
+    ''' selected row and the buttons on the dark form show text that reads on them (as painted).
+    ''' </summary>
+    <Fact>
+    Public Sub DlgRemito_FilasYBotonesSeLeen()
+        Using dlg = DlgRemitoRecibidos()
+            Dim dgv = CType(dlg.Controls.Find("dgvRemitos", True)(0), System.Windows.Forms.DataGridView)
+            Dim estilo = Function(fila As Integer)
+                             Dim celda = dgv.Rows(fila).Cells(0)
+                             Dim args() As Object = {celda.Value, fila, celda.InheritedStyle, Nothing, Nothing, System.Windows.Forms.DataGridViewDataErrorContexts.Formatting}
+                             GetType(System.Windows.Forms.DataGridViewCell).GetMethod("GetFormattedValue", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(celda, args)
+                             Return CType(args(2), System.Windows.Forms.DataGridViewCellStyle)
+                         End Function
+            Assert.Equal(Drawing.Color.FromArgb(240, 204, 0).ToArgb, estilo(0).ForeColor.ToArgb)
+            Assert.Equal({Drawing.Color.AliceBlue.ToArgb, Drawing.Color.Black.ToArgb}, {estilo(1).BackColor.ToArgb, estilo(1).ForeColor.ToArgb})
+            Assert.Equal(Drawing.Color.Black.ToArgb, estilo(1).SelectionForeColor.ToArgb)
+            Assert.Equal(Drawing.Color.White.ToArgb, dlg.Controls.Find("btnAceptar", True)(0).ForeColor.ToArgb)
+        End Using
+    End Sub
+
 End Class
