@@ -119,6 +119,37 @@ Public Class ClsEstilo
         dgv.DefaultCellStyle.SelectionForeColor = Color.Black
         RemoveHandler dgv.CellFormatting, AddressOf Grilla_CellFormatting
         AddHandler dgv.CellFormatting, AddressOf Grilla_CellFormatting
+        RemoveHandler dgv.DataBindingComplete, AddressOf Grilla_DataBindingComplete
+        AddHandler dgv.DataBindingComplete, AddressOf Grilla_DataBindingComplete
+    End Sub
+
+    ''' <summary>Per grid: the list (currency manager) whose changes AjustarColumnas follows.</summary>
+    Private Shared ReadOnly ListaDeGrilla As New Runtime.CompilerServices.ConditionalWeakTable(Of DataGridView, CurrencyManager)
+
+    ''' <summary>
+    ''' Once bound, the grid's columns take the width of their values, and again on each change of its
+    ''' list (rows added, a refill): Mono raises no RowsAdded for bound rows nor DataBindingComplete on a refill.
+    ''' </summary>
+    Private Shared Sub Grilla_DataBindingComplete(sender As Object, e As DataGridViewBindingCompleteEventArgs)
+        Dim dgv = CType(sender, DataGridView)
+        Dim cm = TryCast(dgv.BindingContext(dgv.DataSource, dgv.DataMember), CurrencyManager)
+        Dim seguida As CurrencyManager = Nothing
+        If cm IsNot Nothing AndAlso Not (ListaDeGrilla.TryGetValue(dgv, seguida) AndAlso seguida Is cm) Then
+            ListaDeGrilla.Remove(dgv)
+            ListaDeGrilla.Add(dgv, cm)
+            AddHandler cm.ListChanged, Sub(o, a) AjustarColumnas(dgv)
+        End If
+        AjustarColumnas(dgv)
+    End Sub
+
+    ''' <summary>
+    ''' The columns that size to their cells (AllCells, DisplayedCells) take the width of their values:
+    ''' Mono leaves them as wide as the header.
+    ''' </summary>
+    Private Shared Sub AjustarColumnas(dgv As DataGridView)
+        For Each col As DataGridViewColumn In dgv.Columns
+            If col.InheritedAutoSizeMode >= DataGridViewAutoSizeColumnMode.AllCellsExceptHeader AndAlso col.InheritedAutoSizeMode <= DataGridViewAutoSizeColumnMode.DisplayedCells Then dgv.AutoResizeColumn(col.Index, col.InheritedAutoSizeMode)
+        Next
     End Sub
 
     ''' <summary>

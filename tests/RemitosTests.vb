@@ -121,4 +121,16 @@ Public Class RemitosTests
         End Using
     End Sub
 
+    ''' <summary>DlgRemito's number and date columns (AllCells) are as wide as their values once filled.</summary>
+    <Fact>
+    Public Sub DlgRemito_ColumnasAlAnchoDeSusValores()
+        Using dlg = DlgRemitoRecibidos()
+            Dim dgv = CType(dlg.Controls.Find("dgvRemitos", True)(0), System.Windows.Forms.DataGridView)
+            For Each col In {dgv.Columns("NroColDgv"), dgv.Columns("fechahoraColDgv")}
+                Dim ancho = dgv.Rows.Cast(Of System.Windows.Forms.DataGridViewRow).Max(Function(r) System.Windows.Forms.TextRenderer.MeasureText(CStr(r.Cells(col.Index).FormattedValue), r.Cells(col.Index).InheritedStyle.Font).Width)
+                Assert.InRange(col.Width, ancho, 1000)
+            Next
+        End Using
+    End Sub
+
 End Class
