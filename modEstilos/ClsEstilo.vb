@@ -71,6 +71,17 @@ Public Class ClsEstilo
     End Sub
 
     ''' <summary>
+    ''' Under Mono a field that fails its Validating holds the focus; where the form's AutoValidate lets
+    ''' the focus leave, the focus change goes on, as on .NET. The field keeps its error icon, and
+    ''' ValidateChildren (Aceptar) still refuses it. Added after the form's own handlers (on Load).
+    ''' </summary>
+    Private Shared Sub Control_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs)
+        Dim frm = CType(sender, Control).FindForm()
+        If e.Cancel AndAlso frm IsNot Nothing AndAlso frm.AutoValidate = AutoValidate.EnableAllowFocusChange AndAlso
+            New Diagnostics.StackTrace().GetFrames().Any(Function(f) f.GetMethod().Name = "set_ActiveControl") Then e.Cancel = False
+    End Sub
+
+    ''' <summary>
     ''' Gives the form the look of the system; with <paramref name="conHotKeys"/> its basic hot keys
     ''' are also installed (the screens that add their own keys later pass False).
     ''' </summary>
@@ -84,6 +95,9 @@ Public Class ClsEstilo
 
     Private Shared Sub EstiloControl(ctrl As Control)
         If TypeOf ctrl Is DataGridView Then EstiloGrilla(CType(ctrl, DataGridView))
+        RemoveHandler ctrl.Validating, AddressOf Control_Validating
+        AddHandler ctrl.Validating, AddressOf Control_Validating
+        If TypeOf ctrl Is ButtonBase AndAlso ColorLegible(ctrl.ForeColor, ctrl.BackColor) <> ctrl.ForeColor Then ctrl.ForeColor = ColorLegible(ctrl.ForeColor, ctrl.BackColor)
         ' Under Mono a fixed-size label lower than one line of its text draws nothing: it gets that height.
         If TypeOf ctrl Is Label AndAlso Not ctrl.AutoSize AndAlso ctrl.Height < CType(ctrl, Label).PreferredHeight Then ctrl.Height = CType(ctrl, Label).PreferredHeight
         For Each hijo As Control In ctrl.Controls
@@ -91,7 +105,7 @@ Public Class ClsEstilo
         Next
     End Sub
 
-    ''' <summary>Grid look: coloured bold headers, alternate rows shaded, whole-row selection colour.</summary>
+    ''' <summary>Grid look: coloured bold headers, alternate rows shaded, whole-row selection colour, text that reads.</summary>
     Private Shared Sub EstiloGrilla(dgv As DataGridView)
         dgv.EnableHeadersVisualStyles = False
         dgv.BackgroundColor = Color.White
@@ -103,7 +117,56 @@ Public Class ClsEstilo
         dgv.AlternatingRowsDefaultCellStyle.BackColor = CType(Paleta("ColorFilaAlterna"), Color)
         dgv.DefaultCellStyle.SelectionBackColor = CType(Paleta("ColorSeleccion"), Color)
         dgv.DefaultCellStyle.SelectionForeColor = Color.Black
+        RemoveHandler dgv.CellFormatting, AddressOf Grilla_CellFormatting
+        AddHandler dgv.CellFormatting, AddressOf Grilla_CellFormatting
+        RemoveHandler dgv.DataBindingComplete, AddressOf Grilla_DataBindingComplete
+        AddHandler dgv.DataBindingComplete, AddressOf Grilla_DataBindingComplete
     End Sub
+
+    ''' <summary>Per grid: the list (currency manager) whose changes AjustarColumnas follows.</summary>
+    Private Shared ReadOnly ListaDeGrilla As New Runtime.CompilerServices.ConditionalWeakTable(Of DataGridView, CurrencyManager)
+
+    ''' <summary>
+    ''' Once bound, the grid's columns take the width of their values, and again on each change of its
+    ''' list (rows added, a refill): Mono raises no RowsAdded for bound rows nor DataBindingComplete on a refill.
+    ''' </summary>
+    Private Shared Sub Grilla_DataBindingComplete(sender As Object, e As DataGridViewBindingCompleteEventArgs)
+        Dim dgv = CType(sender, DataGridView)
+        Dim cm = TryCast(dgv.BindingContext(dgv.DataSource, dgv.DataMember), CurrencyManager)
+        Dim seguida As CurrencyManager = Nothing
+        If cm IsNot Nothing AndAlso Not (ListaDeGrilla.TryGetValue(dgv, seguida) AndAlso seguida Is cm) Then
+            ListaDeGrilla.Remove(dgv)
+            ListaDeGrilla.Add(dgv, cm)
+            AddHandler cm.ListChanged, Sub(o, a) AjustarColumnas(dgv)
+        End If
+        AjustarColumnas(dgv)
+    End Sub
+
+    ''' <summary>
+    ''' The columns that size to their cells (AllCells, DisplayedCells) take the width of their values:
+    ''' Mono leaves them as wide as the header.
+    ''' </summary>
+    Private Shared Sub AjustarColumnas(dgv As DataGridView)
+        For Each col As DataGridViewColumn In dgv.Columns
+            If col.InheritedAutoSizeMode >= DataGridViewAutoSizeColumnMode.AllCellsExceptHeader AndAlso col.InheritedAutoSizeMode <= DataGridViewAutoSizeColumnMode.DisplayedCells Then dgv.AutoResizeColumn(col.Index, col.InheritedAutoSizeMode)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Each cell, selected or not, in a plain or an alternate row, shows its text in a colour that
+    ''' reads on its background (after the screen's own formatting).
+    ''' </summary>
+    Private Shared Sub Grilla_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs)
+        e.CellStyle.ForeColor = ColorLegible(e.CellStyle.ForeColor, e.CellStyle.BackColor)
+        e.CellStyle.SelectionForeColor = ColorLegible(e.CellStyle.SelectionForeColor, e.CellStyle.SelectionBackColor)
+    End Sub
+
+    ''' <summary>The text colour when it reads on the background; otherwise white on a dark background, black on a light one.</summary>
+    Private Shared Function ColorLegible(texto As Color, fondo As Color) As Color
+        Dim luz As Func(Of Color, Double) = Function(c) (0.299 * c.R + 0.587 * c.G + 0.114 * c.B) / 255
+        If fondo.A = 0 OrElse Math.Abs(luz(texto) - luz(fondo)) >= 0.3 Then Return texto
+        Return If(luz(fondo) < 0.5, Color.White, Color.Black)
+    End Function
 
     ''' <summary>
     ''' Sets the property <paramref name="propiedad"/> of the control (e.g. "ForeColor") to the style
