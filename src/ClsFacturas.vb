@@ -982,6 +982,14 @@ Public Class ClsFacturas
                             FacLinOrd.InsertUpdate(getConn, gettrn)
                         End If
                     Next
+                    ' A new remito link covers the line's quantity, and the remito line points back at it.
+                    For Each FacLinRem In FacLin.lst_factura_Linea_Remito_Linea.FindAll(Function(x) x.EstadoFila = "N")
+                        FacLinRem.factura_linea_id = FacLin.id
+                        FacLinRem.cantidad = FacLin.cantidad
+                        FacLinRem.Insert(getConn, gettrn)
+                        FacLinRem.Remito_linea.factura_linea_id = FacLin.id
+                        FacLinRem.Remito_linea.Update(getConn, gettrn)
+                    Next
                     LstMon.Add(FacLin.Moneda)
 
                 End If

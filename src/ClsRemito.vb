@@ -245,6 +245,8 @@ Public Class ClsRemito
                 Me.lst_Remito = remito.
                     FillListByParameters(False, 0, ClsVariablesSesion.Instancia.Sucursal.id, 0, pendientes, , , , , , , entidad.id)
         End Select
+        ' Notes with nothing left to invoice are not offered.
+        Me.lst_Remito.RemoveAll(Function(x) Not x.lst_RemitoLinea.Exists(Function(l) l.v_pendiente))
         ' Drops every note whose id appears in blkLstRemito.
         If Me.blkLstRemito.Count <> 0 Then
             Me.lst_Remito.RemoveAll(

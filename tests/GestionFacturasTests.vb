@@ -102,6 +102,24 @@ Public Class GestionFacturasTests
         Assert.Equal(1D, Valor("SELECT COUNT(*) FROM factura_linea_remito_linea x JOIN factura_linea l ON l.id = x.factura_linea_id WHERE l.factura_id = @f AND x.remito_linea_id = 30007", "@f", id))
     End Sub
 
+    ' FrmRegistracionProv_2015's Buscar Remito on 0003-00030002 (3 x MARTILLO, line 30004): the saved line
+    ' is tied to the remito line, and Buscar Remito no longer offers the remito.
+    <Fact>
+    Public Sub RegistracionConRemito_LigaLaLineaAlRemitoQueNoSeOfreceMas()
+        Dim cls = Nuevo(1, "COMPRA", "0004-00000777", 0)
+        Dim r As New remito
+        r.FillByremito(30002, ClsVariablesSesion.Instancia.getConn)
+        cls.lstRemitos.Add(r)
+        cls.CargarRemitoEnFactura(False)
+        Guardar(cls)
+        Dim fl = cls.Factura.lst_FacturaLinea.Single.id
+        Assert.Equal(3D, Valor("SELECT cantidad FROM factura_linea_remito_linea WHERE factura_linea_id = @fl AND remito_linea_id = 30004", "@fl", fl))
+        Assert.Equal(CDec(fl), Valor("SELECT factura_linea_id FROM remito_linea WHERE id = 30004"))
+        Dim buscar As New ClsRemito
+        buscar.BuscarRemitos("no", "recibidos", cls.Proveedor.Entidad)
+        Assert.DoesNotContain(30002, buscar.lst_Remito.Select(Function(x) x.id))
+    End Sub
+
     ''' <summary>
     ''' FrmRegistracionProv: a product typed by its code (Enter) and its amount make a line that keeps
     ''' the product, and the totals box follows it.
