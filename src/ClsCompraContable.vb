@@ -472,7 +472,7 @@ Public Class ClsCompraContable
         Dim debe As Decimal = 0
         If concilAzul Is Nothing Then
             If fechaCotizacion = Nothing Then
-                debe = fl.v_montoIvaPeso
+                debe = System.Math.Round(fl.v_montoIvaPeso, 2)
             Else
                 debe = fl.v_montoIvaPesoCotizadoAFecha(fechaCotizacion)
             End If

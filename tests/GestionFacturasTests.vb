@@ -323,7 +323,7 @@ Public Class GestionFacturasTests
         Dim p = reg.Factura.proceso_id
         Assert.Equal(21D, Valor("SELECT iva FROM factura_linea WHERE factura_id = @f", "@f", reg.Factura.id))
         Assert.Equal(500D, Valor("SELECT SUM(haber) FROM libro_diario WHERE proceso_id = @p", "@p", p))
-        Assert.Equal(500D, Math.Round(Valor("SELECT SUM(debe) FROM libro_diario WHERE proceso_id = @p", "@p", p), 1))
+        Assert.Equal(500D, Valor("SELECT SUM(debe) FROM libro_diario WHERE proceso_id = @p", "@p", p))
         Assert.Equal("0004-00000555", CStr(EntidadBase.Escalar("SELECT comprobante FROM proceso WHERE id = @p", ClsVariablesSesion.Instancia.getConn, Nothing, "@p", p)))
     End Sub
 
