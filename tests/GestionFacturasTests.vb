@@ -102,6 +102,24 @@ Public Class GestionFacturasTests
         Assert.Equal(1D, Valor("SELECT COUNT(*) FROM factura_linea_remito_linea x JOIN factura_linea l ON l.id = x.factura_linea_id WHERE l.factura_id = @f AND x.remito_linea_id = 30007", "@f", id))
     End Sub
 
+    ' FrmRegistracionProv_2015's Buscar Remito on 0003-00030002 (3 x MARTILLO, line 30004): the saved line
+    ' is tied to the remito line, and Buscar Remito no longer offers the remito.
+    <Fact>
+    Public Sub RegistracionConRemito_LigaLaLineaAlRemitoQueNoSeOfreceMas()
+        Dim cls = Nuevo(1, "COMPRA", "0004-00000777", 0)
+        Dim r As New remito
+        r.FillByremito(30002, ClsVariablesSesion.Instancia.getConn)
+        cls.lstRemitos.Add(r)
+        cls.CargarRemitoEnFactura(False)
+        Guardar(cls)
+        Dim fl = cls.Factura.lst_FacturaLinea.Single.id
+        Assert.Equal(3D, Valor("SELECT cantidad FROM factura_linea_remito_linea WHERE factura_linea_id = @fl AND remito_linea_id = 30004", "@fl", fl))
+        Assert.Equal(CDec(fl), Valor("SELECT factura_linea_id FROM remito_linea WHERE id = 30004"))
+        Dim buscar As New ClsRemito
+        buscar.BuscarRemitos("no", "recibidos", cls.Proveedor.Entidad)
+        Assert.DoesNotContain(30002, buscar.lst_Remito.Select(Function(x) x.id))
+    End Sub
+
     ''' <summary>
     ''' FrmRegistracionProv: a product typed by its code (Enter) and its amount make a line that keeps
     ''' the product, and the totals box follows it.
@@ -305,7 +323,7 @@ Public Class GestionFacturasTests
         Dim p = reg.Factura.proceso_id
         Assert.Equal(21D, Valor("SELECT iva FROM factura_linea WHERE factura_id = @f", "@f", reg.Factura.id))
         Assert.Equal(500D, Valor("SELECT SUM(haber) FROM libro_diario WHERE proceso_id = @p", "@p", p))
-        Assert.Equal(500D, Math.Round(Valor("SELECT SUM(debe) FROM libro_diario WHERE proceso_id = @p", "@p", p), 1))
+        Assert.Equal(500D, Valor("SELECT SUM(debe) FROM libro_diario WHERE proceso_id = @p", "@p", p))
         Assert.Equal("0004-00000555", CStr(EntidadBase.Escalar("SELECT comprobante FROM proceso WHERE id = @p", ClsVariablesSesion.Instancia.getConn, Nothing, "@p", p)))
     End Sub
 
