@@ -293,6 +293,12 @@ INSERT INTO usuario (id, nombre, apellido, login, clave, rol_id, sucursal_id) VA
 INSERT INTO usuario_sucursal (id, usuario_id, sucursal_id) VALUES (20901, 20901, 3);
 -- == end facturas ==
 
+-- == extras ==
+-- The currencies an invoice's extra (FrmFacturaExtra) may be in: the dollar. Its debt posts against
+-- MONEDA EXTRANJERA and the dollar supplier account 21100002.
+INSERT INTO material (id, descripcion, moneda_id) VALUES (1, 'DOLAR', 2);
+-- == end extras ==
+
 -- == notas y gestion de facturas ==
 -- == end notas y gestion de facturas ==
 

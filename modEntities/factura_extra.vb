@@ -17,6 +17,13 @@ Public Class factura_extra
         End Set
     End Property
 
+    ''' <summary>The currency's name, as the extras grid shows it.</summary>
+    Public ReadOnly Property v_Moneda As String
+        Get
+            Return If(Moneda.nombre, "")
+        End Get
+    End Property
+
     ''' <summary>The amount in pesos at the current rate.</summary>
     Public ReadOnly Property v_ImportePeso As Decimal
         Get

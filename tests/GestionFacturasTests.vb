@@ -148,6 +148,42 @@ Public Class GestionFacturasTests
         Assert.Equal("EN CARTERA - RECHAZADO|15002", CStr(EntidadBase.Escalar("SELECT CONCAT(e.nombre, '|', m.factura_linea_id) FROM cheque_movimiento m JOIN movimiento_estado e ON e.id = m.movimiento_estado_id WHERE m.cheque_id = 15002", ClsVariablesSesion.Instancia.getConn, Nothing)))
     End Sub
 
+    ''' <summary>
+    ''' FrmRegistracionProv_2015 (host menu), supplier 1: a line of 1000 and an extra of 500 in the
+    ''' currency FrmFacturaExtra offers (the dollar). The extras grid names it; Aceptar saves the extra
+    ''' and its dollar debt on the dollar supplier account, each currency's entry balanced.
+    ''' </summary>
+    <Fact>
+    Public Sub Registracion2015_ExtraEnDolares_GuardadoConAsientoBalanceado()
+        Dim prv As New proveedor
+        prv.FillByproveedor(1, ClsVariablesSesion.Instancia.getConn)
+        Dim mensajes As New List(Of String)
+        Dim dialogo = Sub(d As Windows.Forms.Form)
+                          If TypeOf d Is FrmFacturaLineaPrecio OrElse TypeOf d Is FrmFacturaExtra Then
+                              Campo(d, "txtImporte").Text = If(TypeOf d Is FrmFacturaExtra, "500", "1000")
+                              Campo(d, "btnAceptar").PerformClick()
+                          Else
+                              mensajes.Add(d.Text)
+                              d.Close()
+                          End If
+                      End Sub
+        Using f As New FrmRegistracionProv_2015(prv, "COMPRA")
+            f.Show()
+            Campo(f, "txtDescProd").Text = "MARTILLO CARPINTERO 500G"
+            ConDialogos(AddressOf CType(Campo(f, "btnAgregarLinea"), Windows.Forms.Button).PerformClick, dialogo)
+            ConDialogos(AddressOf CType(Campo(f, "btnAgregarExtra"), Windows.Forms.ToolStripMenuItem).PerformClick, dialogo)
+            Assert.Equal("DOLAR", Campo(f, "dgvFacturaExtra").Rows(0).Cells("colExtraMoneda").FormattedValue)
+            Campo(f, "txtComprobante1").Text = "0004"
+            Campo(f, "txtComprobante2").Text = "00000777"
+            ConDialogos(AddressOf CType(Campo(f, "btnAceptar"), Windows.Forms.Button).PerformClick, dialogo)
+        End Using
+        Assert.Empty(mensajes)
+        Dim p = Valor("SELECT proceso_id FROM factura WHERE nro_factura = '0004-00000777' AND entidad_id = 1001")
+        Assert.Equal(500D, Valor("SELECT x.importe FROM factura_extra x JOIN factura f ON f.id = x.factura_id WHERE f.proceso_id = @p AND x.moneda_id = 2", "@p", p))
+        Assert.Equal(500D, Valor("SELECT SUM(haber) FROM libro_diario WHERE proceso_id = @p AND cuenta_id = 21100002 AND moneda_id = 2", "@p", p))
+        Assert.Equal(0D, Valor("SELECT COUNT(*) FROM (SELECT moneda_id FROM libro_diario WHERE proceso_id = @p GROUP BY moneda_id HAVING ROUND(SUM(debe - haber), 2) <> 0) x", "@p", p))
+    End Sub
+
     ' ---- FrmFacturasCompra: the management screen finds it by number and dates, cancels and deletes it ----
 
     <Fact>
