@@ -12,7 +12,7 @@ Public Class DlgCheque
     Public Sub New(proveedor As proveedor, lstExcluir As List(Of cheque), propios As Boolean, terceros As Boolean, soloRechazados As Boolean, sesion As ClsVariablesSesion, multiple As Boolean)
         esSelector = True
         seleccionMultiple = multiple
-        Dim lst = EntidadBase.Listar(Of cheque)("SELECT c.* FROM cheque c WHERE (SELECT m.entidad_id FROM cheque_movimiento m WHERE m.cheque_id = c.id ORDER BY m.fechahora DESC, m.id DESC LIMIT 1) = @ent ORDER BY c.vencimiento, c.nro_cheque",
+        Dim lst = EntidadBase.Listar(Of cheque)("SELECT c.* FROM cheque c WHERE (SELECT IF(e.efecto = 'INGRESO', 0, m.entidad_id) FROM cheque_movimiento m LEFT JOIN movimiento_estado e ON e.id = m.movimiento_estado_id WHERE m.cheque_id = c.id ORDER BY m.fechahora DESC, m.id DESC LIMIT 1) = @ent ORDER BY c.vencimiento, c.nro_cheque",
                                                 sesion.getConn, "@ent", proveedor.entidad_id)
         If soloRechazados Then lst = lst.FindAll(Function(c) c.vRechazado)
         Excluir(lst, lstExcluir)

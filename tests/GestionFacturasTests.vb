@@ -144,6 +144,14 @@ Public Class GestionFacturasTests
                             End If
                         End Sub)
             Assert.Empty(mensajes)
+            ' Back in the portfolio, it is not offered to return again.
+            Dim filas = -1
+            ConDialogos(AddressOf CType(Campo(f, "btnDevolverCheques"), Windows.Forms.ToolStripMenuItem).PerformClick,
+                        Sub(d)
+                            filas = CType(Campo(d, "dgvFilas"), Windows.Forms.DataGridView).RowCount
+                            d.Close()
+                        End Sub)
+            Assert.Equal(0, filas)
         End Using
         Assert.Equal("EN CARTERA - RECHAZADO|15002", CStr(EntidadBase.Escalar("SELECT CONCAT(e.nombre, '|', m.factura_linea_id) FROM cheque_movimiento m JOIN movimiento_estado e ON e.id = m.movimiento_estado_id WHERE m.cheque_id = 15002", ClsVariablesSesion.Instancia.getConn, Nothing)))
     End Sub
