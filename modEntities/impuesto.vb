@@ -31,6 +31,13 @@ Public Class impuesto
         End Get
     End Property
 
+    ''' <summary>The tax's name followed by its tipo (CREDITO or DEBITO), as the surcharge concepts list it.</summary>
+    Public ReadOnly Property v_nombreTipo As String
+        Get
+            Return v_nombre & " " & tipo
+        End Get
+    End Property
+
     Private _Cuenta As cuenta
     Public Property Cuenta As cuenta
         Get

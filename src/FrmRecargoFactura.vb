@@ -24,8 +24,8 @@ Public Class FrmRecargoFactura
     Private Sub FrmRecargoFactura_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ClsEstilo.AplicarEstilo(Me, ClsVariablesSesion.Instancia)
         dgvImpuestos.AutoGenerateColumns = False
-        dgvImpuestos.DataSource = bgsImpuestos
         bgsImpuestos.DataSource = Cls.Factura.lst_FacturaImpuesto
+        dgvImpuestos.DataSource = bgsImpuestos ' after the list is set: Mono binds the columns only when the source has it
 
         With cbxImpuesto
             .ValueMember = "id"
@@ -59,9 +59,10 @@ Public Class FrmRecargoFactura
                 .importe = txtImporte.Text
             End With
             Cls.Factura.lst_FacturaImpuesto.Add(Cls.FacturaImpuesto)
-            ' The list raises no change events, so the grid is refreshed by hand. This also fires
-            ' DataBindingComplete, which updates the combo and the total.
+            ' The list raises no change events, so the grid is refreshed by hand; DataBindingComplete
+            ' updates the combo and the total.
             bgsImpuestos.ResetBindings(False)
+            dgvImpuestos_DataBindingComplete(dgvImpuestos, Nothing) ' Mono raises none when the source's list changes
         End If
     End Sub
     Private Sub dgvImpuestos_DataBindingComplete(sender As Object, e As DataGridViewBindingCompleteEventArgs) Handles dgvImpuestos.DataBindingComplete
@@ -119,6 +120,7 @@ Public Class FrmRecargoFactura
     Private Sub btnQuitar_Click(sender As Object, e As EventArgs) Handles btnQuitar.Click
         Cls.Factura.lst_FacturaImpuesto.Remove(Cls.FacturaImpuesto)
         bgsImpuestos.ResetBindings(False)
+        dgvImpuestos_DataBindingComplete(dgvImpuestos, Nothing)
     End Sub
 
     Private Sub cbxImpuesto_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbxImpuesto.SelectedIndexChanged

@@ -113,6 +113,24 @@ Public Class FacturasTests
         Assert.Equal(722000D, Cuenta("SELECT SUM(haber) FROM libro_diario WHERE proceso_id = @p AND cuenta_id = 21100001", "@p", p))
     End Sub
 
+    ''' <summary>
+    ''' FrmRecargoFactura names its concepts with their tipo and starts on the configured one
+    ''' (RECARGO); a surcharge added leaves the concepts and counts in the total.
+    ''' </summary>
+    <Fact>
+    Public Sub RecargoFactura_ConceptosConSuTipo_ElAgregadoSumaAlTotal()
+        Using f As New FrmRecargoFactura(ClsVariablesSesion.Instancia)
+            f.Show()
+            Dim cbx = CType(f.Controls.Find("cbxImpuesto", True)(0), System.Windows.Forms.ComboBox)
+            Assert.Equal("RECARGO CREDITO", cbx.Text)
+            f.Controls.Find("txtImporte", True)(0).Text = "150"
+            CType(f.Controls.Find("btnAgregar", True)(0), System.Windows.Forms.Button).PerformClick()
+            Assert.Equal(150D, CDec(CType(f.Controls.Find("dgvImpuestos", True)(0), System.Windows.Forms.DataGridView).Rows(0).Cells(0).Value))
+            Assert.DoesNotContain("RECARGO CREDITO", cbx.Items.Cast(Of Object).Select(Function(i) cbx.GetItemText(i)))
+            Assert.Equal("Recargo: " & 150D.ToString("C"), f.Controls.Find("gbxImpuestos", True)(0).Text)
+        End Using
+    End Sub
+
     ''' <summary>The AI import of a PDF (tests/data/facturas), as the screen calls it: header, both lines and the total.</summary>
     <Fact>
     Public Sub ImportarFacturaIA_LeeCabeceraLineasYTotalDelPdf()
