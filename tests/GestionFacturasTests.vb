@@ -200,11 +200,11 @@ Public Class GestionFacturasTests
             ConDialogos(AddressOf CType(Campo(f, "btnAgregarExtra"), Windows.Forms.ToolStripMenuItem).PerformClick, dialogo)
             Assert.Equal("DOLAR", Campo(f, "dgvFacturaExtra").Rows(0).Cells("colExtraMoneda").FormattedValue)
             Campo(f, "txtComprobante1").Text = "0004"
-            Campo(f, "txtComprobante2").Text = "00000777"
+            Campo(f, "txtComprobante2").Text = "00000778"
             ConDialogos(AddressOf CType(Campo(f, "btnAceptar"), Windows.Forms.Button).PerformClick, dialogo)
         End Using
         Assert.Empty(mensajes)
-        Dim p = Valor("SELECT proceso_id FROM factura WHERE nro_factura = '0004-00000777' AND entidad_id = 1001")
+        Dim p = Valor("SELECT proceso_id FROM factura WHERE nro_factura = '0004-00000778' AND entidad_id = 1001")
         Assert.Equal(500D, Valor("SELECT x.importe FROM factura_extra x JOIN factura f ON f.id = x.factura_id WHERE f.proceso_id = @p AND x.moneda_id = 2", "@p", p))
         Assert.Equal(500D, Valor("SELECT SUM(haber) FROM libro_diario WHERE proceso_id = @p AND cuenta_id = 21100002 AND moneda_id = 2", "@p", p))
         Assert.Equal(0D, Valor("SELECT COUNT(*) FROM (SELECT moneda_id FROM libro_diario WHERE proceso_id = @p GROUP BY moneda_id HAVING ROUND(SUM(debe - haber), 2) <> 0) x", "@p", p))
