@@ -210,6 +210,25 @@ Public Class GestionFacturasTests
         Assert.Equal(0D, Valor("SELECT COUNT(*) FROM (SELECT moneda_id FROM libro_diario WHERE proceso_id = @p GROUP BY moneda_id HAVING ROUND(SUM(debe - haber), 2) <> 0) x", "@p", p))
     End Sub
 
+    ''' <summary>FrmRegistracionProv_2015 on a test invoice (types as plain letters): a concept, its amount given in the price dialog, goes in as a line without VAT.</summary>
+    <Fact>
+    Public Sub Registracion2015_Prueba_ConceptoSinIva()
+        Dim prv As New proveedor
+        prv.FillByproveedor(1, ClsVariablesSesion.Instancia.getConn)
+        Using f As New FrmRegistracionProv_2015(prv, "COMPRA", Nothing, False)
+            f.Show()
+            Campo(f, "tbcLineas").SelectedTab = Campo(f, "tbpConcepto")
+            Campo(f, "cbxServicio").SelectedIndex = 0
+            ConDialogos(AddressOf CType(Campo(f, "btnAgregarConcepto"), Windows.Forms.Button).PerformClick,
+                        Sub(d)
+                            Campo(d, "txtImporte").Text = "100"
+                            Campo(d, "btnAceptar").PerformClick()
+                        End Sub)
+            Dim linea = CType(Campo(f, "Cls"), ClsFacturas).Factura.lst_FacturaLinea.Single
+            Assert.Equal({1D, 0D}, {linea.cantidad, linea.iva})
+        End Using
+    End Sub
+
     ' ---- FrmFacturasCompra: the management screen finds it by number and dates, cancels and deletes it ----
 
     <Fact>
