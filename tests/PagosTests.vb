@@ -113,30 +113,40 @@ Public Class PagosTests
         Assert.Equal("TRF-0100", cls.lst_PagoProv.Single.Pago_prov_cuenta.nro_referencia)
     End Sub
 
+    ''' <summary>
+    ''' Clicks the screen's buttons in turn: DlgPagoProveedor gets the cash amount and Aceptar; each
+    ''' message is kept and answered Yes where it asks. Returns the messages.
+    ''' </summary>
+    Private Shared Function PagarEnPantalla(f As Form, importe As String, ParamArray botones() As String) As List(Of String)
+        Dim mensajes As New List(Of String)
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each d In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList
+                                   If TypeOf d Is DlgPagoProveedor Then
+                                       d.Controls.Find("txtImporte", True)(0).Text = importe
+                                       CType(d.Controls.Find("btnAceptar", True)(0), Button).PerformClick()
+                                   Else
+                                       mensajes.Add(CStr(d.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(d)))
+                                       Dim si = d.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text = "Yes")
+                                       If si Is Nothing Then d.Close() Else si.PerformClick()
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        For Each b In botones
+            CType(f.Controls.Find(b, True)(0), Button).PerformClick()
+        Next
+        t.Stop()
+        Return mensajes
+    End Function
+
     ''' <summary>Supplier 21 owes 1,200: a payment of 1,300 is refused with a message and nothing is written.</summary>
     <Fact>
     Public Sub PagosProv_NoConfirmaPagosMayoresQueLaDeuda()
         Dim antes = Numero("SELECT COUNT(*) FROM orden_pago") + Numero("SELECT COUNT(*) FROM libro_diario")
         Using f As New FrmPagosProv(New orden_pago With {.Proveedor = Proveedor(21)})
             f.Show()
-            Dim mensajes As New List(Of String)
-            Dim t As New Timer With {.Interval = 100}
-            AddHandler t.Tick, Sub()
-                                   For Each d In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList
-                                       If TypeOf d Is DlgPagoProveedor Then
-                                           d.Controls.Find("txtImporte", True)(0).Text = "1300"
-                                           CType(d.Controls.Find("btnAceptar", True)(0), Button).PerformClick()
-                                       Else
-                                           mensajes.Add(CStr(d.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(d)))
-                                           Dim si = d.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text = "Yes")
-                                           If si Is Nothing Then d.Close() Else si.PerformClick()
-                                       End If
-                                   Next
-                               End Sub
-            t.Start()
-            CType(f.Controls.Find("btnAgregar", True)(0), Button).PerformClick()
-            CType(f.Controls.Find("btnConfirmar", True)(0), Button).PerformClick()
-            t.Stop()
+            Dim mensajes = PagarEnPantalla(f, "1300", "btnAgregar", "btnConfirmar")
             Assert.Equal({"¿Confirma los pagos?", "Los pagos (" & 1300D.ToString("N2") & ") superan lo pendiente del proveedor (" & 1200D.ToString("N2") & ")."}, mensajes)
         End Using
         Assert.Equal(antes, Numero("SELECT COUNT(*) FROM orden_pago") + Numero("SELECT COUNT(*) FROM libro_diario"))
@@ -202,23 +212,7 @@ Public Class PagosTests
             Assert.Equal(1650D, CDec(monto.Text))
             monto.Text = "150"
             CType(f.Controls.Find("btnSeleccionar", True)(0), Button).PerformClick()
-            Dim mensajes As New List(Of String)
-            Dim t As New Timer With {.Interval = 100}
-            AddHandler t.Tick, Sub()
-                                   For Each d In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList
-                                       If TypeOf d Is DlgPagoProveedor Then
-                                           d.Controls.Find("txtImporte", True)(0).Text = "100"
-                                           CType(d.Controls.Find("btnAceptar", True)(0), Button).PerformClick()
-                                       Else
-                                           mensajes.Add(CStr(d.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(d)))
-                                           d.Close()
-                                       End If
-                                   Next
-                               End Sub
-            t.Start()
-            CType(f.Controls.Find("btnAgregarPago", True)(0), Button).PerformClick()
-            CType(f.Controls.Find("btnConfirmar", True)(0), Button).PerformClick()
-            t.Stop()
+            Dim mensajes = PagarEnPantalla(f, "100", "btnAgregarPago", "btnConfirmar")
             Assert.Equal({"Los pagos (" & 100D.ToString("N2") & ") deben sumar el importe seleccionado (" & 150D.ToString("N2") & ")."}, mensajes)
         End Using
         Assert.Equal(antes, Numero("SELECT COUNT(*) FROM orden_pago"))

@@ -10,6 +10,11 @@ Public Class PreciosTests
     Implements IClassFixture(Of BaseDatos)
 
     Public Sub New(bd As BaseDatos)
+        Sesion()
+    End Sub
+
+    ''' <summary>The session on branch 3 and user 1, as Form1 leaves it.</summary>
+    Private Shared Sub Sesion()
         With ClsVariablesSesion.Instancia
             .Sucursal.FillBysucursal(3, .getConn)
             .Usuario.FillByUsuario(1, .getConn)
@@ -121,11 +126,7 @@ Public Class PreciosTests
         Implements IClassFixture(Of BaseDatos)
 
         Public Sub New(bd As BaseDatos)
-            With ClsVariablesSesion.Instancia
-                .Sucursal.FillBysucursal(3, .getConn)
-                .Usuario.FillByUsuario(1, .getConn)
-                .Empresa.FillByempresa(.Sucursal.empresa_id, .getConn)
-            End With
+            Sesion()
         End Sub
 
         ''' <summary>
