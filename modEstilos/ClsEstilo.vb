@@ -123,21 +123,27 @@ Public Class ClsEstilo
         AddHandler dgv.DataBindingComplete, AddressOf Grilla_DataBindingComplete
     End Sub
 
-    ''' <summary>Per grid: the list (currency manager) whose changes AjustarColumnas follows.</summary>
-    Private Shared ReadOnly ListaDeGrilla As New Runtime.CompilerServices.ConditionalWeakTable(Of DataGridView, CurrencyManager)
+    ''' <summary>Per grid: the list (currency manager) whose changes AjustarColumnas follows, and the handler that follows them.</summary>
+    Private Shared ReadOnly ListaDeGrilla As New Runtime.CompilerServices.ConditionalWeakTable(Of DataGridView, Tuple(Of CurrencyManager, System.ComponentModel.ListChangedEventHandler))
 
     ''' <summary>
     ''' Once bound, the grid's columns take the width of their values, and again on each change of its
     ''' list (rows added, a refill): Mono raises no RowsAdded for bound rows nor DataBindingComplete on a refill.
+    ''' Each binding adds the grid's own list handler anew, so this one is added again after it: the
+    ''' grid's rows are then those of the list.
     ''' </summary>
     Private Shared Sub Grilla_DataBindingComplete(sender As Object, e As DataGridViewBindingCompleteEventArgs)
         Dim dgv = CType(sender, DataGridView)
         Dim cm = TryCast(dgv.BindingContext(dgv.DataSource, dgv.DataMember), CurrencyManager)
-        Dim seguida As CurrencyManager = Nothing
-        If cm IsNot Nothing AndAlso Not (ListaDeGrilla.TryGetValue(dgv, seguida) AndAlso seguida Is cm) Then
+        Dim seguida As Tuple(Of CurrencyManager, System.ComponentModel.ListChangedEventHandler) = Nothing
+        If ListaDeGrilla.TryGetValue(dgv, seguida) Then
+            RemoveHandler seguida.Item1.ListChanged, seguida.Item2
             ListaDeGrilla.Remove(dgv)
-            ListaDeGrilla.Add(dgv, cm)
-            AddHandler cm.ListChanged, Sub(o, a) AjustarColumnas(dgv)
+        End If
+        If cm IsNot Nothing Then
+            Dim manejador As System.ComponentModel.ListChangedEventHandler = Sub(o, a) AjustarColumnas(dgv)
+            AddHandler cm.ListChanged, manejador
+            ListaDeGrilla.Add(dgv, Tuple.Create(cm, manejador))
         End If
         AjustarColumnas(dgv)
     End Sub

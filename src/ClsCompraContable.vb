@@ -292,6 +292,7 @@ Public Class ClsCompraContable
         Else
             AsentarProveedor(M, , Not Factura.v_real)
         End If
+        RedondearAsiento()
 
         libro_diario.AsientoContableTodo(lstDiario, ClsVariablesSesion.Instancia.getConn, ClsVariablesSesion.Instancia.getTrn)
         InsertarMovimientosCheques()
@@ -355,6 +356,7 @@ Public Class ClsCompraContable
         ' just returned.
         If Not soloDevolverLineas Then
             AsentarDeudaReal(M, fechaConfirmacionFactura)
+            RedondearAsiento()
 
             ' ExcluirLibroIva and InsertarMovimientosCheques read the saved entry ids, so they
             ' must run after this save.
@@ -370,6 +372,22 @@ Public Class ClsCompraContable
 
 
 #Region "Funciones auxiliares"
+
+    ''' <summary>
+    ''' Each amount of the entry at 2 decimals (the supplier owes the total as shown); the cents that
+    ''' rounding adds to the difference between the debits and credits of a currency go to its
+    ''' largest debit.
+    ''' </summary>
+    Private Shared Sub RedondearAsiento()
+        Dim diferencia = lstDiario.GroupBy(Function(d) d.moneda_id).ToDictionary(Function(g) g.Key, Function(g) Math.Round(g.Sum(Function(d) d.haber - d.debe), 2))
+        For Each d In lstDiario
+            d.debe = Math.Round(d.debe, 2) : d.haber = Math.Round(d.haber, 2)
+        Next
+        For Each grupo In lstDiario.GroupBy(Function(d) d.moneda_id)
+            Dim resto = grupo.Sum(Function(d) d.haber - d.debe) - diferencia(grupo.Key)
+            If resto <> 0 AndAlso grupo.Any(Function(d) d.debe > 0) Then grupo.OrderByDescending(Function(d) d.debe).First.debe += resto
+        Next
+    End Sub
 
     Private Shared Sub AsentarLinea(ByVal fl As factura_linea, ByVal M As moneda, Optional concilAzul As Nullable(Of Boolean) = Nothing, Optional ByVal fechaCotizacion As Date = Nothing)
         'compras de materiales

@@ -1687,7 +1687,7 @@ Public Class ClsFacturas
                 .HeaderText = IIf(factLinPrecio.conciliado, factLinPrecio.Moneda.nombre, "(" & factLinPrecio.Moneda.nombre & ")")
                 .CellTemplate = grilla.Columns(1).CellTemplate
                 .AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells
-                .DefaultCellStyle = grilla.DefaultCellStyle
+                .DefaultCellStyle = grilla.DefaultCellStyle.Clone()
                 .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
                 grilla.Columns.Add(colImp)
             End With

@@ -16,6 +16,7 @@ Partial Public Class FrmFacturasCompra
     End Property
 
     Public Sub FrmFacturasCompra_Load(sender As Object, e As EventArgs) Handles Me.Load
+        modEstilos.ClsEstilo.AplicarEstilo(Me, ClsVariablesSesion.Instancia)
         dgvFacturas.AutoGenerateColumns = False
         dgvFacturaLinea.AutoGenerateColumns = False
         dgvFacturaImpuesto.AutoGenerateColumns = False

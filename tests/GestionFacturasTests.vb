@@ -83,6 +83,21 @@ Public Class GestionFacturasTests
         Assert.Equal(1030D, Valor("SELECT SUM(haber) FROM libro_diario WHERE proceso_id = @p", "@p", cls.Factura.proceso_id))
     End Sub
 
+    ''' <summary>
+    ''' 7 units for 6655.50 leave a unit price of 950.7857: every amount of the entry is at 2
+    ''' decimals, and it balances with the supplier owing the 6655.50 shown.
+    ''' </summary>
+    <Fact>
+    Public Sub Registrar_PrecioUnitarioConCuatroDecimales_AsientoAlCentavo()
+        Dim cls = Nuevo(1, "COMPRA", "0001-00000124", 6655.5D)
+        cls.Factura.lst_FacturaLinea(0).cantidad = 7
+        Guardar(cls)
+        Dim p = cls.Factura.proceso_id
+        Assert.Equal(6655.5D, Valor("SELECT SUM(haber) FROM libro_diario WHERE proceso_id = @p AND cuenta_id = 21100001", "@p", p))
+        Assert.Equal(0D, Valor("SELECT SUM(debe - haber) FROM libro_diario WHERE proceso_id = @p", "@p", p))
+        Assert.Equal(0D, Valor("SELECT COUNT(*) FROM libro_diario WHERE proceso_id = @p AND (debe <> ROUND(debe, 2) OR haber <> ROUND(haber, 2))", "@p", p))
+    End Sub
+
     ' FrmRemitosProveedor's "Generar Nota de Crédito" on remito 30005 (goods sent back to supplier 1):
     ' FrmRegistracionProv saves a credit note tied to the remito's line.
     <Fact>
@@ -226,6 +241,8 @@ Public Class GestionFacturasTests
                         End Sub)
             Dim linea = CType(Campo(f, "Cls"), ClsFacturas).Factura.lst_FacturaLinea.Single
             Assert.Equal({1D, 0D}, {linea.cantidad, linea.iva})
+            ' The amount column's currency format is its own: the quantity shows as a number.
+            Assert.Equal(1D.ToString(), CType(Campo(f, "dgvLineas"), Windows.Forms.DataGridView).Rows(0).Cells("colCantidad").FormattedValue)
         End Using
     End Sub
 
@@ -318,7 +335,10 @@ Public Class GestionFacturasTests
             Campo(f, "txtNumero").Text = "0003-00001234"
             Campo(f, "btnBuscarFacturas").PerformClick()
             ' Demo invoice 60001: 100 x 121 + 10 x 110.50 and an IIBB perception of 250.
-            Assert.Equal(13455D, CDec(Campo(f, "dgvFacturas").Rows(0).Cells("colTotalFactura").Value))
+            Dim total As Windows.Forms.DataGridViewCell = Campo(f, "dgvFacturas").Rows(0).Cells("colTotalFactura")
+            Assert.Equal(13455D, CDec(total.Value))
+            ' The total shows whole: its column is as wide as its value.
+            Assert.InRange(total.OwningColumn.Width, Windows.Forms.TextRenderer.MeasureText(CStr(total.FormattedValue), total.InheritedStyle.Font).Width, 1000)
             Assert.Equal("CABLE UNIPOLAR 2,5MM", lineas.Rows(1).Cells("colDescripcion").Value)
             Assert.Equal(12100D, CDec(lineas.Rows(0).Cells("colSubTotalNeto").Value))
             lineas.CurrentCell = lineas.Rows(1).Cells("colDescripcion")
@@ -376,7 +396,9 @@ Public Class GestionFacturasTests
 
     <Fact>
     Public Sub ConciliarPrueba_PasaLaFacturaDePruebaAlIvaConAsientoBalanceado()
+        ' 7 units for 500 leave a unit price of 71.4286, so the line comes to 500.0002.
         Dim reg = Nuevo(1, "COMPRA", "2001-00000001", 500, conciliado:=False)
+        reg.Factura.lst_FacturaLinea(0).cantidad = 7
         Guardar(reg)
         Dim cls As New ClsFacturasCompra
         cls.Proveedor = reg.Proveedor
