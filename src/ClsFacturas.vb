@@ -1622,7 +1622,7 @@ Public Class ClsFacturas
                 .CellTemplate = grilla.Columns(0).CellTemplate
                 .DefaultCellStyle.Format = "{N2}"
                 .AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells
-                .DefaultCellStyle = grilla.DefaultCellStyle
+                .DefaultCellStyle = grilla.DefaultCellStyle.Clone()
                 .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
                 ' A new grid column goes just before colFacLinRemito when that column exists.
                 If grilla.Columns(colImp.Name) Is Nothing Then

@@ -246,6 +246,28 @@ Public Class GestionFacturasTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Form1's FacturaCompra opens supplier 1's invoice 0001-00010001 (10 screws): with a concept
+    ''' added, the amount columns' currency format stays their own and the quantities show as numbers.
+    ''' </summary>
+    <Fact>
+    Public Sub FrmFacturaCompra_ConceptoAgregado_CantidadesComoNumeros()
+        Dim prv As New proveedor
+        prv.FillByproveedor(1, ClsVariablesSesion.Instancia.getConn)
+        Using f As New FrmFacturaCompra(ClsVariablesSesion.Instancia, factura.FillList(ClsVariablesSesion.Instancia.getConn).Find(Function(x) x.tipo_factura = "COMPRA"), prv)
+            f.Show()
+            Campo(f, "tbcLineas").SelectedTab = Campo(f, "tbpConcepto")
+            Campo(f, "cbxServicio").SelectedIndex = 0
+            ConDialogos(AddressOf CType(Campo(f, "btnAgregarConcepto"), Windows.Forms.Button).PerformClick,
+                        Sub(d)
+                            Campo(d, "txtImporte").Text = "100"
+                            Campo(d, "btnAceptar").PerformClick()
+                        End Sub)
+            Dim dgv = CType(Campo(f, "dgvLineas"), Windows.Forms.DataGridView)
+            Assert.Equal({10D.ToString(), 1D.ToString()}, {dgv.Rows(0).Cells("colCantidad").FormattedValue, dgv.Rows(1).Cells("colCantidad").FormattedValue})
+        End Using
+    End Sub
+
     ' ---- FrmFacturasCompra: the management screen finds it by number and dates, cancels and deletes it ----
 
     <Fact>
