@@ -363,7 +363,8 @@ INSERT INTO remito_linea (id, remito_id, producto_id, producto_stk_id, servicio_
 -- Supplier 991 owes two invoices (1000 and 800) and has a credit note of 150 and an advance of 200;
 -- supplier 21 owes two invoices (500, and 700 on a non-fiscal X invoice, not conciliado); supplier 1 owes one of 1200. Each voucher is a
 -- process with its balanced journal entry (purchases 62200001 against the supplier's own account
--- 211xxxxx under the parent 21100000).
+-- 211xxxxx under the parent 21100000) and the line of its amount, without VAT as the entry posts it
+-- all to purchases (the credit note's negative, as credit notes are stored).
 INSERT INTO proceso (id, tipo, comprobante, fechahora, fecha_operacion, observacion, sucursal_id, usuario_id) VALUES
  (40001, 'FACTURA COMPRA', 'FC A 0001-00004001', '2026-11-10 10:00:00', '2026-11-10 10:00:00', '', 3, 1),
  (40002, 'FACTURA COMPRA', 'FC A 0001-00004002', '2026-11-20 10:00:00', '2026-11-20 10:00:00', '', 3, 1),
@@ -379,6 +380,13 @@ INSERT INTO factura (id, nro_factura, fecha, vencimiento, tipo, tipo_factura, co
  (40004, '0002-00000701', '2026-11-05', '2026-11-25', 'B', 'COMPRA', 1, 1021, 40004, 3, 1, 0),
  (40005, '0002-00000702', '2026-11-18', '2026-12-08', 'X', 'COMPRA', 0, 1021, 40005, 3, 1, 0),
  (40006, '0003-00001201', '2026-11-12', '2026-12-02', 'A', 'COMPRA', 1, 1001, 40006, 3, 1, 0);
+INSERT INTO factura_linea (id, factura_id, cantidad, cod_bar, descripcion, nro_remito, precio, bonificacion, iva, suntuario, vencimiento, producto_id, producto_stk_id, servicio_id, gasto_tipo_id, orden_id, trabajo_precio_id, moneda_id, entidad_id, sucursal_id, adicionales) VALUES
+ (40001, 40001, 1, '', 'MERCADERIAS VARIAS', '', 1000, 0, 0, 0, '2026-11-30', 0, 0, 0, 0, 0, 0, 1, 0, 3, ''),
+ (40002, 40002, 1, '', 'MERCADERIAS VARIAS', '', 800, 0, 0, 0, '2026-12-10', 0, 0, 0, 0, 0, 0, 1, 0, 3, ''),
+ (40003, 40003, 1, '', 'DEVOLUCION DE MERCADERIAS', '', -150, 0, 0, 0, '2026-11-25', 0, 0, 0, 0, 0, 0, 1, 0, 3, ''),
+ (40004, 40004, 1, '', 'MERCADERIAS VARIAS', '', 500, 0, 0, 0, '2026-11-25', 0, 0, 0, 0, 0, 0, 1, 0, 3, ''),
+ (40005, 40005, 1, '', 'MERCADERIAS VARIAS', '', 700, 0, 0, 0, '2026-12-08', 0, 0, 0, 0, 0, 0, 1, 0, 3, ''),
+ (40006, 40006, 1, '', 'MERCADERIAS VARIAS', '', 1200, 0, 0, 0, '2026-12-02', 0, 0, 0, 0, 0, 0, 1, 0, 3, '');
 INSERT INTO libro_diario (id, fechahora, vencimiento, cuenta_id, debe, haber, conciliado, reg_real, proceso_id, entidad_id, moneda_id, sucursal_id, comprobante, cuota, cuotas, corte, adicional) VALUES
  (40001, '2026-11-10 10:00:00', '2026-11-30', 62200001, 1000, 0, 1, 1, 40001, 1991, 1, 3, 'FC A 0001-00004001', 0, 0, 0, ''),
  (40002, '2026-11-10 10:00:00', '2026-11-30', 21100991, 0, 1000, 1, 1, 40001, 1991, 1, 3, 'FC A 0001-00004001', 0, 0, 0, ''),

@@ -254,6 +254,22 @@ Public Class GestionFacturasTests
         Assert.Equal(0D, Valor("SELECT COUNT(*) FROM libro_diario WHERE proceso_id = @p", "@p", reg.Factura.proceso_id))
     End Sub
 
+    ' The demo vouchers of the payment screens (suppliers 1, 21 and 991, November): the management
+    ' screen's total of each is what its entry owes the supplier (the credit note's negative).
+    <Fact>
+    Public Sub Gestion_TotalDeLosComprobantesDePagosEsLoQueAdeudaSuAsiento()
+        Dim cls As New ClsFacturasCompra, n = 0
+        For Each prv In {1, 21, 991}
+            cls.Proveedor.FillByproveedor(prv, ClsVariablesSesion.Instancia.getConn)
+            cls.CargarlstFacturasCompra(#11/1/2026#, #11/30/2026#, 3)
+            For Each f In cls.lstFacturasCompra.Where(Function(x) x.id >= 40001 AndAlso x.id <= 40006)
+                Assert.Equal(Valor("SELECT SUM(haber - debe) FROM libro_diario WHERE proceso_id = @p AND cuenta_id LIKE '211%'", "@p", f.proceso_id), f.v_TotalFactura)
+                n += 1
+            Next
+        Next
+        Assert.Equal(6, n)
+    End Sub
+
     ' Invoice 0007-00020901 of supplier 3: 50 of product 1 (20 received with its remito 0003-00000501)
     ' and 2 of product 2 (remito 0003-00000502). "Generar Remito Ingr." offers the numbers still open
     ' and, for TODOS, hands the remito the quantities still pending.
