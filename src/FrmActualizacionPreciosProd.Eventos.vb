@@ -68,7 +68,8 @@ Partial Public Class FrmActualizacionPreciosProd
 
     ''' <summary>
     ''' Applies the operation to the selected products in the list shown and in the other lists
-    ''' checked, and shows the new prices.
+    ''' checked, and shows the new prices. The selected products are read again first, so each
+    ''' press starts from their stored prices.
     ''' </summary>
     Private Sub tsbCalcular_Click(sender As Object, e As EventArgs) Handles tsbCalcular.Click
         If dgvProductos.SelectedRows.Count = 0 Then
@@ -77,6 +78,7 @@ Partial Public Class FrmActualizacionPreciosProd
         End If
         ErrorProvider2.Clear()
         lstProdSinComponente = New List(Of producto)
+        Cls.FindProductos(idListaPrecio:=CInt(cbxListaPrecio.SelectedValue), lstProductosActualizados:=ProductosSeleccionados())
         ComponentesDeOtrasListas(rbtnProducoCalculo.Checked)
         ReCalcular(CInt(cbxListaPrecio.SelectedValue))
         If ErrorProvider2.GetError(cbxOperacion) <> "" Then Exit Sub

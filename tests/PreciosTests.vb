@@ -130,6 +130,26 @@ Public Class PreciosTests
         End Sub
 
         ''' <summary>
+        ''' Searches ALIMENTOS, ticks LISTA MAYORISTA, selects the products given, presses Calcular the times given
+        ''' and Actualizar, answering Yes.
+        ''' </summary>
+        Private Shared Sub Aplicar(f As FrmActualizacionPreciosProd, operacion As String, tipo As Integer, valor As String, ids As Integer(), Optional calculos As Integer = 1)
+            Dim c = Function(n As String) f.GetType.GetProperty(n, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(f)
+            CType(c("btnBuscar"), Button).PerformClick()
+            CType(c("cbxOperacion"), ComboBox).SelectedItem = operacion
+            CType(c("cbxTipoCalculo"), ComboBox).SelectedValue = tipo
+            CType(c("txtImporte"), TextBox).Text = valor
+            CType(c("chklListasPrecio"), CheckedListBox).SetItemChecked(0, True)
+            For Each r As DataGridViewRow In CType(c("dgvProductos"), DataGridView).Rows
+                r.Selected = ids.Contains(CInt(r.Cells("producto_id").Value))
+            Next
+            For i = 1 To calculos
+                Confirmando(Sub() CType(c("tsbCalcular"), ToolStripButton).PerformClick())
+            Next
+            Confirmando(Sub() CType(c("tsbActualizar"), ToolStripSplitButton).PerformButtonClick())
+        End Sub
+
+        ''' <summary>
         ''' DISMINUIR Costo bruto 20 % on SAL and VINAGRE (none in MAYORISTA) cuts SAL's 200 once and keeps
         ''' VINAGRE's fixed 800; INCREMENTAR Utilidad 10 on GIRASOL takes its 25 to 35 and gives MAYORISTA its own.
         ''' </summary>
@@ -137,25 +157,22 @@ Public Class PreciosTests
         Public Sub ActualizarPrecios_CadaListaUnaVezConSusComponentes()
             Using f As New FrmActualizacionPreciosProd
                 f.Show()
-                Dim c = Function(n As String) f.GetType.GetProperty(n, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(f)
-                Dim aplicar = Sub(operacion As String, tipo As Integer, valor As String, ids As Integer())
-                                  CType(c("btnBuscar"), Button).PerformClick()
-                                  CType(c("cbxOperacion"), ComboBox).SelectedItem = operacion
-                                  CType(c("cbxTipoCalculo"), ComboBox).SelectedValue = tipo
-                                  CType(c("txtImporte"), TextBox).Text = valor
-                                  CType(c("chklListasPrecio"), CheckedListBox).SetItemChecked(0, True)
-                                  For Each r As DataGridViewRow In CType(c("dgvProductos"), DataGridView).Rows
-                                      r.Selected = ids.Contains(CInt(r.Cells("producto_id").Value))
-                                  Next
-                                  Confirmando(Sub() CType(c("tsbCalcular"), ToolStripButton).PerformClick())
-                                  Confirmando(Sub() CType(c("tsbActualizar"), ToolStripSplitButton).PerformButtonClick())
-                              End Sub
-                aplicar("DISMINUIR", 1, "20", {50003, 50002})
-                aplicar("INCREMENTAR", 5, "10", {50004})
+                Aplicar(f, "DISMINUIR", 1, "20", {50003, 50002})
+                Aplicar(f, "INCREMENTAR", 5, "10", {50004})
             End Using
             Assert.Equal({160D, 160D, 50D, 40D}, {Importe(50003, 1, 1), Importe(50003, 1, 50002), Importe(50003, 5, 1), Importe(50003, 5, 50002)})
             Assert.Equal(800D, Importe(50002, 6, 1))
             Assert.Equal({35D, 10D}, {Importe(50004, 5, 1), Importe(50004, 5, 50002)})
+        End Sub
+
+        ''' <summary>Calcular pressed again starts from the stored prices: OLIVA's Utilidad 30 and 15 each take 10 once.</summary>
+        <Fact>
+        Public Sub ActualizarPrecios_CalcularDosVecesAplicaUnaVez()
+            Using f As New FrmActualizacionPreciosProd
+                f.Show()
+                Aplicar(f, "INCREMENTAR", 5, "10", {50001}, 2)
+            End Using
+            Assert.Equal({40D, 25D}, {Importe(50001, 5, 1), Importe(50001, 5, 50002)})
         End Sub
     End Class
 
