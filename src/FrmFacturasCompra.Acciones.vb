@@ -179,13 +179,15 @@ Partial Public Class FrmFacturasCompra
         If Not ClsPermisos.EstaAutorizadoPara(ClsVariablesSesion.Instancia.Usuario, "ACTUALIZAR COSTOS DESDE FACTURA COMPRA", True) Then Return
         ClsFactCompraCantidad.Factura = Cls.Factura
         Dim monedaId = If(Cls.Factura.vMonedaCargaIdAdic > 0, Cls.Factura.vMonedaCargaIdAdic, 1)
+        For Each fl In Cls.Factura.lst_FacturaLinea.FindAll(Function(x) x.producto_id > 0 AndAlso x.vCostoBrutoAct = 0)
+            fl.vCostoBrutoAct = Math.Round(fl.precio / (1 + fl.iva / 100), CantDecimalesAMostrar)
+        Next
         ' The products to update, and what to update in them, are chosen in DlgProductosDetalle.
         Using dlg As New DlgProductosDetalle(ClsFactCompraCantidad, ClsEnumerados.Instancia.lst_Moneda.Find(Function(m) m.id = monedaId))
             If dlg.ShowDialog(Me) <> DialogResult.OK Then Return
         End Using
         EnTransaccion(Sub()
                           For Each fl In Cls.Factura.lst_FacturaLinea.FindAll(Function(x) x.producto_id > 0 AndAlso x.vSeleccionadoAct)
-                              If fl.vCostoBrutoAct = 0 Then fl.vCostoBrutoAct = Math.Round(fl.precio / (1 + fl.iva / 100), CantDecimalesAMostrar)
                               ClsFactCompraCantidad.ActualizarComponentesCosto(fl, monedaId)
                           Next
                       End Sub, "No se pudieron actualizar los costos.")

@@ -328,6 +328,26 @@ Public Class GestionFacturasTests
         End Using
     End Sub
 
+    ' "Actualizar costos" on invoice 0003-00050001 of supplier 21 (1210 and 605 with VAT 21): DlgProductosDetalle
+    ' opens with each line's new cost, its price net of VAT.
+    <Fact>
+    Public Sub ActualizarCostos_ElDialogoMuestraLosCostosNuevos()
+        Dim prv As New proveedor
+        prv.FillByproveedor(21, ClsVariablesSesion.Instancia.getConn)
+        Using f As New FrmFacturasCompra(prv, ClsVariablesSesion.Instancia)
+            f.Show()
+            Campo(f, "txtNumero").Text = "0003-00050001"
+            Campo(f, "btnBuscarFacturas").PerformClick()
+            Dim costos As New List(Of Decimal)
+            ConDialogos(AddressOf CType(Campo(f, "btnActCostosProd"), Windows.Forms.ToolStripMenuItem).PerformClick,
+                        Sub(d)
+                            costos = CType(Campo(d, "dgvProductos"), Windows.Forms.DataGridView).Rows.Cast(Of Windows.Forms.DataGridViewRow).Select(Function(r) CDec(r.Cells("colCostoBrutoAct").Value)).ToList
+                            d.DialogResult = Windows.Forms.DialogResult.Cancel
+                        End Sub)
+            Assert.Equal({1000D, 500D}, costos)
+        End Using
+    End Sub
+
     ' ---- FrmNotaCredDebProv: a credit note (amounts negative) reverses the supplier's debt ----
 
     <Fact>
