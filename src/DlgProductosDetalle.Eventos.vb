@@ -22,6 +22,10 @@ Partial Public Class DlgProductosDetalle
     ''' </summary>
     Public Sub New(cls As ClsFacturaCompraCantidad, monedaCarga As modEntities.moneda)
         InitializeComponent()
+        ' The buttons take the form's dark grey: the system's style gives them text that reads on it (the grid keeps its own look).
+        For Each b In {btnAceptar, btnCancelar, btnAplicarActualizar, btnAplicarTipoPrecio, btnAplicarTipoProdCalculo}
+            modEstilos.ClsEstilo.AplicarEstilo(b, ClsVariablesSesion.Instancia)
+        Next
         Me.Cls = cls
         moneda = monedaCarga
         Dim lpDefecto = cfg_Configuracion.Param_LISTA_PRECIO_DEFECTO

@@ -199,6 +199,17 @@ Public Class PreciosTests
         End Using
     End Sub
 
+    ''' <summary>DlgProductosDetalle's buttons show their text in a colour that reads on the form's dark grey.</summary>
+    <Fact>
+    Public Sub ProductosDetalle_BotonesLegibles()
+        Using dlg As New DlgProductosDetalle(New ClsFacturaCompraCantidad, ClsEnumerados.Instancia.lst_Moneda.First)
+            For Each n In {"btnAceptar", "btnCancelar", "btnAplicarActualizar", "btnAplicarTipoPrecio", "btnAplicarTipoProdCalculo"}
+                Dim b = dlg.Controls.Find(n, True)(0)
+                Assert.True(Math.Abs(b.ForeColor.GetBrightness - b.BackColor.GetBrightness) > 0.3, n)
+            Next
+        End Using
+    End Sub
+
     ' ---- FrmProductosComprados and ClsImportar: products bought, prices from a spreadsheet ----
 
     <Fact>
