@@ -82,11 +82,11 @@ Partial Public Class DlgProductosDetalle
         CallByName(fila.DataBoundItem, propiedad, CallType.Let, valor)
     End Sub
 
-    ''' <summary>A row changed when any current value differs from the previous one.</summary>
+    ''' <summary>A row changed when any current value differs from the previous one (as values: 1000 and 1000.000000 are equal).</summary>
     Private Shared Function TieneCambios(fila As DataGridViewRow) As Boolean
         For Each par In {({"vCostoBrutoAct", "vCostoBrutoAnt"}), ({"vPrecioVtaAct", "vPrecioAnt"}), ({"vFletePorcAct", "vFletePorcAnt"}),
                          ({"vFleteImpAct", "vFleteImpAnt"}), ({"vIvaActStr", "v_ivaAntString"}), ({"vTipoPrecioAct", "vTipoPrecioAnt"})}
-            If CStr(Leer(fila, par(0))) <> CStr(Leer(fila, par(1))) Then Return True
+            If Not Equals(Leer(fila, par(0)), Leer(fila, par(1))) Then Return True
         Next
         Return False
     End Function

@@ -329,7 +329,7 @@ Public Class GestionFacturasTests
     End Sub
 
     ' "Actualizar costos" on invoice 0003-00050001 of supplier 21 (1210 and 605 with VAT 21): DlgProductosDetalle
-    ' opens with each line's new cost, its price net of VAT.
+    ' opens with each line's new cost, its price net of VAT; that is the stored cost, so "Solo Cambios" marks neither.
     <Fact>
     Public Sub ActualizarCostos_ElDialogoMuestraLosCostosNuevos()
         Dim prv As New proveedor
@@ -338,13 +338,18 @@ Public Class GestionFacturasTests
             f.Show()
             Campo(f, "txtNumero").Text = "0003-00050001"
             Campo(f, "btnBuscarFacturas").PerformClick()
-            Dim costos As New List(Of Decimal)
+            Dim costos As New List(Of Decimal), marcadas = -1
             ConDialogos(AddressOf CType(Campo(f, "btnActCostosProd"), Windows.Forms.ToolStripMenuItem).PerformClick,
                         Sub(d)
-                            costos = CType(Campo(d, "dgvProductos"), Windows.Forms.DataGridView).Rows.Cast(Of Windows.Forms.DataGridViewRow).Select(Function(r) CDec(r.Cells("colCostoBrutoAct").Value)).ToList
+                            Dim filas = CType(Campo(d, "dgvProductos"), Windows.Forms.DataGridView).Rows.Cast(Of Windows.Forms.DataGridViewRow)
+                            costos = filas.Select(Function(r) CDec(r.Cells("colCostoBrutoAct").Value)).ToList
+                            Campo(d, "cbxActualizar").Text = "Solo Cambios"
+                            Campo(d, "btnAplicarActualizar").PerformClick()
+                            marcadas = filas.Count(Function(r) CBool(r.Cells("colActualizarCheck").Value))
                             d.DialogResult = Windows.Forms.DialogResult.Cancel
                         End Sub)
             Assert.Equal({1000D, 500D}, costos)
+            Assert.Equal(0, marcadas)
         End Using
     End Sub
 
