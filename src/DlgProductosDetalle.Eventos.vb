@@ -22,6 +22,10 @@ Partial Public Class DlgProductosDetalle
     ''' </summary>
     Public Sub New(cls As ClsFacturaCompraCantidad, monedaCarga As modEntities.moneda)
         InitializeComponent()
+        ' The buttons take the form's dark grey: the system's style gives them text that reads on it (the grid keeps its own look).
+        For Each b In {btnAceptar, btnCancelar, btnAplicarActualizar, btnAplicarTipoPrecio, btnAplicarTipoProdCalculo}
+            modEstilos.ClsEstilo.AplicarEstilo(b, ClsVariablesSesion.Instancia)
+        Next
         Me.Cls = cls
         moneda = monedaCarga
         Dim lpDefecto = cfg_Configuracion.Param_LISTA_PRECIO_DEFECTO
@@ -78,11 +82,11 @@ Partial Public Class DlgProductosDetalle
         CallByName(fila.DataBoundItem, propiedad, CallType.Let, valor)
     End Sub
 
-    ''' <summary>A row changed when any current value differs from the previous one.</summary>
+    ''' <summary>A row changed when any current value differs from the previous one (as values: 1000 and 1000.000000 are equal).</summary>
     Private Shared Function TieneCambios(fila As DataGridViewRow) As Boolean
         For Each par In {({"vCostoBrutoAct", "vCostoBrutoAnt"}), ({"vPrecioVtaAct", "vPrecioAnt"}), ({"vFletePorcAct", "vFletePorcAnt"}),
                          ({"vFleteImpAct", "vFleteImpAnt"}), ({"vIvaActStr", "v_ivaAntString"}), ({"vTipoPrecioAct", "vTipoPrecioAnt"})}
-            If CStr(Leer(fila, par(0))) <> CStr(Leer(fila, par(1))) Then Return True
+            If Not Equals(Leer(fila, par(0)), Leer(fila, par(1))) Then Return True
         Next
         Return False
     End Function

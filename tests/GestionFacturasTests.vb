@@ -386,6 +386,31 @@ Public Class GestionFacturasTests
         End Using
     End Sub
 
+    ' "Actualizar costos" on invoice 0003-00050001 of supplier 21 (1210 and 605 with VAT 21): DlgProductosDetalle
+    ' opens with each line's new cost, its price net of VAT; that is the stored cost, so "Solo Cambios" marks neither.
+    <Fact>
+    Public Sub ActualizarCostos_ElDialogoMuestraLosCostosNuevos()
+        Dim prv As New proveedor
+        prv.FillByproveedor(21, ClsVariablesSesion.Instancia.getConn)
+        Using f As New FrmFacturasCompra(prv, ClsVariablesSesion.Instancia)
+            f.Show()
+            Campo(f, "txtNumero").Text = "0003-00050001"
+            Campo(f, "btnBuscarFacturas").PerformClick()
+            Dim costos As New List(Of Decimal), marcadas = -1
+            ConDialogos(AddressOf CType(Campo(f, "btnActCostosProd"), Windows.Forms.ToolStripMenuItem).PerformClick,
+                        Sub(d)
+                            Dim filas = CType(Campo(d, "dgvProductos"), Windows.Forms.DataGridView).Rows.Cast(Of Windows.Forms.DataGridViewRow)
+                            costos = filas.Select(Function(r) CDec(r.Cells("colCostoBrutoAct").Value)).ToList
+                            Campo(d, "cbxActualizar").Text = "Solo Cambios"
+                            Campo(d, "btnAplicarActualizar").PerformClick()
+                            marcadas = filas.Count(Function(r) CBool(r.Cells("colActualizarCheck").Value))
+                            d.DialogResult = Windows.Forms.DialogResult.Cancel
+                        End Sub)
+            Assert.Equal({1000D, 500D}, costos)
+            Assert.Equal(0, marcadas)
+        End Using
+    End Sub
+
     ' ---- FrmNotaCredDebProv: a credit note (amounts negative) reverses the supplier's debt ----
 
     <Fact>
