@@ -225,6 +225,17 @@ Public Class GestionFacturasTests
         Assert.Equal(0D, Valor("SELECT COUNT(*) FROM (SELECT moneda_id FROM libro_diario WHERE proceso_id = @p GROUP BY moneda_id HAVING ROUND(SUM(debe - haber), 2) <> 0) x", "@p", p))
     End Sub
 
+    ''' <summary>The screen's first concept added with an amount of 100, given in the price dialog.</summary>
+    Private Shared Sub AgregarConcepto(f As FrmRegistracionProv_2015)
+        Campo(f, "tbcLineas").SelectedTab = Campo(f, "tbpConcepto")
+        Campo(f, "cbxServicio").SelectedIndex = 0
+        ConDialogos(AddressOf CType(Campo(f, "btnAgregarConcepto"), Windows.Forms.Button).PerformClick,
+                    Sub(d)
+                        Campo(d, "txtImporte").Text = "100"
+                        Campo(d, "btnAceptar").PerformClick()
+                    End Sub)
+    End Sub
+
     ''' <summary>FrmRegistracionProv_2015 on a test invoice (types as plain letters): a concept, its amount given in the price dialog, goes in as a line without VAT.</summary>
     <Fact>
     Public Sub Registracion2015_Prueba_ConceptoSinIva()
@@ -232,13 +243,7 @@ Public Class GestionFacturasTests
         prv.FillByproveedor(1, ClsVariablesSesion.Instancia.getConn)
         Using f As New FrmRegistracionProv_2015(prv, "COMPRA", Nothing, False)
             f.Show()
-            Campo(f, "tbcLineas").SelectedTab = Campo(f, "tbpConcepto")
-            Campo(f, "cbxServicio").SelectedIndex = 0
-            ConDialogos(AddressOf CType(Campo(f, "btnAgregarConcepto"), Windows.Forms.Button).PerformClick,
-                        Sub(d)
-                            Campo(d, "txtImporte").Text = "100"
-                            Campo(d, "btnAceptar").PerformClick()
-                        End Sub)
+            AgregarConcepto(f)
             Dim linea = CType(Campo(f, "Cls"), ClsFacturas).Factura.lst_FacturaLinea.Single
             Assert.Equal({1D, 0D}, {linea.cantidad, linea.iva})
             ' The amount column's currency format is its own: the quantity shows as a number.
@@ -256,13 +261,7 @@ Public Class GestionFacturasTests
         prv.FillByproveedor(1, ClsVariablesSesion.Instancia.getConn)
         Using f As New FrmFacturaCompra(ClsVariablesSesion.Instancia, factura.FillList(ClsVariablesSesion.Instancia.getConn).Find(Function(x) x.tipo_factura = "COMPRA"), prv)
             f.Show()
-            Campo(f, "tbcLineas").SelectedTab = Campo(f, "tbpConcepto")
-            Campo(f, "cbxServicio").SelectedIndex = 0
-            ConDialogos(AddressOf CType(Campo(f, "btnAgregarConcepto"), Windows.Forms.Button).PerformClick,
-                        Sub(d)
-                            Campo(d, "txtImporte").Text = "100"
-                            Campo(d, "btnAceptar").PerformClick()
-                        End Sub)
+            AgregarConcepto(f)
             Dim dgv = CType(Campo(f, "dgvLineas"), Windows.Forms.DataGridView)
             Assert.Equal({10D.ToString(), 1D.ToString()}, {dgv.Rows(0).Cells("colCantidad").FormattedValue, dgv.Rows(1).Cells("colCantidad").FormattedValue})
         End Using
