@@ -1260,7 +1260,7 @@ Public Class ClsProducto
 				' least two columns.
 				newC.CellTemplate = grilla.Columns(1).CellTemplate
 				newC.AutoSizeMode = DataGridViewAutoSizeColumnMode.DisplayedCells
-				newC.DefaultCellStyle = grilla.DefaultCellStyle
+				newC.DefaultCellStyle = grilla.DefaultCellStyle.Clone()
 
 				With newC
 					.DefaultCellStyle.Font = New Font("Microsoft Sans Serif", 11.25, FontStyle.Regular)
@@ -1306,7 +1306,7 @@ Public Class ClsProducto
 				newC.HeaderText = "Costo Neto"
 				newC.CellTemplate = grilla.Columns(1).CellTemplate
 				newC.AutoSizeMode = DataGridViewAutoSizeColumnMode.DisplayedCells
-				newC.DefaultCellStyle = grilla.DefaultCellStyle
+				newC.DefaultCellStyle = grilla.DefaultCellStyle.Clone()
 
 				With newC
 					.DefaultCellStyle.Font = New Font("Microsoft Sans Serif", 11.25, FontStyle.Regular)

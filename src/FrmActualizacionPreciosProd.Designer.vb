@@ -1187,6 +1187,7 @@ Partial Class FrmActualizacionPreciosProd
         'v_FechaUltimaActu
         '
         Me.v_FechaUltimaActu.DataPropertyName = "v_FechaUltimaActu"
+        DataGridViewCellStyle8.Format = "d"
         DataGridViewCellStyle8.NullValue = Nothing
         Me.v_FechaUltimaActu.DefaultCellStyle = DataGridViewCellStyle8
         Me.v_FechaUltimaActu.HeaderText = "Actualizado"

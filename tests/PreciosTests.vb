@@ -119,6 +119,21 @@ Public Class PreciosTests
     End Sub
 
     ''' <summary>
+    ''' The component columns' style is their own: the product names keep the grid's left alignment.
+    ''' The last update shows as a date.
+    ''' </summary>
+    <Fact>
+    Public Sub Buscar_ColumnasDeComponentesConEstiloPropio()
+        Using f As New FrmActualizacionPreciosProd
+            f.Show()
+            CType(f.Controls.Find("btnBuscar", True)(0), Button).PerformClick()
+            Dim fila = CType(f.Controls.Find("dgvProductos", True)(0), DataGridView).Rows(0)
+            Assert.Equal(DataGridViewContentAlignment.MiddleLeft, fila.Cells("descripcion").InheritedStyle.Alignment)
+            Assert.Equal(CDate(fila.Cells("v_FechaUltimaActu").Value).ToShortDateString, fila.Cells("v_FechaUltimaActu").FormattedValue)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' LISTA GENERAL shown and LISTA MAYORISTA ticked, on a demo of its own (the tests above start
     ''' from these products' prices): each list gets the operation once, on its own components.
     ''' </summary>
