@@ -374,18 +374,19 @@ Public Class ClsCompraContable
 #Region "Funciones auxiliares"
 
     ''' <summary>
-    ''' Each amount of the entry at 2 decimals (the supplier owes the total as shown); the cents that
-    ''' rounding adds to the difference between the debits and credits of a currency go to its
-    ''' largest debit.
+    ''' Each amount of the entry at 2 decimals, halves away from zero as the screens show them (the
+    ''' supplier owes the total as shown). The entry of each process balances in each currency: the
+    ''' cents that rounding leaves between its debits and credits go to its largest debit (negative
+    ''' in a credit note); a difference of a cent or more stays.
     ''' </summary>
     Private Shared Sub RedondearAsiento()
-        Dim diferencia = lstDiario.GroupBy(Function(d) d.moneda_id).ToDictionary(Function(g) g.Key, Function(g) Math.Round(g.Sum(Function(d) d.haber - d.debe), 2))
-        For Each d In lstDiario
-            d.debe = Math.Round(d.debe, 2) : d.haber = Math.Round(d.haber, 2)
-        Next
-        For Each grupo In lstDiario.GroupBy(Function(d) d.moneda_id)
-            Dim resto = grupo.Sum(Function(d) d.haber - d.debe) - diferencia(grupo.Key)
-            If resto <> 0 AndAlso grupo.Any(Function(d) d.debe > 0) Then grupo.OrderByDescending(Function(d) d.debe).First.debe += resto
+        For Each grupo In lstDiario.GroupBy(Function(d) Tuple.Create(d.moneda_id, d.proceso_id)).ToList
+            Dim diferencia = Math.Truncate(grupo.Sum(Function(d) d.haber - d.debe) * 100) / 100
+            For Each d In grupo
+                d.debe = Math.Round(d.debe, 2, MidpointRounding.AwayFromZero) : d.haber = Math.Round(d.haber, 2, MidpointRounding.AwayFromZero)
+            Next
+            Dim resto = grupo.Sum(Function(d) d.haber - d.debe) - diferencia
+            If resto <> 0 AndAlso grupo.Any(Function(d) d.debe <> 0) Then grupo.OrderByDescending(Function(d) Math.Abs(d.debe)).First.debe += resto
         Next
     End Sub
 

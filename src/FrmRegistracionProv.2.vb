@@ -232,8 +232,9 @@ Partial Public Class FrmRegistracionProv
             End With
             fp.Factura_linea = Cls.FacturaLinea
 
-            ' -1 is passed when the position is on the totals row, otherwise the current position.
-            bgsLineas.DataSource = Cls.ActualizarSource(dgvLineas, fp, IIf(bgsLineas.Position = bgsLineas.Count - 1, -1, bgsLineas.Position))
+            ' -1 (a row of its own) is passed for a new line or when the position is on the totals
+            ' row, otherwise the current position.
+            bgsLineas.DataSource = Cls.ActualizarSource(dgvLineas, fp, IIf(Not modificar OrElse bgsLineas.Position = bgsLineas.Count - 1, -1, bgsLineas.Position))
             dgvLineas_DataBindingComplete(dgvLineas, Nothing)
         End If
     End Sub

@@ -114,6 +114,35 @@ Public Class FacturasTests
     End Sub
 
     ''' <summary>
+    ''' Autorizar OC, Cargar factura on an order of cable (7 % off), oil at 10.5 (4 % off), a service
+    ''' and an expense: the lines post rounded and the supplier is owed the 185798.63 shown, to the
+    ''' cent of the entry's debits.
+    ''' </summary>
+    <Fact>
+    Public Sub FacturaCompraCantidad_OrdenConBonificaciones_AsientoAlCentavo()
+        Dim cls As New ClsFacturaCompraCantidad
+        cls.Proveedor.FillByproveedor(1, ClsVariablesSesion.Instancia.getConn)
+        With cls.Factura
+            .tipo_factura = "COMPRA" : .conciliado = True : .EstadoFila = "N"c : .tipo = "A"
+            .Entidad = cls.Proveedor.Entidad : .entidad_id = cls.Proveedor.entidad_id
+            .nro_factura = "0004-00041501" : .fecha = ClsMain.FechaHoy
+        End With
+        cls.lstOrdenCompraLinea.AddRange({
+            New ordencompra_linea With {.descripcion = "CABLE", .producto_id = 1, .cantidad = 110, .importe = 402.15D, .iva = 21, .bonif1 = 7, .sucursal_id = 3},
+            New ordencompra_linea With {.descripcion = "ACEITE", .producto_id = 2, .cantidad = 18, .importe = 2745.3D, .iva = 10.5D, .bonif1 = 4, .sucursal_id = 3},
+            New ordencompra_linea With {.descripcion = "INSTALACION", .servicio_id = 20001, .cantidad = 3, .importe = 21400, .iva = 21, .sucursal_id = 3},
+            New ordencompra_linea With {.descripcion = "FLETE", .gasto_tipo_id = 1, .cantidad = 1, .importe = 4890.45D, .iva = 21, .sucursal_id = 3}})
+        cls.CargarOrdenEnFactura()
+        Assert.Equal("185,798.63", cls.Factura.v_TotalFactura.ToString("N2", Globalization.CultureInfo.InvariantCulture))
+        cls.IniciarTrn()
+        cls.PersistirFacturaCompra(False, 1)
+        cls.getTrn.Commit()
+        Dim p = cls.Factura.proceso_id
+        Assert.Equal(185798.63D, Cuenta("SELECT SUM(haber) FROM libro_diario WHERE proceso_id = @p AND cuenta_id = 21100001", "@p", p))
+        Assert.Equal(0D, Cuenta("SELECT SUM(debe - haber) FROM libro_diario WHERE proceso_id = @p", "@p", p))
+    End Sub
+
+    ''' <summary>
     ''' FrmRecargoFactura names its concepts with their tipo and starts on the configured one
     ''' (RECARGO); a surcharge added leaves the concepts and counts in the total.
     ''' </summary>

@@ -85,21 +85,51 @@ Public Class GestionFacturasTests
 
     ''' <summary>
     ''' 7 units for 6655.50 leave a unit price of 950.7857: every amount of the entry is at 2
-    ''' decimals, and it balances with the supplier owing the 6655.50 shown.
+    ''' decimals, and it balances with the supplier owing the 6655.50 shown. A net 48400.50 has a VAT
+    ''' of 10164.105, and the supplier owes the 58564.61 shown (halves away from zero).
     ''' </summary>
     <Fact>
     Public Sub Registrar_PrecioUnitarioConCuatroDecimales_AsientoAlCentavo()
-        Dim cls = Nuevo(1, "COMPRA", "0001-00000124", 6655.5D)
-        cls.Factura.lst_FacturaLinea(0).cantidad = 7
-        Guardar(cls)
-        Dim p = cls.Factura.proceso_id
-        Assert.Equal(6655.5D, Valor("SELECT SUM(haber) FROM libro_diario WHERE proceso_id = @p AND cuenta_id = 21100001", "@p", p))
-        Assert.Equal(0D, Valor("SELECT SUM(debe - haber) FROM libro_diario WHERE proceso_id = @p", "@p", p))
-        Assert.Equal(0D, Valor("SELECT COUNT(*) FROM libro_diario WHERE proceso_id = @p AND (debe <> ROUND(debe, 2) OR haber <> ROUND(haber, 2))", "@p", p))
+        For Each caso In {({"0001-00000124", 6655.5D, 7D, 6655.5D}), ({"0001-00000125", 58564.605D, 1D, 58564.61D})}
+            Dim cls = Nuevo(1, "COMPRA", caso(0), caso(1))
+            cls.Factura.lst_FacturaLinea(0).cantidad = caso(2)
+            Guardar(cls)
+            Dim p = cls.Factura.proceso_id
+            Assert.Equal(CDec(caso(3)), Valor("SELECT SUM(haber) FROM libro_diario WHERE proceso_id = @p AND cuenta_id = 21100001", "@p", p))
+            Assert.Equal(0D, Valor("SELECT SUM(debe - haber) FROM libro_diario WHERE proceso_id = @p", "@p", p))
+            Assert.Equal(0D, Valor("SELECT COUNT(*) FROM libro_diario WHERE proceso_id = @p AND (debe <> ROUND(debe, 2) OR haber <> ROUND(haber, 2))", "@p", p))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' "Cargar gasto de caja" (FrmRegistracionProv with EFECTIVO): 10 for a net 48400.40 at 21, 3 for
+    ''' 1234.50 at 10.5, 7 for 1000 at 21 and a perception of 987.65, 62126.26 in all. The invoice's
+    ''' entry and the cash payment's, each under its own process, balance to the cent on that total.
+    ''' </summary>
+    <Fact>
+    Public Sub Registrar_GastoDeCajaEnEfectivo_CadaProcesoBalanceaAlCentavo()
+        Dim cls = Nuevo(1, "COMPRA", "0001-00000126", 58564.484D, percepcion:=987.65D)
+        cls.Factura.lst_FacturaLinea(0).cantidad = 10
+        For Each linea In {({3D, 1234.5D, 10.5D}), ({7D, 1000D, 21D})}
+            Dim fl As New factura_linea With {.descripcion = "Flete", .cantidad = linea(0), .gasto_tipo_id = 1, .entidad_id = 1101,
+                                              .sucursal_id = 3, .iva = linea(2), .EstadoFila = "N"c, .Factura = cls.Factura}
+            fl.lst_Factura_Linea_Precio.Add(New factura_linea_precio With {.moneda_id = 1, .importe = linea(1) * (100 + linea(2)) / 100, .conciliado = True, .Factura_linea = fl})
+            cls.Factura.lst_FacturaLinea.Add(fl)
+        Next
+        Dim efectivo As New forma_pago
+        efectivo.FillByforma_pago(1, ClsVariablesSesion.Instancia.getConn)
+        cls.AdecuarPreciosDeLineas()
+        cls.IniciarTrn() : cls.PersistirFacturaCompra(False, efectivo) : cls.getTrn.Commit()
+        Const sql = "SELECT SUM({0}) FROM libro_diario WHERE comprobante = '0001-00000126' AND cuenta_id = {1}"
+        Assert.Equal({62126.26D, 62126.26D, 62126.26D}, {Valor(String.Format(sql, "haber", 21100001)), Valor(String.Format(sql, "debe", 21100001)), Valor(String.Format(sql, "haber", 11100001))})
+        Assert.Equal(2D, Valor("SELECT COUNT(DISTINCT proceso_id) FROM libro_diario WHERE comprobante = '0001-00000126'"))
+        Assert.Equal(0D, Valor("SELECT COUNT(*) FROM (SELECT proceso_id FROM libro_diario WHERE comprobante = '0001-00000126' GROUP BY proceso_id HAVING SUM(debe - haber) <> 0) x"))
     End Sub
 
     ' FrmRemitosProveedor's "Generar Nota de Crédito" on remito 30005 (goods sent back to supplier 1):
-    ' FrmRegistracionProv saves a credit note tied to the remito's line.
+    ' FrmRegistracionProv saves a credit note tied to the remito's line. Two expenses added on its
+    ' expense tab show as rows of their own, and the note's entry (amounts negative, VAT of
+    ' 10164.084 and 129.6225) balances to the cent.
     <Fact>
     Public Sub RegistracionDesdeRemitoDeEgreso_GuardaNotaDeCreditoLigadaAlRemito()
         Dim prv As New proveedor
@@ -108,6 +138,18 @@ Public Class GestionFacturasTests
         r.FillByremito(30005, ClsVariablesSesion.Instancia.getConn)
         Using f As New FrmRegistracionProv(prv, New List(Of remito) From {r}, True, False, False)
             f.Show()
+            Campo(f, "tbcLineas").SelectedTab = Campo(f, "tbpGasto")
+            For Each gasto In {({"MANTENIMIENTO", 10, 21D, "48400.40"}), ({"FLETES", 3, 10.5D, "1234.50"})}
+                Campo(f, "cbxGasto").SelectedIndex = 0
+                Campo(f, "cbxCentroCostos").SelectedIndex = 1
+                Campo(f, "txtGasto").Text = gasto(0)
+                Campo(f, "nudCantGasto").Value = gasto(1)
+                Campo(f, "cbxIvaGasto").SelectedItem = gasto(2)
+                Campo(f, "txtImporteGasto").Text = gasto(3)
+                Campo(f, "btnAgregarGasto").PerformClick()
+            Next
+            Assert.Equal({"MARTILLO CARPINTERO 500G", "MANTENIMIENTO", "FLETES", "---- TOTALES ----"},
+                         CType(Campo(f, "dgvLineas"), Windows.Forms.DataGridView).Rows.Cast(Of Windows.Forms.DataGridViewRow).Select(Function(x) CStr(x.Cells("colDescripcion").Value)).ToArray)
             CType(Campo(f, "txtComprobante1"), Windows.Forms.TextBox).Text = "0001"
             CType(Campo(f, "txtComprobante2"), Windows.Forms.TextBox).Text = "00000901"
             CType(Campo(f, "btnConfirmar"), Windows.Forms.Button).PerformClick()
@@ -115,6 +157,10 @@ Public Class GestionFacturasTests
         Dim id = Valor("SELECT id FROM factura WHERE nro_factura = '0001-00000901'")
         Assert.Equal("NC COMPRA", CStr(EntidadBase.Escalar("SELECT tipo_factura FROM factura WHERE id = @f", ClsVariablesSesion.Instancia.getConn, Nothing, "@f", id)))
         Assert.Equal(1D, Valor("SELECT COUNT(*) FROM factura_linea_remito_linea x JOIN factura_linea l ON l.id = x.factura_linea_id WHERE l.factura_id = @f AND x.remito_linea_id = 30007", "@f", id))
+        ' 8500 back on the remito, 58564.48 and 1364.12 of expenses.
+        Dim p = Valor("SELECT proceso_id FROM factura WHERE id = @f", "@f", id)
+        Assert.Equal(-68428.61D, Valor("SELECT SUM(haber) FROM libro_diario WHERE proceso_id = @p AND cuenta_id = 21100001", "@p", p))
+        Assert.Equal(0D, Valor("SELECT SUM(debe - haber) FROM libro_diario WHERE proceso_id = @p", "@p", p))
     End Sub
 
     ' FrmRegistracionProv_2015's Buscar Remito on 0003-00030002 (3 x MARTILLO, line 30004): the saved line
