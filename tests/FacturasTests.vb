@@ -92,54 +92,42 @@ Public Class FacturasTests
         Next
     End Sub
 
-    ''' <summary>A line with a bonificacion: goods before it and its VAT against the bonificacion with its VAT.</summary>
-    <Fact>
-    Public Sub FacturaCompraCantidad_LineaConBonificacion_AsientoBalanceado()
-        Dim cls As New ClsFacturaCompraCantidad
-        cls.Proveedor.FillByproveedor(25, ClsVariablesSesion.Instancia.getConn)
-        With cls.Factura
-            .tipo_factura = "COMPRA" : .conciliado = True : .EstadoFila = "N"c : .tipo = "A"
-            .Entidad = cls.Proveedor.Entidad : .entidad_id = cls.Proveedor.entidad_id
-            .nro_factura = "0012-00010500" : .fecha = ClsMain.FechaHoy
-            .lst_FacturaLinea.Add(New factura_linea With {.EstadoFila = "N"c, .descripcion = "CUBIERTA 195/65 R15 ENERGY",
-                                                         .cantidad = 8, .precio = 95000, .bonificacion = 38000, .iva = 21})
-        End With
-        Assert.Equal(722000D, CDec(cls.Factura.v_TotalFactura))
-        cls.IniciarTrn()
-        cls.PersistirFacturaCompra()
-        cls.getTrn.Commit()
-        Dim p = cls.Factura.proceso_id
-        Assert.Equal(722000D, Math.Round(Cuenta("SELECT SUM(debe) - SUM(haber) + 722000 FROM libro_diario WHERE proceso_id = @p", "@p", p), 2))
-        Assert.Equal(722000D, Cuenta("SELECT SUM(haber) FROM libro_diario WHERE proceso_id = @p AND cuenta_id = 21100001", "@p", p))
-    End Sub
-
     ''' <summary>
+    ''' A line with a bonificacion: goods before it and its VAT against the bonificacion with its VAT.
     ''' Autorizar OC, Cargar factura on an order of cable (7 % off), oil at 10.5 (4 % off), a service
-    ''' and an expense: the lines post rounded and the supplier is owed the 185798.63 shown, to the
+    ''' and an expense: the lines post rounded, and the supplier is owed the 185798.63 shown, to the
     ''' cent of the entry's debits.
     ''' </summary>
     <Fact>
-    Public Sub FacturaCompraCantidad_OrdenConBonificaciones_AsientoAlCentavo()
-        Dim cls As New ClsFacturaCompraCantidad
-        cls.Proveedor.FillByproveedor(1, ClsVariablesSesion.Instancia.getConn)
-        With cls.Factura
-            .tipo_factura = "COMPRA" : .conciliado = True : .EstadoFila = "N"c : .tipo = "A"
-            .Entidad = cls.Proveedor.Entidad : .entidad_id = cls.Proveedor.entidad_id
-            .nro_factura = "0004-00041501" : .fecha = ClsMain.FechaHoy
-        End With
-        cls.lstOrdenCompraLinea.AddRange({
-            New ordencompra_linea With {.descripcion = "CABLE", .producto_id = 1, .cantidad = 110, .importe = 402.15D, .iva = 21, .bonif1 = 7, .sucursal_id = 3},
-            New ordencompra_linea With {.descripcion = "ACEITE", .producto_id = 2, .cantidad = 18, .importe = 2745.3D, .iva = 10.5D, .bonif1 = 4, .sucursal_id = 3},
-            New ordencompra_linea With {.descripcion = "INSTALACION", .servicio_id = 20001, .cantidad = 3, .importe = 21400, .iva = 21, .sucursal_id = 3},
-            New ordencompra_linea With {.descripcion = "FLETE", .gasto_tipo_id = 1, .cantidad = 1, .importe = 4890.45D, .iva = 21, .sucursal_id = 3}})
-        cls.CargarOrdenEnFactura()
-        Assert.Equal("185,798.63", cls.Factura.v_TotalFactura.ToString("N2", Globalization.CultureInfo.InvariantCulture))
-        cls.IniciarTrn()
-        cls.PersistirFacturaCompra(False, 1)
-        cls.getTrn.Commit()
-        Dim p = cls.Factura.proceso_id
-        Assert.Equal(185798.63D, Cuenta("SELECT SUM(haber) FROM libro_diario WHERE proceso_id = @p AND cuenta_id = 21100001", "@p", p))
-        Assert.Equal(0D, Cuenta("SELECT SUM(debe - haber) FROM libro_diario WHERE proceso_id = @p", "@p", p))
+    Public Sub FacturaCompraCantidad_Bonificaciones_AsientoBalanceadoAlCentavo()
+        For Each orden In {False, True}
+            Dim cls As New ClsFacturaCompraCantidad
+            cls.Proveedor.FillByproveedor(If(orden, 1, 25), ClsVariablesSesion.Instancia.getConn)
+            With cls.Factura
+                .tipo_factura = "COMPRA" : .conciliado = True : .EstadoFila = "N"c : .tipo = "A"
+                .Entidad = cls.Proveedor.Entidad : .entidad_id = cls.Proveedor.entidad_id
+                .nro_factura = If(orden, "0004-00041501", "0012-00010500") : .fecha = ClsMain.FechaHoy
+            End With
+            If orden Then
+                cls.lstOrdenCompraLinea.AddRange({
+                    New ordencompra_linea With {.descripcion = "CABLE", .producto_id = 1, .cantidad = 110, .importe = 402.15D, .iva = 21, .bonif1 = 7, .sucursal_id = 3},
+                    New ordencompra_linea With {.descripcion = "ACEITE", .producto_id = 2, .cantidad = 18, .importe = 2745.3D, .iva = 10.5D, .bonif1 = 4, .sucursal_id = 3},
+                    New ordencompra_linea With {.descripcion = "INSTALACION", .servicio_id = 20001, .cantidad = 3, .importe = 21400, .iva = 21, .sucursal_id = 3},
+                    New ordencompra_linea With {.descripcion = "FLETE", .gasto_tipo_id = 1, .cantidad = 1, .importe = 4890.45D, .iva = 21, .sucursal_id = 3}})
+                cls.CargarOrdenEnFactura()
+            Else
+                cls.Factura.lst_FacturaLinea.Add(New factura_linea With {.EstadoFila = "N"c, .descripcion = "CUBIERTA 195/65 R15 ENERGY",
+                                                                        .cantidad = 8, .precio = 95000, .bonificacion = 38000, .iva = 21})
+            End If
+            Dim total = If(orden, 185798.63D, 722000D)
+            Assert.Equal(total, Math.Round(CDec(cls.Factura.v_TotalFactura), 2))
+            cls.IniciarTrn()
+            cls.PersistirFacturaCompra()
+            cls.getTrn.Commit()
+            Dim p = cls.Factura.proceso_id
+            Assert.Equal(total, Cuenta("SELECT SUM(haber) FROM libro_diario WHERE proceso_id = @p AND cuenta_id = 21100001", "@p", p))
+            Assert.Equal(0D, Cuenta("SELECT SUM(debe - haber) FROM libro_diario WHERE proceso_id = @p", "@p", p))
+        Next
     End Sub
 
     ''' <summary>
