@@ -41,3 +41,34 @@ Public Class BaseDatos
     End Sub
 
 End Class
+
+''' <summary>The screen tests' way through the dialogs that a click opens.</summary>
+Public Module Dialogos
+    ''' <summary>Runs the action, handing each modal form it opens (message boxes too) to the handler, which closes it.</summary>
+    Public Sub ConDialogos(accion As Action, manejador As Action(Of Windows.Forms.Form))
+        Dim t As New Windows.Forms.Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each d In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Where(Function(x) x.Modal).ToList
+                                   manejador(d)
+                               Next
+                           End Sub
+        t.Start()
+        accion()
+        t.Stop()
+    End Sub
+
+    ''' <summary>The text of a message box.</summary>
+    Public Function Texto(m As Windows.Forms.Form) As String
+        Dim c = m.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Return If(c Is Nothing, m.Text, CStr(c.GetValue(m)))
+    End Function
+
+    ''' <summary>Runs the action and returns the texts of the message boxes it showed (each one closed).</summary>
+    Public Function Mensajes(accion As Action) As List(Of String)
+        Dim textos As New List(Of String)
+        ConDialogos(accion, Sub(m)
+                                If m.GetType.Name.Contains("MessageBox") Then textos.Add(Texto(m)) : m.Close()
+                            End Sub)
+        Return textos
+    End Function
+End Module

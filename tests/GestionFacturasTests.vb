@@ -56,18 +56,14 @@ Public Class GestionFacturasTests
         Return If(p IsNot Nothing, p.GetValue(o), o.GetType.GetField(nombre, b).GetValue(o))
     End Function
 
-    ''' <summary>Runs the action, handing each dialog it opens to the handler, which closes it.</summary>
-    Private Shared Sub ConDialogos(accion As Action, manejador As Action(Of Windows.Forms.Form))
-        Dim t As New Windows.Forms.Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               For Each d In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Where(Function(x) x.Modal).ToList
-                                   manejador(d)
-                               Next
-                           End Sub
-        t.Start()
-        accion()
-        t.Stop()
-    End Sub
+    ''' <summary>The supplier's FrmFacturasCompra (the host menu's invoices), shown.</summary>
+    Private Shared Function FacturasCompra(proveedorId As Integer) As FrmFacturasCompra
+        Dim prv As New proveedor
+        prv.FillByproveedor(proveedorId, ClsVariablesSesion.Instancia.getConn)
+        Dim f As New FrmFacturasCompra(prv, ClsVariablesSesion.Instancia)
+        f.Show()
+        Return f
+    End Function
 
     ' ---- FrmRegistracionProv: registering an invoice saves it with its lines, taxes and journal entries ----
 
@@ -208,10 +204,7 @@ Public Class GestionFacturasTests
     ' charges, goes back to the portfolio as rejected on the movement tied to that note's line.
     <Fact>
     Public Sub DevolverCheques_ElRechazadoVuelveACarteraPorSuNotaDeDebito()
-        Dim prv As New proveedor
-        prv.FillByproveedor(1, ClsVariablesSesion.Instancia.getConn)
-        Using f As New FrmFacturasCompra(prv, ClsVariablesSesion.Instancia)
-            f.Show()
+        Using f = FacturasCompra(1)
             Dim mensajes As New List(Of String)
             ConDialogos(AddressOf CType(Campo(f, "btnDevolverCheques"), Windows.Forms.ToolStripMenuItem).PerformClick,
                         Sub(d)
@@ -359,10 +352,7 @@ Public Class GestionFacturasTests
     ' and, for TODOS, hands the remito the quantities still pending.
     <Fact>
     Public Sub GenerarRemitoIngr_ConLasCantidadesPendientesDelRemitoElegido()
-        Dim prv As New proveedor
-        prv.FillByproveedor(3, ClsVariablesSesion.Instancia.getConn)
-        Using f As New FrmFacturasCompra(prv, ClsVariablesSesion.Instancia)
-            f.Show()
+        Using f = FacturasCompra(3)
             f.GetType.GetMethod("cmsFactura_Opening", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {Nothing, New ComponentModel.CancelEventArgs})
             Dim item = CType(Campo(f, "btnGenerarRemitoIngr"), Windows.Forms.ToolStripMenuItem)
             Assert.True(item.Enabled)
@@ -387,10 +377,7 @@ Public Class GestionFacturasTests
     ' The line menu's "Imprimir Etiqueta": one label per unit bought, handed to FrmEtiquetas.
     <Fact>
     Public Sub EtiquetaCompra_PasaUnaEtiquetaPorUnidadAFrmEtiquetas()
-        Dim prv As New proveedor
-        prv.FillByproveedor(3, ClsVariablesSesion.Instancia.getConn)
-        Using f As New FrmFacturasCompra(prv, ClsVariablesSesion.Instancia)
-            f.Show()
+        Using f = FacturasCompra(3)
             Dim dgv = CType(Campo(f, "dgvFacturaLinea"), Windows.Forms.DataGridView)
             dgv.CurrentCell = dgv.Rows(0).Cells(1)
             Dim etiquetas As New List(Of FrmEtiquetas.Etiqueta)
@@ -410,10 +397,7 @@ Public Class GestionFacturasTests
     ''' </summary>
     <Fact>
     Public Sub FrmFacturasCompra_BuscarPorNumeroMuestraTotalYLineas()
-        Dim prv As New proveedor
-        prv.FillByproveedor(1, ClsVariablesSesion.Instancia.getConn)
-        Using f As New FrmFacturasCompra(prv, ClsVariablesSesion.Instancia)
-            f.Show()
+        Using f = FacturasCompra(1)
             Dim lineas = Campo(f, "dgvFacturaLinea")
             Campo(f, "txtNumero").Text = "0003-00001234"
             Campo(f, "btnBuscarFacturas").PerformClick()
@@ -435,10 +419,7 @@ Public Class GestionFacturasTests
     ' opens with each line's new cost, its price net of VAT; that is the stored cost, so "Solo Cambios" marks neither.
     <Fact>
     Public Sub ActualizarCostos_ElDialogoMuestraLosCostosNuevos()
-        Dim prv As New proveedor
-        prv.FillByproveedor(21, ClsVariablesSesion.Instancia.getConn)
-        Using f As New FrmFacturasCompra(prv, ClsVariablesSesion.Instancia)
-            f.Show()
+        Using f = FacturasCompra(21)
             Campo(f, "txtNumero").Text = "0003-00050001"
             Campo(f, "btnBuscarFacturas").PerformClick()
             Dim costos As New List(Of Decimal), marcadas = -1

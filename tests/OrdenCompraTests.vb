@@ -34,19 +34,7 @@ Public Class OrdenCompraTests
 
     ''' <summary>Clicks the button and returns the texts of the message boxes it showed (each one closed).</summary>
     Private Shared Function Pulsar(b As Button) As List(Of String)
-        Dim textos As New List(Of String)
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               For Each m In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name.Contains("MessageBox")).ToList
-                                   Dim c = m.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                                   textos.Add(If(c Is Nothing, m.Text, CStr(c.GetValue(m))))
-                                   m.Close()
-                               Next
-                           End Sub
-        t.Start()
-        b.PerformClick()
-        t.Stop()
-        Return textos
+        Return Mensajes(AddressOf b.PerformClick)
     End Function
 
     ' ---- FrmOrdenCompra: Form1's new order for supplier 1 ----

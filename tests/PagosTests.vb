@@ -119,24 +119,21 @@ Public Class PagosTests
     ''' </summary>
     Private Shared Function PagarEnPantalla(f As Form, importe As String, ParamArray botones() As String) As List(Of String)
         Dim mensajes As New List(Of String)
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               For Each d In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList
-                                   If TypeOf d Is DlgPagoProveedor Then
-                                       d.Controls.Find("txtImporte", True)(0).Text = importe
-                                       CType(d.Controls.Find("btnAceptar", True)(0), Button).PerformClick()
-                                   Else
-                                       mensajes.Add(CStr(d.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(d)))
-                                       Dim si = d.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text = "Yes")
-                                       If si Is Nothing Then d.Close() Else si.PerformClick()
-                                   End If
-                               Next
-                           End Sub
-        t.Start()
-        For Each b In botones
-            CType(f.Controls.Find(b, True)(0), Button).PerformClick()
-        Next
-        t.Stop()
+        ConDialogos(Sub()
+                        For Each b In botones
+                            CType(f.Controls.Find(b, True)(0), Button).PerformClick()
+                        Next
+                    End Sub,
+                    Sub(d)
+                        If TypeOf d Is DlgPagoProveedor Then
+                            d.Controls.Find("txtImporte", True)(0).Text = importe
+                            CType(d.Controls.Find("btnAceptar", True)(0), Button).PerformClick()
+                        Else
+                            mensajes.Add(Texto(d))
+                            Dim si = d.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text = "Yes")
+                            If si Is Nothing Then d.Close() Else si.PerformClick()
+                        End If
+                    End Sub)
         Return mensajes
     End Function
 

@@ -107,15 +107,7 @@ Public Class PreciosTests
 
     ''' <summary>Runs the action answering Yes to each message box it shows.</summary>
     Private Shared Sub Confirmando(accion As Action)
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               For Each m In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name.Contains("MessageBox")).ToList
-                                   m.DialogResult = DialogResult.Yes
-                               Next
-                           End Sub
-        t.Start()
-        accion()
-        t.Stop()
+        ConDialogos(accion, Sub(m) If m.GetType.Name.Contains("MessageBox") Then m.DialogResult = DialogResult.Yes)
     End Sub
 
     ''' <summary>

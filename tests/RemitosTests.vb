@@ -106,22 +106,17 @@ Public Class RemitosTests
         End Using
     End Sub
 
-    ''' <summary>DlgRemito for supplier 1's entity (received remitos), shown.</summary>
-    Private Shared Function DlgRemitoRecibidos() As DlgRemito
-        Dim ent As New entidad
-        ent.Cargar(1001, ClsVariablesSesion.Instancia.getConn)
-        Dim dlg As New DlgRemito("no", "recibidos", ent)
-        dlg.Show()
-        Return dlg
-    End Function
-
     ''' <summary>
-    ''' DlgRemito's dark design keeps its gold text on the plain rows; the shaded alternate rows, the
-    ''' selected row and the buttons on the dark form show text that reads on them (as painted).
+    ''' DlgRemito (supplier 1's received remitos): its dark design keeps its gold text on the plain rows;
+    ''' the shaded alternate rows, the selected row and the buttons on the dark form show text that reads
+    ''' on them (as painted), and its number and date columns (AllCells) are as wide as their values.
     ''' </summary>
     <Fact>
-    Public Sub DlgRemito_FilasYBotonesSeLeen()
-        Using dlg = DlgRemitoRecibidos()
+    Public Sub DlgRemito_FilasBotonesYColumnasSeLeen()
+        Dim ent As New entidad
+        ent.Cargar(1001, ClsVariablesSesion.Instancia.getConn)
+        Using dlg As New DlgRemito("no", "recibidos", ent)
+            dlg.Show()
             Dim dgv = CType(dlg.Controls.Find("dgvRemitos", True)(0), System.Windows.Forms.DataGridView)
             Dim estilo = Function(fila As Integer)
                              Dim celda = dgv.Rows(fila).Cells(0)
@@ -133,14 +128,6 @@ Public Class RemitosTests
             Assert.Equal({Drawing.Color.AliceBlue.ToArgb, Drawing.Color.Black.ToArgb}, {estilo(1).BackColor.ToArgb, estilo(1).ForeColor.ToArgb})
             Assert.Equal(Drawing.Color.Black.ToArgb, estilo(1).SelectionForeColor.ToArgb)
             Assert.Equal(Drawing.Color.White.ToArgb, dlg.Controls.Find("btnAceptar", True)(0).ForeColor.ToArgb)
-        End Using
-    End Sub
-
-    ''' <summary>DlgRemito's number and date columns (AllCells) are as wide as their values once filled.</summary>
-    <Fact>
-    Public Sub DlgRemito_ColumnasAlAnchoDeSusValores()
-        Using dlg = DlgRemitoRecibidos()
-            Dim dgv = CType(dlg.Controls.Find("dgvRemitos", True)(0), System.Windows.Forms.DataGridView)
             For Each col In {dgv.Columns("NroColDgv"), dgv.Columns("fechahoraColDgv")}
                 Dim ancho = dgv.Rows.Cast(Of System.Windows.Forms.DataGridViewRow).Max(Function(r) System.Windows.Forms.TextRenderer.MeasureText(CStr(r.Cells(col.Index).FormattedValue), r.Cells(col.Index).InheritedStyle.Font).Width)
                 Assert.InRange(col.Width, ancho, 1000)

@@ -23,19 +23,7 @@ Public Class SesionTests
 
     ''' <summary>Presses the button and returns the texts of the message boxes it showed (each one closed).</summary>
     Private Shared Function Pulsar(f As Form, boton As String) As List(Of String)
-        Dim textos As New List(Of String)
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               For Each m In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name.Contains("MessageBox")).ToList
-                                   Dim campo = m.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                                   textos.Add(If(campo Is Nothing, m.Text, CStr(campo.GetValue(m))))
-                                   m.Close()
-                               Next
-                           End Sub
-        t.Start()
-        DirectCast(Ctl(f, boton), Button).PerformClick()
-        t.Stop()
-        Return textos
+        Return Mensajes(AddressOf DirectCast(Ctl(f, boton), Button).PerformClick)
     End Function
 
     <Fact>
