@@ -375,12 +375,13 @@ Public Class ClsCompraContable
 
     ''' <summary>
     ''' Each amount of the entry at 2 decimals, halves away from zero as the screens show them (the
-    ''' supplier owes the total as shown). The entry of each process balances in each currency: the
-    ''' cents that rounding leaves between its debits and credits go to its largest debit (negative
-    ''' in a credit note); a difference of a cent or more stays.
+    ''' supplier owes the total as shown). The entry of each process balances in each currency, in
+    ''' its conciliated and its non-conciliated part: the cents that rounding leaves between their
+    ''' debits and credits go to the part's largest debit (negative in a credit note); a difference
+    ''' of a cent or more stays.
     ''' </summary>
     Private Shared Sub RedondearAsiento()
-        For Each grupo In lstDiario.GroupBy(Function(d) Tuple.Create(d.moneda_id, d.proceso_id)).ToList
+        For Each grupo In lstDiario.GroupBy(Function(d) Tuple.Create(d.moneda_id, d.proceso_id, d.conciliado)).ToList
             Dim diferencia = Math.Truncate(grupo.Sum(Function(d) d.haber - d.debe) * 100) / 100
             For Each d In grupo
                 d.debe = Math.Round(d.debe, 2, MidpointRounding.AwayFromZero) : d.haber = Math.Round(d.haber, 2, MidpointRounding.AwayFromZero)
@@ -394,11 +395,11 @@ Public Class ClsCompraContable
         'compras de materiales
         Dim importe As Decimal = 0
         Dim conciliado As Boolean
-        ' Without a pass state, conciliated invoices post net price times quantity rounded to 2
-        ' decimals, and others post raw price times quantity.
+        ' Without a pass state, conciliated invoices post net price times quantity, and others
+        ' post raw price times quantity; RedondearAsiento rounds them.
         If concilAzul Is Nothing Then
             If Factura.conciliado Then
-                importe = System.Math.Round(fl.v_PrecioSinIva * fl.cantidad, 2)
+                importe = fl.v_PrecioSinIva * fl.cantidad
             Else
                 importe = fl.precio * fl.cantidad
             End If
@@ -491,7 +492,7 @@ Public Class ClsCompraContable
         Dim debe As Decimal = 0
         If concilAzul Is Nothing Then
             If fechaCotizacion = Nothing Then
-                debe = System.Math.Round(fl.v_montoIvaPeso, 2)
+                debe = fl.v_montoIvaPeso
             Else
                 debe = fl.v_montoIvaPesoCotizadoAFecha(fechaCotizacion)
             End If

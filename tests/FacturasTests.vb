@@ -96,19 +96,28 @@ Public Class FacturasTests
     ''' A line with a bonificacion: goods before it and its VAT against the bonificacion with its VAT.
     ''' Autorizar OC, Cargar factura on an order of cable (7 % off), oil at 10.5 (4 % off), a service
     ''' and an expense: the lines post rounded, and the supplier is owed the 185798.63 shown, to the
-    ''' cent of the entry's debits.
+    ''' cent of the entry's debits. Then an order of lines whose VAT each ends in .xx49 and one of
+    ''' 100.50, whose VAT of 21.105 posts as the 21.11 shown.
     ''' </summary>
     <Fact>
     Public Sub FacturaCompraCantidad_Bonificaciones_AsientoBalanceadoAlCentavo()
-        For Each orden In {False, True}
+        For Each caso In {0, 1, 2}
+            Dim orden = caso > 0
             Dim cls As New ClsFacturaCompraCantidad
             cls.Proveedor.FillByproveedor(If(orden, 1, 25), ClsVariablesSesion.Instancia.getConn)
             With cls.Factura
                 .tipo_factura = "COMPRA" : .conciliado = True : .EstadoFila = "N"c : .tipo = "A"
                 .Entidad = cls.Proveedor.Entidad : .entidad_id = cls.Proveedor.entidad_id
-                .nro_factura = If(orden, "0004-00041501", "0012-00010500") : .fecha = ClsMain.FechaHoy
+                .nro_factura = {"0012-00010500", "0004-00041501", "0004-00041502"}(caso) : .fecha = ClsMain.FechaHoy
             End With
-            If orden Then
+            If caso = 2 Then
+                cls.lstOrdenCompraLinea.AddRange({
+                    New ordencompra_linea With {.descripcion = "CABLE", .producto_id = 4, .cantidad = 1, .importe = 100.69D, .iva = 21, .sucursal_id = 3},
+                    New ordencompra_linea With {.descripcion = "MARTILLO", .producto_id = 2, .cantidad = 1, .importe = 200.69D, .iva = 21, .sucursal_id = 3},
+                    New ordencompra_linea With {.descripcion = "INSTALACION", .servicio_id = 20001, .cantidad = 1, .importe = 300.69D, .iva = 21, .sucursal_id = 3},
+                    New ordencompra_linea With {.descripcion = "FLETE", .gasto_tipo_id = 1, .cantidad = 1, .importe = 100.5D, .iva = 21, .sucursal_id = 3}})
+                cls.CargarOrdenEnFactura()
+            ElseIf orden Then
                 cls.lstOrdenCompraLinea.AddRange({
                     New ordencompra_linea With {.descripcion = "CABLE", .producto_id = 1, .cantidad = 110, .importe = 402.15D, .iva = 21, .bonif1 = 7, .sucursal_id = 3},
                     New ordencompra_linea With {.descripcion = "ACEITE", .producto_id = 2, .cantidad = 18, .importe = 2745.3D, .iva = 10.5D, .bonif1 = 4, .sucursal_id = 3},
@@ -119,7 +128,7 @@ Public Class FacturasTests
                 cls.Factura.lst_FacturaLinea.Add(New factura_linea With {.EstadoFila = "N"c, .descripcion = "CUBIERTA 195/65 R15 ENERGY",
                                                                         .cantidad = 8, .precio = 95000, .bonificacion = 38000, .iva = 21})
             End If
-            Dim total = If(orden, 185798.63D, 722000D)
+            Dim total = {722000D, 185798.63D, 850.11D}(caso)
             Assert.Equal(total, Math.Round(CDec(cls.Factura.v_TotalFactura), 2))
             cls.IniciarTrn()
             cls.PersistirFacturaCompra()
@@ -127,6 +136,7 @@ Public Class FacturasTests
             Dim p = cls.Factura.proceso_id
             Assert.Equal(total, Cuenta("SELECT SUM(haber) FROM libro_diario WHERE proceso_id = @p AND cuenta_id = 21100001", "@p", p))
             Assert.Equal(0D, Cuenta("SELECT SUM(debe - haber) FROM libro_diario WHERE proceso_id = @p", "@p", p))
+            If caso = 2 Then Assert.Equal(1D, Cuenta("SELECT COUNT(*) FROM libro_diario WHERE proceso_id = @p AND cuenta_id = 11500001 AND debe = 21.11", "@p", p))
         Next
     End Sub
 

@@ -101,27 +101,34 @@ Public Class GestionFacturasTests
     ''' "Cargar gasto de caja" (FrmRegistracionProv with EFECTIVO): 10 for a net 48400.40 at 21, 3 for
     ''' 1234.50 at 10.5, 7 for 1000 at 21 and a perception of 987.65, 62126.26 in all. The invoice's
     ''' entry and the cash payment's, each under its own process, balance to the cent on that total.
+    ''' Then 48400.50 and 12345.50 at 21 with an extra of U$S 100: the conciliated part and the
+    ''' extra's each balance, the extra's MONEDA EXTRANJERA at its pair's 105000.
     ''' </summary>
     <Fact>
     Public Sub Registrar_GastoDeCajaEnEfectivo_CadaProcesoBalanceaAlCentavo()
-        Dim cls = Nuevo(1, "COMPRA", "0001-00000126", 58564.484D, percepcion:=987.65D)
-        cls.Factura.lst_FacturaLinea(0).cantidad = 10
-        For Each linea In {({3D, 1234.5D, 10.5D}), ({7D, 1000D, 21D})}
-            Dim fl As New factura_linea With {.descripcion = "Flete", .cantidad = linea(0), .gasto_tipo_id = 1, .entidad_id = 1101,
-                                              .sucursal_id = 3, .iva = linea(2), .EstadoFila = "N"c, .Factura = cls.Factura}
-            fl.lst_Factura_Linea_Precio.Add(New factura_linea_precio With {.moneda_id = 1, .importe = linea(1) * (100 + linea(2)) / 100, .conciliado = True, .Factura_linea = fl})
-            cls.Factura.lst_FacturaLinea.Add(fl)
+        For Each dolares In {0D, 100D}
+            Dim nro = If(dolares = 0, "0001-00000126", "0001-00000127")
+            Dim cls = If(dolares = 0, Nuevo(1, "COMPRA", nro, 58564.484D, percepcion:=987.65D), Nuevo(1, "COMPRA", nro, 58564.605D))
+            cls.Factura.lst_FacturaLinea(0).cantidad = 10
+            For Each linea In If(dolares = 0, {({3D, 1234.5D, 10.5D}), ({7D, 1000D, 21D})}, {({1D, 12345.5D, 21D})})
+                Dim fl As New factura_linea With {.descripcion = "Flete", .cantidad = linea(0), .gasto_tipo_id = 1, .entidad_id = 1101,
+                                                  .sucursal_id = 3, .iva = linea(2), .EstadoFila = "N"c, .Factura = cls.Factura}
+                fl.lst_Factura_Linea_Precio.Add(New factura_linea_precio With {.moneda_id = 1, .importe = linea(1) * (100 + linea(2)) / 100, .conciliado = True, .Factura_linea = fl})
+                cls.Factura.lst_FacturaLinea.Add(fl)
+            Next
+            If dolares > 0 Then cls.Factura.lst_FacturaExtra.Add(New factura_extra With {.moneda_id = 2, .importe = dolares})
+            Dim efectivo As New forma_pago
+            efectivo.FillByforma_pago(1, ClsVariablesSesion.Instancia.getConn)
+            cls.AdecuarPreciosDeLineas()
+            cls.IniciarTrn() : cls.PersistirFacturaCompra(False, efectivo) : cls.getTrn.Commit()
+            Dim sql = "SELECT SUM({0}) FROM libro_diario WHERE comprobante = '" & nro & "' AND cuenta_id = {1} AND conciliado"
+            Dim total = If(dolares = 0, 62126.26D, 73502.66D)
+            Assert.Equal({total, total, total}, {Valor(String.Format(sql, "haber", 21100001)), Valor(String.Format(sql, "debe", 21100001)), Valor(String.Format(sql, "haber", 11100001))})
+            Assert.Equal(2D, Valor("SELECT COUNT(DISTINCT proceso_id) FROM libro_diario WHERE comprobante = @c", "@c", nro))
+            Assert.Equal(0D, Valor("SELECT COUNT(*) FROM (SELECT proceso_id FROM libro_diario WHERE comprobante = @c GROUP BY proceso_id, conciliado, moneda_id HAVING SUM(debe - haber) <> 0) x", "@c", nro))
+            If dolares > 0 Then Assert.Equal(105000D, Valor("SELECT SUM(debe) FROM libro_diario WHERE comprobante = @c AND cuenta_id = 14001 AND moneda_id = 1", "@c", nro))
         Next
-        Dim efectivo As New forma_pago
-        efectivo.FillByforma_pago(1, ClsVariablesSesion.Instancia.getConn)
-        cls.AdecuarPreciosDeLineas()
-        cls.IniciarTrn() : cls.PersistirFacturaCompra(False, efectivo) : cls.getTrn.Commit()
-        Const sql = "SELECT SUM({0}) FROM libro_diario WHERE comprobante = '0001-00000126' AND cuenta_id = {1}"
-        Assert.Equal({62126.26D, 62126.26D, 62126.26D}, {Valor(String.Format(sql, "haber", 21100001)), Valor(String.Format(sql, "debe", 21100001)), Valor(String.Format(sql, "haber", 11100001))})
-        Assert.Equal(2D, Valor("SELECT COUNT(DISTINCT proceso_id) FROM libro_diario WHERE comprobante = '0001-00000126'"))
-        Assert.Equal(0D, Valor("SELECT COUNT(*) FROM (SELECT proceso_id FROM libro_diario WHERE comprobante = '0001-00000126' GROUP BY proceso_id HAVING SUM(debe - haber) <> 0) x"))
     End Sub
-
     ' FrmRemitosProveedor's "Generar Nota de Crédito" on remito 30005 (goods sent back to supplier 1):
     ' FrmRegistracionProv saves a credit note tied to the remito's line. Two expenses added on its
     ' expense tab show as rows of their own, and the note's entry (amounts negative, VAT of
