@@ -121,14 +121,15 @@ Public Class GestionFacturasTests
             efectivo.FillByforma_pago(1, ClsVariablesSesion.Instancia.getConn)
             cls.AdecuarPreciosDeLineas()
             cls.IniciarTrn() : cls.PersistirFacturaCompra(False, efectivo) : cls.getTrn.Commit()
-            Dim sql = "SELECT SUM({0}) FROM libro_diario WHERE comprobante = '" & nro & "' AND cuenta_id = {1} AND conciliado"
+            Const sql = "SELECT SUM({0}) FROM libro_diario WHERE comprobante = @c AND cuenta_id = {1} AND conciliado"
             Dim total = If(dolares = 0, 62126.26D, 73502.66D)
-            Assert.Equal({total, total, total}, {Valor(String.Format(sql, "haber", 21100001)), Valor(String.Format(sql, "debe", 21100001)), Valor(String.Format(sql, "haber", 11100001))})
+            Assert.Equal({total, total, total}, {Valor(String.Format(sql, "haber", 21100001), "@c", nro), Valor(String.Format(sql, "debe", 21100001), "@c", nro), Valor(String.Format(sql, "haber", 11100001), "@c", nro)})
             Assert.Equal(2D, Valor("SELECT COUNT(DISTINCT proceso_id) FROM libro_diario WHERE comprobante = @c", "@c", nro))
             Assert.Equal(0D, Valor("SELECT COUNT(*) FROM (SELECT proceso_id FROM libro_diario WHERE comprobante = @c GROUP BY proceso_id, conciliado, moneda_id HAVING SUM(debe - haber) <> 0) x", "@c", nro))
             If dolares > 0 Then Assert.Equal(105000D, Valor("SELECT SUM(debe) FROM libro_diario WHERE comprobante = @c AND cuenta_id = 14001 AND moneda_id = 1", "@c", nro))
         Next
     End Sub
+
     ' FrmRemitosProveedor's "Generar Nota de Crédito" on remito 30005 (goods sent back to supplier 1):
     ' FrmRegistracionProv saves a credit note tied to the remito's line. Two expenses added on its
     ' expense tab show as rows of their own, and the note's entry (amounts negative, VAT of
