@@ -115,10 +115,12 @@ Public Class ClsAutorizarOrdenesCompra
         End If
     End Sub
     Public Sub PersistirOrdenCompra(Optional recibirOrden As Boolean = False)
-        Dim descripcion As String = "Eliminacion de Orden de Compra: " & Ordencompra.Proveedor.razon_social & " - Nro. " & Ordencompra.vPrefNro & " - Fecha: " & Ordencompra.fecha
-        Dim l As New modEntities.log("ELIMINA ORDEN COMPRA", "ordencompra", descripcion)
-        l.setAdicional("id", Ordencompra.id)
-        l.Insert(getConn, gettrn)
+        If Ordencompra.EstadoFila = "D" Then
+            Dim descripcion As String = "Eliminacion de Orden de Compra: " & Ordencompra.Proveedor.razon_social & " - Nro. " & Ordencompra.vPrefNro & " - Fecha: " & Ordencompra.fecha
+            Dim l As New modEntities.log("ELIMINA ORDEN COMPRA", "ordencompra", descripcion)
+            l.setAdicional("id", Ordencompra.id)
+            l.Insert(getConn, gettrn)
+        End If
         With Ordencompra
             ' Links are deleted before their line, and lines before the order, so no child row is
             ' left pointing at a removed parent.
