@@ -212,7 +212,7 @@ Public Class ClsCompraContable
         'LE AGREGO EL TOTAL DE LA FACTURA CONCILIADA YA SEA FACTURA AL PROVEEDOR O PAGO DE IMPUESTOS
         CuentaId = modEntities.ClsEnumerados.Instancia.Cuentas.Where(Function(c) c.madre_id = 21100000 And c.Moneda.TienenMismaBase(M)).ToList().First().id
         importe = Factura.v_TotalFactura
-        myDiario = New modEntities.libro_diario(CuentaId, 0, importe, Factura.conciliado, FechaHoy, Factura.proceso_id, Factura.entidad_id, M.id, Factura.conciliado)
+        myDiario = New modEntities.libro_diario(CuentaId, 0, importe, Factura.conciliado, FechaHoy, Factura.proceso_id, Factura.entidad_id, M.id, Factura.v_real)
         myDiario.comprobante = Factura.nro_factura
         myDiario.vencimiento = Factura.fecha
 
@@ -399,10 +399,11 @@ Public Class ClsCompraContable
             End If
         End If
 
-        ' With an order linked to a real invoice, the line entry itself is never added. It only
-        ' serves as the template cloned for each material and labour entry below. The Else branch
-        ' adds it only when there is no order or the invoice is not real.
-        If fl.orden_id > 0 And Factura.v_real Then
+        ' In the two-pass posting, with an order linked to a real invoice, the line entry itself is
+        ' never added. It only serves as the template cloned for each material and labour entry
+        ' below. The Else branch adds it when there is no order, the invoice is not real, or the
+        ' posting is single-pass.
+        If fl.orden_id > 0 And Factura.v_real And concilAzul IsNot Nothing Then
             'SE ASIENTA EN LINEAS LA PARTE CONTABLE DE LAS ORDENES
             'YA SE PUEDE CONTROLAR LA GANANCIA DE TRABAJOS DESDE EL ASIENTO CONTABLE
             'NORMAL ES QUE LA ORDEN SI SE VA CON 0 GANANCIA CUANDO SE PUEDE COMPRAR EN MONEDA EXTRANJERA
@@ -678,7 +679,7 @@ Public Class ClsCompraContable
         End If
 
         ' Posting stops with an exception when no such child account exists.
-        If Cuenta_Id = 0 Then Throw New Exception("No se encontró la cuenta de Proveedor " & cuentaProv.id)
+        If Cuenta_Id = 0 Then Throw New Exception("No se encontró la cuenta de Proveedor " & If(cuentaProv, CuentaMadreProveedor).id)
 
         'SI ES UNA PUSO VENCIMIENTO CON PD O PAGO DETALLE ENTONCES DEBE ASENTAR CADA VENCIMIENTO
         'EL PAGO DETALLE LO UTILIZA EL INGRESO DE FACTURAS PARA INCLUIR PAGOS EN CUOTAS
@@ -698,9 +699,8 @@ Public Class ClsCompraContable
             ' other pass adds no supplier debt for this invoice.
             If Factura.lst_PagoDetalle.Count > 0 Then
                 If concilAzul = Factura.conciliado And importe <> 0 Then
-                    ' Takes only instalments paid in the debt's currency base, or all of them when
-                    ' M is currency 1.
-                    For Each pd In Factura.lst_PagoDetalle.Where(Function(det) det.Forma_pago.Moneda.TienenMismaBase(monedaDeuda) Or M.id = 1).ToList
+                    ' Takes only instalments paid in the debt's currency base.
+                    For Each pd In Factura.lst_PagoDetalle.Where(Function(det) det.Forma_pago.Moneda.TienenMismaBase(monedaDeuda)).ToList
                         ' In the same base the instalment amount is used as is. Otherwise it goes
                         ' through currency 1: debt currency to currency 1, then to M.
                         If M.TienenMismaBase(pd.Forma_pago.Moneda) Then
