@@ -451,7 +451,7 @@ Public Class ClsCompraContable
             ' preguntar de si es real y si el comprobante no regitra pagos
             'filtrar por estando azul o blanco
             Dim importePst As Decimal = 0
-            Dim mismoConcilAzul As Boolean = Factura.conciliado = concilAzul
+            Dim mismoConcilAzul As Boolean = Factura.conciliado = conciliado
             If mismoConcilAzul Then
                 ' With M id 1 all material orders are taken and converted when needed; otherwise
                 ' only orders in M's base currency.
@@ -619,7 +619,7 @@ Public Class ClsCompraContable
                 If M.TienenMismaBase(oPagoDet.Forma_pago.Moneda) Then
                     importeProv = oPagoDet.importe
                 Else
-                    importeProv = M.CotizarDePeso(M.Cotizar(oPagoDet.importe))
+                    importeProv = M.CotizarDePeso(oPagoDet.Forma_pago.Moneda.Cotizar(oPagoDet.importe))
                 End If
                 Dim oDiario = New libro_diario(cuentaId, 0, importeProv, Factura.conciliado, oPagoDet.vencimiento, Factura.proceso_id, Factura.entidad_id, M.id, Not azul, Factura.nro_factura, oPagoDet.cuota, cants)
                 If oDiario.v_Importe <> 0 Then lstDiario.Add(oDiario)
@@ -694,7 +694,7 @@ Public Class ClsCompraContable
             cid = cuentaProv.id
         End If
         If cid = 0 Then
-            Throw New Exception("No se encontró la cuenta de Proveedor " & cuentaProv.id)
+            Throw New Exception("No se encontró la cuenta de Proveedor " & If(cuentaProv Is Nothing, CuentaMadreProveedor.id, cuentaProv.id))
         End If
 
         ' Conciliated-side posting: one credit for the whole debt, with v_real false.
@@ -702,7 +702,7 @@ Public Class ClsCompraContable
             Diario = New libro_diario(cid, 0, haber, conciliado, vencimiento, Factura.proceso_id, Factura.entidad_id, M.id, Not azul, Factura.nro_factura)
             If Diario.v_Importe <> 0 Then lstDiario.Add(Diario)
         ElseIf Factura.lst_PagoDetalle.Count > 0 AndAlso concilAzul = Factura.conciliado AndAlso haber <> 0 Then
-            For Each oPagoDet As pago_detalle In Factura.lst_PagoDetalle.Where(Function(det) det.Forma_pago.Moneda.TienenMismaBase(monedaDeuda) Or M.id = 1).ToList
+            For Each oPagoDet As pago_detalle In Factura.lst_PagoDetalle.Where(Function(det) det.Forma_pago.Moneda.TienenMismaBase(monedaDeuda)).ToList
                 If M.TienenMismaBase(oPagoDet.Forma_pago.Moneda) Then
                     haber = oPagoDet.importe
                 Else
