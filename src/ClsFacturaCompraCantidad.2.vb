@@ -392,7 +392,7 @@ Public Class ClsFacturaCompraCantidad
                         .fechahora = ClsMain.FechaHora
                         .factura_linea_id = nfl.id
                         .Insert(Me.getConn, Me.gettrn)
-                        .Cheque.rechazado = ClsMain.FechaHora
+                        .Cheque.rechazado = .fechahora
                         .Cheque.Update(Me.getConn, Me.gettrn)
                     End With
                 End If
@@ -621,10 +621,10 @@ Public Class ClsFacturaCompraCantidad
         End If
         For Each lp In fl.vListaPrecioActualizar
             With lp
-                ' These two have no initializer. In VB a local declared inside a loop keeps its
-                ' value from the previous pass until it is reassigned.
-                Dim pcUtilidad As producto_calculo
-                Dim pcPrecioVenta As producto_calculo
+                ' These two start as Nothing on every pass, so a row from one price list is not
+                ' carried into the next.
+                Dim pcUtilidad As producto_calculo = Nothing
+                Dim pcPrecioVenta As producto_calculo = Nothing
                 'Actualizamos el costo bruto
                 'Si costo bruto se encuentra en el formulario
                 If fl.vListaTipoProdCalculoActualizar.Exists(Function(tpc As tipo_producto_calculo) tpc.tipo = "COSTO BRUTO" AndAlso tpc.formacalculo = "Importe") Then
@@ -826,7 +826,7 @@ Public Class ClsFacturaCompraCantidad
                     If Not lstProdGrupo.Exists(Function(p) p.id = fl.Producto.id) Then
                         lstProdGrupo.Add(fl.Producto)
                         Dim lstProCosMes As New List(Of producto)
-                        fl.Producto.vGrupoComponenteCosto.vListaTipoProdCalculoActualizar = fl.vListaTipoProdCalculoActualizar.Where(Function(x) Producto.vGrupoComponenteCosto.vlstComponentesGrupoActualizables.Exists(Function(y) y = x.tipo)).ToList()
+                        fl.Producto.vGrupoComponenteCosto.vListaTipoProdCalculoActualizar = fl.vListaTipoProdCalculoActualizar.Where(Function(x) fl.Producto.vGrupoComponenteCosto.vlstComponentesGrupoActualizables.Exists(Function(y) y = x.tipo)).ToList()
                         lstProCosMes = modStock.ClsProductoGrupo.ObtenerProdParaActualizar(fl.Producto, lstProdGrupo, False)
                         If lstProCosMes.Any Then
                             lstProductos.AddRange(lstProCosMes)
@@ -1505,10 +1505,10 @@ Public Class ClsFacturaCompraCantidad
                     .Servicio = Nothing
                     .cantidad = agrupado.v_cantReingresar
                     Dim p As producto = agrupado.Producto
-                    p.listaPrecioId = cfg_Configuracion.Param_LISTA_PRECIO_DEFECTO.id
                     If p.id = 0 Then
                         p = agrupado.Producto_Stk.Producto
                     End If
+                    p.listaPrecioId = cfg_Configuracion.Param_LISTA_PRECIO_DEFECTO.id
                     'Tomamos el precio de la ultima lista del producto 
                     Dim vcibruto = p.vCostoBruto
                     ' The price includes IVA. Example: cost 100 at 21% gives 121. The line's own
@@ -1527,7 +1527,7 @@ Public Class ClsFacturaCompraCantidad
                             .vCostoBrutoAct = vcibruto
                         End If
                     End If
-                    If Not .Producto.v_EsPrecioCalculado Then
+                    If Not p.v_EsPrecioCalculado Then
                         .vPrecioVtaAct = p.vPrecioVta
                     End If
                     .vAdicUtilidad = p.ObtenerUtilidad(p.lstProductoCalculo.FindAll(Function(x) x.empresa_id = ClsVariablesSesion.Instancia.Empresa.id), True, Nothing, 0, 0)
@@ -1542,7 +1542,7 @@ Public Class ClsFacturaCompraCantidad
                     Dim rlrl As New factura_linea_remito_linea
                     ' The link is marked "N" and is written when the line is saved.
                     rlrl.Remito_linea = agrupado.rl
-                    rlrl.remito_linea_id = agrupado.id
+                    rlrl.remito_linea_id = agrupado.rl.id
                     rlrl.EstadoFila = "N"
                     .lst_factura_Linea_Remito_Linea.Add(rlrl)
 
