@@ -690,6 +690,8 @@ Public Class ClsFacturaCompraCantidad
         End If
 
         For Each lpActualizar In lstListaPrecio
+            pc_Util = Nothing
+            pc_PrecioVenta = Nothing
             'costo bruto
             If Not fl.vListaTipoProdCalculoActualizar.Exists(Function(tpc)
                                                                  Return tpc.tipo = "COSTO BRUTO" _
@@ -1009,7 +1011,7 @@ Public Class ClsFacturaCompraCantidad
 
                 fl.Producto.vGrupoComponenteCosto.vListaTipoProdCalculoActualizar =
                     fl.vListaTipoProdCalculoActualizar.Where(Function(x)
-                                                                 Return Producto.vGrupoComponenteCosto.vlstComponentesGrupoActualizables.Exists(Function(y) y = x.tipo)
+                                                                 Return fl.Producto.vGrupoComponenteCosto.vlstComponentesGrupoActualizables.Exists(Function(y) y = x.tipo)
                                                              End Function).ToList
 
                 lstProdGrupoActCost = modStock.ClsProductoGrupo.ObtenerProdParaActualizar(fl.Producto, lstProdAct, False)
@@ -1666,6 +1668,7 @@ Public Class ClsFacturaCompraCantidad
                     Factura.lst_FacturaLinea.Add(FacturaLinea)
                 End With
             Else
+                FacturaImpuesto = Nothing
                 With FacturaImpuesto
                     .Factura = Factura
                     ' First throws when no tax matches the id.
@@ -1751,7 +1754,7 @@ Public Class ClsFacturaCompraCantidad
                             .vCostoBrutoAct = costoBruto
                         End If
                     End If
-                    If Not .Producto.v_EsPrecioCalculado Then
+                    If Not prod.v_EsPrecioCalculado Then
                         .vPrecioVtaAct = prod.vPrecioVta
                     End If
                     .vAdicUtilidad = prod.ObtenerUtilidad(prod.lstProductoCalculo.FindAll(Function(x) _
@@ -1766,7 +1769,7 @@ Public Class ClsFacturaCompraCantidad
                     .nro_remito = oRemito.num_remito
                     Dim factLinea_remitoLinea As New Entities.factura_linea_remito_linea
                     factLinea_remitoLinea.Remito_linea = gp.rl
-                    factLinea_remitoLinea.remito_linea_id = gp.id
+                    factLinea_remitoLinea.remito_linea_id = gp.rl.id
                     factLinea_remitoLinea.EstadoFila = "N"
                     .lst_factura_Linea_Remito_Linea.Add(factLinea_remitoLinea)
                 End With
