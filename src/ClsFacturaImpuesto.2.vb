@@ -253,6 +253,9 @@ Public Class ClsFacturaImpuesto
                         End If
                     End With
 
+                    .Proceso.comprobante = .nro_factura
+                    .Proceso.InsertUpdate(Me.getConn, Me.gettrn)
+
                 End If
 
                 ' The header is saved before its lines so that .id is available as their
@@ -534,6 +537,7 @@ Public Class ClsFacturaImpuesto
         Next
         If errores.Trim <> "" Then
             errores = "** Errores de Cálculos de Cupones - Factura Nro " & fact.nro_factura & " **" & vbNewLine & vbNewLine & errores
+            MessageBox.Show(errores, "Atención", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End If
 
     End Sub
@@ -755,6 +759,8 @@ Public Class ClsFacturaImpuesto
 
                         'anoto el lote en la lista
                         lstLotes.Add(pag.PagoTarjeta.Lote_)
+                    Else
+                        Continue For
                     End If
 
                 Else
@@ -851,7 +857,7 @@ Public Class ClsFacturaImpuesto
 
                         ' The log row is written inside the transaction, so a rollback removes it
                         ' too.
-                        Dim obs As String = "ANULACION FACTURA PAGO IMPUESTO " & .nro_factura & ". Fecha: " & .fecha & ". Entidad: " & .AyNentidad & ". Importe: $" & .v_TotalFactura
+                        Dim obs As String = "ANULACION FACTURA PAGO IMPUESTO " & .nro_factura & ". Fecha: " & .fecha & ". Entidad: " & .AyNentidad & ". Importe: $" & .v_TotalFactura & ". Motivo: " & observacion
                         Dim log_anul = New modEntities.log("ANULACION FACTURA PAGO IMPUESTO", "factura", obs)
                         log_anul.setAdicional("id", .id)
                         log_anul.Insert(Me.getConn, Me.gettrn)
