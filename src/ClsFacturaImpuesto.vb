@@ -660,6 +660,8 @@ Public Class ClsFacturaImpuesto
                         lte.Lote = PT.PagoTarjeta.Lote_
                         lte.PersistirLote(getConn, gettrn)
                         lstLote.Add(PT.PagoTarjeta.Lote_)
+                    Else
+                        Continue For
                     End If
                 Else
                     lte.Lote = lt
