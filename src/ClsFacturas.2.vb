@@ -540,7 +540,7 @@ Public Class ClsFacturas
             ' otherwise. A product group takes the first line's pending quantity, while a stock
             ' group adds up the pending quantity of all its lines.
             Dim lstLinAgrupadas = (From rl In UnRemito.lst_RemitoLinea
-                                   Group rl By producto_id = If(rl.producto_stk_id > 0, rl.producto_stk_id, rl.producto_id) Into linea = Group).Select(Function(b) New With {
+                                   Group rl By producto_id = If(rl.producto_stk_id > 0, rl.producto_stk_id, rl.producto_id), esStk = rl.producto_stk_id > 0 Into linea = Group).Select(Function(b) New With {
                                         .cantidad = b.linea.Sum(Function(x) x.cantidad),
                                         .v_cantReingresar = If(b.linea.First.producto_id > 0, b.linea.First.v_CantPendienteIngr, b.linea.Sum(Function(x) x.v_CantPendienteIngr)),
                                         .descripcion = b.linea.First.descripcion,
@@ -853,6 +853,7 @@ Public Class ClsFacturas
                 Factura.lst_FacturaLinea.Add(FacturaLinea)
 
             End If
+            fDetalle.Dispose()
         Next
     End Sub
 
@@ -1225,12 +1226,14 @@ Public Class ClsFacturas
 
                     hayNuevos = True
                     ' History is saved for every stored row first. Then the supplier's gross-cost
-                    ' amounts are deleted, and so are its IVA and SUNTUARIO rows on conciliated
-                    ' invoices, so that the reinsert below does not duplicate them.
+                    ' amounts that are being rewritten are deleted, and so are its IVA and SUNTUARIO
+                    ' rows being rewritten on conciliated invoices, so that the reinsert below does
+                    ' not duplicate them.
                     For Each pci In lstProdCalOri
                         pci.GuardarHistorial(Nothing)
                         If pci.proveedor_id = Prov.id And ((pci.Tipo_producto_calculo.tipo.ToUpper = "COSTO BRUTO" And pci.Tipo_producto_calculo.formacalculo.ToUpper = "IMPORTE") Or
-                            (Fac.conciliado AndAlso {"IVA", "SUNTUARIO"}.Contains(pci.Tipo_producto_calculo.tipo.ToUpper))) Then
+                            (Fac.conciliado AndAlso {"IVA", "SUNTUARIO"}.Contains(pci.Tipo_producto_calculo.tipo.ToUpper))) AndAlso
+                            fll.Producto.lstProductoCalculo.Exists(Function(x) x.id = 0 AndAlso x.proveedor_id = pci.proveedor_id AndAlso x.empresa_id = pci.empresa_id AndAlso x.tipo_producto_calculo_id = pci.tipo_producto_calculo_id AndAlso x.moneda_id = pci.moneda_id) Then
                             pci.Delete(getConn, gettrn)
                         End If
                     Next
@@ -1506,6 +1509,7 @@ Public Class ClsFacturas
             For Each fl In .lst_FacturaLinea
                 For Each flp In fl.lst_Factura_Linea_Precio
                     flp.factura_linea_id = 0
+                    flp.id = 0
                     flp.conciliado = .conciliado
                     flp.Factura_linea = fl
                 Next
@@ -1699,7 +1703,7 @@ Public Class ClsFacturas
                 .CellTemplate = grilla.Columns(0).CellTemplate
                 .DefaultCellStyle.Format = "{N2}"
                 .AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells
-                .DefaultCellStyle = grilla.DefaultCellStyle
+                .DefaultCellStyle = grilla.DefaultCellStyle.Clone
                 .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
             End With
 
@@ -1763,7 +1767,7 @@ Public Class ClsFacturas
                 .HeaderText = IIf(factLinPrecio.conciliado, factLinPrecio.Moneda.nombre, "(" & factLinPrecio.Moneda.nombre & ")")
                 .CellTemplate = grilla.Columns(1).CellTemplate
                 .AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells
-                .DefaultCellStyle = grilla.DefaultCellStyle
+                .DefaultCellStyle = grilla.DefaultCellStyle.Clone
                 .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
             End With
             grilla.Columns.Add(newCol)
@@ -1849,7 +1853,7 @@ Public Class ClsFacturas
                     row("vGastoTipo") = .Gasto_tipo.descripcion
                     row("vEntidad") = .vEntidad
                     row("vSucursal") = .Sucursal.nombre
-                    row("factura_linea") = FacturaLinea
+                    row("factura_linea") = fl
                 End With
             End If
         End If
@@ -2005,12 +2009,12 @@ Public Class ClsFacturas
             Dim ld = .Factura.Proceso.lst_libro_diario.Find(Function(x) x.cuenta_id = .Impuesto.cuenta_id And (x.debe = .importe Or x.haber = .importe))
 
             If ld IsNot Nothing Then
+                Dim log = New log("MODIFICACION FACTURA COMPRA", "factura_impuesto", .id, "Factura " & .Factura.v_PrefijoTipoNro & " Modificación de impuesto: " & .v_ImpuestoImporte & " por " & NuevoImpuesto.nombre & ".")
                 ld.cuenta_id = NuevoImpuesto.cuenta_id
                 ld.Update(getConn, gettrn)
                 .Impuesto = NuevoImpuesto
                 .impuesto_id = NuevoImpuesto.id
                 .Update(getConn, gettrn)
-                Dim log = New log("MODIFICACION FACTURA COMPRA", "factura_impuesto", .id, "Factura " & .Factura.v_PrefijoTipoNro & " Modificación de impuesto: " & .v_ImpuestoImporte & " por " & NuevoImpuesto.nombre & ".")
                 log.Insert(getConn, gettrn)
 
             Else
