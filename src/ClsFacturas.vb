@@ -761,6 +761,7 @@ Public Class ClsFacturas
                 End With
                 Factura.lst_FacturaLinea.Add(FacturaLinea)
             End If
+            frm.Dispose()
 
         Next
     End Sub
@@ -1768,7 +1769,7 @@ Public Class ClsFacturas
                     Drow("vGastoTipo") = .Gasto_tipo.descripcion
                     Drow("vEntidad") = .vEntidad
                     Drow("vSucursal") = .Sucursal.nombre
-                    Drow("factura_linea") = FacturaLinea
+                    Drow("factura_linea") = fl
                 End With
             End If
         End If
@@ -1908,6 +1909,7 @@ Public Class ClsFacturas
         With FcImp
             ' The entry is matched by the old tax's account and by the amount on either side.
             Dim ld = .Factura.Proceso.lst_libro_diario.Find(Function(x) x.cuenta_id = .Impuesto.cuenta_id And (x.debe = .importe Or x.haber = .importe))
+            Dim LogAuditoria As New Entidad.log("MODIFICACION FACTURA COMPRA", "factura_impuesto", .id, "Factura " & .Factura.v_PrefijoTipoNro & " Modificación de impuesto: " & .v_ImpuestoImporte & " por " & NuevoImpuesto.nombre & ".")
             If ld IsNot Nothing Then
                 ld.cuenta_id = NuevoImpuesto.cuenta_id
                 ld.Update(getConn, gettrn)
@@ -1918,7 +1920,6 @@ Public Class ClsFacturas
             Else
                 Throw New Exception("No se encontro la registracion contable para la cuenta " & .Impuesto.Cuenta.descripcion & " por un importe de " & .importe)
             End If
-            Dim LogAuditoria As New Entidad.log("MODIFICACION FACTURA COMPRA", "factura_impuesto", .id, "Factura " & .Factura.v_PrefijoTipoNro & " Modificación de impuesto: " & .v_ImpuestoImporte & " por " & NuevoImpuesto.nombre & ".")
             LogAuditoria.Insert(getConn, gettrn)
         End With
     End Sub
