@@ -88,7 +88,11 @@ Friend Class ClsImportar
                         ' Find returns Nothing when no product has this supplier code. The
                         ' Producto getter then hands back a new producto, so reading .Producto.id
                         ' never fails on Nothing.
-                        .Producto = lstProd.Find(Function(x) x.cod_bar_proveedor = row("cod_prov"))
+                        If row.Table.Columns.Contains("cod_prov") Then
+                            .Producto = lstProd.Find(Function(x) x.cod_bar_proveedor = row("cod_prov"))
+                        Else
+                            BuscarProducto(row, MiPrecio)
+                        End If
                         If .Producto.id > 0 Then
                             If Not row.IsNull("precio") Then
                                 MiPrecio.precio = row("precio")
@@ -99,7 +103,7 @@ Friend Class ClsImportar
                                     MiPrecio.precio = Math.Round(MiPrecio.precio, 0)
                                 End If
                             End If
-                            If Not row.IsNull("costo") Then
+                            If row.Table.Columns.Contains("costo") AndAlso Not row.IsNull("costo") Then
                                 If _CambiarFormato Then
                                     ' The dot becomes a comma before the string is converted to
                                     ' Decimal with the current culture. This serves files whose
@@ -116,7 +120,7 @@ Friend Class ClsImportar
                             MiPrecio.descripcion = MiPrecio.Producto.descripcion
                             lstPreciosGenericos.Add(MiPrecio)
                         Else
-                            Dim cat As String = "Código: " & row("codigo") & " --> Precio: " & String.Format("{0:C2}", row("precio"))
+                            Dim cat As String = "Código: " & If(row.Table.Columns.Contains("codigo"), row("codigo"), row("cod_prov")) & " --> Precio: " & String.Format("{0:C2}", row("precio"))
                             lstCodigosNoEncontrados.Add(cat)
                         End If
                     Else
@@ -131,7 +135,7 @@ Friend Class ClsImportar
                             MiPrecio.descripcion = MiPrecio.TrabajoPrecio.observacion
                             lstPreciosGenericos.Add(MiPrecio)
                         Else
-                            Dim cat As String = "Código: " & row("codigo") & " --> Precio: " & String.Format("{0:C2}", row("precio"))
+                            Dim cat As String = "Código: " & If(row.Table.Columns.Contains("codigo"), row("codigo"), row("id")) & " --> Precio: " & String.Format("{0:C2}", row("precio"))
                             lstCodigosNoEncontrados.Add(cat)
                         End If
                     End If
@@ -165,7 +169,7 @@ Friend Class ClsImportar
         With R
             ' Job rows are matched only by the id column. codigo is then filled from the loaded
             ' nro_trabajo, not from the sheet.
-            If Not F.IsNull("id") Then
+            If F.Table.Columns.Contains("id") AndAlso Not F.IsNull("id") Then
                 .id = F.Item("id")
                 MiTrabajoPrecio.FillBytrabajo_precio(.id, ClsVariablesSesion.Instancia.getConn)
                 .codigo = MiTrabajoPrecio.nro_trabajo
@@ -296,16 +300,16 @@ Friend Class ClsImportar
                 End With
             End If
         Else
-            ' With no existing row for the chosen type, a PRECIO VENTA row is always inserted
-            ' using precio. It takes the session company and the first currency in the list.
+            ' With no existing row for the chosen type, a row of that type is inserted using the
+            ' new amount. It takes the session company and the first currency in the list.
             Dim ProductoPrecio As New producto_calculo
             With ProductoPrecio
                 .empresa_id = ClsVariablesSesion.Instancia.Empresa.id
                 .moneda_id = ClsEnumerados.Instancia.lst_Moneda.First.id
                 .producto_id = Producto.id
-                .tipo_producto_calculo_id = ClsEnumerados.Instancia.lstTipoProductoCalculo.Find(Function(x) x.tipo = "PRECIO VENTA").id
+                .tipo_producto_calculo_id = ClsEnumerados.Instancia.lstTipoProductoCalculo.Find(Function(x) x.tipo = If(costo > 0, "COSTO BRUTO", "PRECIO VENTA")).id
                 .fechahora = FechaHora
-                .importe = precio
+                .importe = PrecioNuevo
                 .Insert(getConn, gettrn)
             End With
 
