@@ -384,9 +384,10 @@ Public Class ClsImportarComprobantesAfip
 
         texto = texto.Replace("$", "").Trim()
         Dim r As Decimal
-        ' es-AR is tried first, so "1.234,56" reads as 1234.56. The invariant culture is only the
-        ' fallback.
-        If Decimal.TryParse(texto, Globalization.NumberStyles.Number, culturaAR, r) Then
+        ' es-AR is tried only when the text has a comma, so "1.234,56" reads as 1234.56. Otherwise
+        ' the invariant culture reads the dot as decimal separator.
+        If texto.Contains(",") AndAlso
+           Decimal.TryParse(texto, Globalization.NumberStyles.Number, culturaAR, r) Then
             Return r
         End If
         If Decimal.TryParse(texto, Globalization.NumberStyles.Number,
