@@ -18,6 +18,7 @@ Partial Public Class ClsLiquidacionProv
         ' payment or retention belongs to this order.
         For Each pg In lstPagoProvProceso.FindAll(Function(p) OrdenPago.lst_PagoProv.Exists(Function(x) x.id = p.pago_prov_id) Or OrdenPago.lst_OrdenPagoRetencion.Exists(Function(x) x.id = p.orden_pago_retencion_id))
             importe = 0
+            Cuota = 0
             If pg.Pago_prov.id > 0 Then
                 fecha = pg.Pago_prov.fecha
             ElseIf pg.OrdenPagoRetencion.retencion_id > 0 Then
