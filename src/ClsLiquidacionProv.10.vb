@@ -30,6 +30,7 @@ Partial Public Class ClsLiquidacionProv
                 fecha = poProc.OrdenPagoRetencion.fecha
             End If
             prefijo = OrdenPago.nro_orden
+            Cuotas = 0
 
             ' With no account on the process, the account coded "CMPR-DZ" is used. First throws if
             ' no such account exists.
