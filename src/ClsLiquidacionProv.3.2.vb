@@ -98,7 +98,8 @@ Partial Public Class ClsLiquidacionProv
                         saldos.ld.debe -= ppp.apagar
 
                     Else
-                        saldos.ld.haber = ppp.apagar - saldos.ld.debe
+                        saldos.ld.haber += ppp.apagar - saldos.ld.debe
+                        saldos.ld.debe = 0
                     End If
                 Else
                     saldos.ld.haber += ppp.apagar
@@ -275,7 +276,7 @@ Partial Public Class ClsLiquidacionProv
         Dim p = PagoProvProceso.v_deuda - PagoProvProceso.v_pagado
         Dim np = p * -1
         Dim Text As String = np
-        Dim frm As New FrmIngresar("Indique el monto a tomar a favor", "Crédito a favor", Text, "D", p * -1)
+        Using frm As New FrmIngresar("Indique el monto a tomar a favor", "Crédito a favor", Text, "D", p * -1)
         If (frm.ShowDialog() = DialogResult.OK) Then
             PagoProv = New pago_prov
             PagoProv.Forma_pago = ClsEnumerados.Instancia.Formas_Pago.Find(Function(x) x.SoloCodigos(Cuentas.CREDITO_FAVOR_PROV))
@@ -286,6 +287,7 @@ Partial Public Class ClsLiquidacionProv
             ' Returns the entered amount, or 0 if cancelled.
             Return frm.Tag
         End If
+        End Using
         Return 0
     End Function
 
