@@ -11,8 +11,8 @@ Partial Public Class ClsLiquidacionProv
         Return (From ld In lstLibroDiario
                 Group ld By ld.Moneda.v_Base_o_Moneda.id, ld.conciliado, ld.reg_real Into Group
                 Select moneda_id = id, conciliado, reg_real, detalle = Group.First.Moneda.v_Base_o_Moneda.nombre,
-                    deuda = Group.Sum(Function(x) x.v_ImporteAcreedor) - _lstPagoProvProc_oculta.FindAll(Function(x) x.Pago_prov.fecha <> FechaHoy And x.Pago_prov.Forma_pago.operacion_conciliada = "SI" And x.Pago_prov.Forma_pago.Moneda.id = id).Sum(Function(x) x.apagar),
-                    pagado = lstPagoProvProceso.FindAll(Function(x) x.Pago_prov.Forma_pago.operacion_conciliada = "SI" And x.Pago_prov.Forma_pago.Moneda.id = id).Sum(Function(x) x.apagar)
+                    deuda = Group.Sum(Function(x) x.v_ImporteAcreedor) - _lstPagoProvProc_oculta.FindAll(Function(x) x.Pago_prov.fecha = FechaHoy And x.Pago_prov.Forma_pago.operacion_conciliada = "SI" And x.Pago_prov.Forma_pago.Moneda.id = id).Sum(Function(x) x.apagar),
+                    pagado = lstPagoProvProceso.FindAll(Function(x) x.Pago_prov.Forma_pago.operacion_conciliada = "SI" And x.Pago_prov.Forma_pago.Moneda.id = id And x.conciliado = conciliado And x.reg_real = reg_real).Sum(Function(x) x.apagar)
                 Select moneda_id, conciliado, reg_real, detalle, deuda, pagado, saldo = deuda - pagado
                 ).ToList
     End Function
