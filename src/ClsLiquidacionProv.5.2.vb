@@ -65,11 +65,13 @@ Partial Public Class ClsLiquidacionProv
                         new_anticipo.haber = itm.importe - total_anticipos - total_pagos
                         new_anticipo.debe = new_anticipo.haber
                         new_anticipo.conciliado = True
-                        lstLibroDiario.Add(new_anticipo)
-                        ''vincular cota
-                        VincularAnticipo(new_anticipo, itm.PagoProv, itm.OrdenPagoRetencion, True)
+                        If new_anticipo.haber > 0 Then
+                            lstLibroDiario.Add(new_anticipo)
+                            ''vincular cota
+                            VincularAnticipo(new_anticipo, itm.PagoProv, itm.OrdenPagoRetencion, True)
 
-                        total_anticipo = total_anticipo - new_anticipo.haber
+                            total_anticipo = total_anticipo - new_anticipo.haber
+                        End If
                         ' When the cap is not exceeded, ld keeps conciliado = True and carries the
                         ' whole advance.
                         ld.conciliado = False
