@@ -98,6 +98,8 @@ Partial Public Class ClsLiquidacionProv
 
         With OrdenPago
 
+            If .EstadoFila = "N" Then .fechahora = FechaHora
+
             ' The process is created once, and only when there is a payment or withholding to hang
             ' on it.
             If .proceso_id = 0 AndAlso (.lst_PagoProv.Count > 0 Or lstOrdenPagoRetencion.Count > 0) Then
@@ -106,11 +108,10 @@ Partial Public Class ClsLiquidacionProv
                 .proceso_id = .Proceso.Insert(getConn, gettrn)
             End If
 
-            ' A new order gets company and time. For an existing order, its lines and process rows
+            ' A new order gets its company. For an existing order, its lines and process rows
             ' are deleted so the rebuilt ones can be inserted without duplicates.
             If .EstadoFila = "N" Then
                 .empresa_id = ClsVariablesSesion.Instancia.Empresa.id
-                .fechahora = FechaHora
             Else
                 'Cada linea de la orden de pago
                 Dim lstOpLineaEliminar As List(Of orden_pago_linea) = orden_pago_linea.FillListByOrden_pago(.id, getConn)
