@@ -71,7 +71,7 @@ Partial Public Class ClsLiquidacionProv
 
             For Each grupo In lstPagoProvProcesoReal _
                             .Select(Function(ppp) New With {ppp, .esAnti = (ppp.proceso_id = 0)}) _
-                            .GroupBy(Function(a) New With {.apagar_moneda_id = a.ppp.apagar_moneda_id, .esAnti = a.esAnti}, Function(a, b) New With {
+                            .GroupBy(Function(a) New With {Key .apagar_moneda_id = a.ppp.apagar_moneda_id, Key .esAnti = a.esAnti}, Function(a, b) New With {
                                 .apagar_moneda_id = a.apagar_moneda_id,
                                 .esAnti = a.esAnti,
                                 .Group = b
