@@ -152,7 +152,7 @@ Partial Public Class ClsLiquidacionProv
                     If ld.ChequeMovimiento.id > 0 Then
                         ld.ChequeMovimiento.libro_diario_id = Nothing
                         ld.ChequeMovimiento.LibroDiario = Nothing
-                        ld.Update(getConn, gettrn)
+                        ld.ChequeMovimiento.InsertUpdate(getConn, gettrn)
                     End If
 
                     ld.Delete(getConn, gettrn)
