@@ -130,7 +130,7 @@ Partial Public Class ClsLiquidacionProv
                 If LD.ChequeMovimiento.id > 0 Then
                     LD.ChequeMovimiento.libro_diario_id = 0
                     LD.ChequeMovimiento.LibroDiario = Nothing
-                    LD.Update(getConn, gettrn)
+                    LD.ChequeMovimiento.InsertUpdate(getConn, gettrn)
                 End If
                 LD.Delete(getConn, gettrn)
             Next
