@@ -328,7 +328,7 @@ Public Class ClsMesaEntrada
                     If col.ColumnName.ToLower.Contains("v_importe_") Then
                         ' Per-currency total across all lines, matched by the column name built
                         ' from the currency name.
-                        rowT(col) = MesaEntrada.lst_MesaEntradaLinea.Sum(Function(x) x.lst_MesaEntradaMoneda.Where(Function(m) col.ColumnName.Contains(m.Moneda.nombre.ToLower.Replace(" ", ""))).Sum(Function(m) m.importe))
+                        rowT(col) = MesaEntrada.lst_MesaEntradaLinea.Sum(Function(x) x.lst_MesaEntradaMoneda.Where(Function(m) col.ColumnName = "v_importe_" & m.Moneda.nombre.ToLower.Replace(" ", "")).Sum(Function(m) m.importe))
                     ElseIf col.ColumnName.ToLower.Contains("cantidad_registrada") Then
                         rowT(col) = MesaEntrada.lst_MesaEntradaLinea.Sum(Function(x) x.cantidad_registrada)
                     ElseIf col.ColumnName.ToLower.Contains("cantidad_real") Then
