@@ -359,7 +359,7 @@ Public Class ClsMesaEntrada
                     If column.ColumnName.ToLower.Contains("v_importe_") Then
                         ' A currency column is matched to amounts by the currency name lowercased
                         ' with spaces removed, the same key used when the column was added.
-                        newRow(column) = .lst_MesaEntradaLinea.Sum(Function(x) x.lst_MesaEntradaMoneda.Where(Function(m) column.ColumnName.Contains(m.Moneda.nombre.ToLower.Replace(" ", ""))).Sum(Function(m) m.importe))
+                        newRow(column) = .lst_MesaEntradaLinea.Sum(Function(x) x.lst_MesaEntradaMoneda.Where(Function(m) column.ColumnName = "v_importe_" & m.Moneda.nombre.ToLower.Replace(" ", "")).Sum(Function(m) m.importe))
                     ElseIf column.ColumnName.ToLower.Contains("cantidad_registrada") Then
                         newRow(column) = .lst_MesaEntradaLinea.Sum(Function(x) x.cantidad_registrada)
                     ElseIf column.ColumnName.ToLower.Contains("cantidad_real") Then
