@@ -377,7 +377,7 @@ Public Class ClsPagosProveedores
             ' Keeps only third-party cheques whose last movement is an INGRESO at this branch,
             ' that is, cheques held here.
             lst = lst.Where(Function(c) c.vUltimoMovimiento.Movimiento_estado.efecto = "INGRESO" And c.vUltimoMovimiento.sucursal_id = ClsVariablesSesion.Instancia.Sucursal.id).ToList
-            lst = lst.Where(Function(l) Not lst_PagoProv.Select(Function(x) x.id).Contains(l.id)).ToList
+            lst = lst.Where(Function(l) Not lst_PagoProv.Select(Function(x) x.ChequeMovimiento.Cheque.id).Contains(l.id)).ToList
             If lst.Count > 0 Then
                 Return lst
             End If
@@ -411,7 +411,7 @@ Public Class ClsPagosProveedores
 
         ' The payment being edited is excluded by reference so it does not clash with its own
         ' number.
-        Dim pp = lst_PagoProv.Find(Function(x) x.ChequeMovimiento.Cheque.nro_cheque = nroCheque And x IsNot PagoProv)
+        Dim pp = lst_PagoProv.Find(Function(x) x.ChequeMovimiento.Cheque.nro_cheque = nroCheque And x.ChequeMovimiento.Cheque.banco_sucursal_cuenta_id = BancoSucursalCuenta.id And x IsNot PagoProv)
         If pp IsNot Nothing Then
             Return "Ya se ha cargado un cheque con este número"
         End If
