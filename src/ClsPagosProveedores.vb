@@ -377,7 +377,7 @@ Public Class ClsPagosProveedores
             Dim ChequeEnCartera As List(Of cheque) = cheque.FillListByNro(Numero, 0, "TERCERO", False, ClsVariablesSesion.Instancia.Sucursal.id, 0)
 
             ChequeEnCartera = ChequeEnCartera.Where(Function(l) l.vUltimoMovimiento.Movimiento_estado.efecto = "INGRESO" And l.vUltimoMovimiento.sucursal_id = ClsVariablesSesion.Instancia.Sucursal.id).ToList
-            ChequeEnCartera = ChequeEnCartera.Where(Function(l) Not lst_PagoProv.Select(Function(x) x.id).Contains(l.id)).ToList
+            ChequeEnCartera = ChequeEnCartera.Where(Function(l) Not lst_PagoProv.Select(Function(x) x.ChequeMovimiento.Cheque.id).Contains(l.id)).ToList
             If ChequeEnCartera.Count > 0 Then
                 Return ChequeEnCartera
             End If
@@ -397,7 +397,8 @@ Public Class ClsPagosProveedores
     Public Function GetUltimoNroCheque(ByVal BancoSucursalCuenta As banco_sucursal_cuenta) As String
         Dim ChequeNuevo As pago_prov = lst_PagoProv.FindLast(Function(x) x.ChequeMovimiento.Cheque.banco_sucursal_cuenta_id = BancoSucursalCuenta.id)
         If Not ChequeNuevo Is Nothing Then
-            Return CStr(CDbl(ChequeNuevo.ChequeMovimiento.Cheque.nro_cheque) + 1)
+            Dim nroAnterior As String = ChequeNuevo.ChequeMovimiento.Cheque.nro_cheque.Trim
+            Return (CDec(nroAnterior) + 1).ToString.PadLeft(nroAnterior.Length, "0"c)
         Else
             Return cheque.ReturnLastNro(BancoSucursalCuenta.id)
         End If
@@ -411,7 +412,7 @@ Public Class ClsPagosProveedores
         If nroCheque.Trim.Length = 0 Then
             Return "Indique el nro de cheque"
         End If
-        If Me.lst_PagoProv.Find(Function(x) x.ChequeMovimiento.Cheque.nro_cheque = nroCheque And Not x Is Me.PagoProv) IsNot Nothing Then
+        If Me.lst_PagoProv.Find(Function(x) x.ChequeMovimiento.Cheque.nro_cheque = nroCheque And x.ChequeMovimiento.Cheque.banco_sucursal_cuenta_id = BancoSucursalCuenta.id And Not x Is Me.PagoProv) IsNot Nothing Then
             Return "Ya se ha cargado un cheque con este número"
         End If
 
