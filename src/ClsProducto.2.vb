@@ -228,14 +228,17 @@ Public Class ClsProducto
                 Pp.Propiedad_valor = lstPropValor.Find(Function(x As propiedad_valor) x.id = Pp.propiedad_valor_id)
             Next
 
-            ' Components, promotions and properties are attached to each product only inside this
-            ' branch, when product properties are in use.
+            ' Properties are attached to each product only inside this branch, when product
+            ' properties are in use.
             For Each Prod In lstProducto
-                Prod.lstProductoCalculo = lstProdCalculoFiltrada.FindAll(Function(x As producto_calculo) x.producto_id = Prod.id)
-                Prod.lst_Promocion_linea = lstPromLinea.FindAll(Function(x As promocion_linea) x.producto_id = Prod.id)
                 Prod.lst_PropiedadProducto = lstPropProd.FindAll(Function(x As propiedad_producto) x.producto_id = Prod.id)
             Next
         End If
+
+        For Each Prod In lstProducto
+            Prod.lstProductoCalculo = lstProdCalculoFiltrada.FindAll(Function(x As producto_calculo) x.producto_id = Prod.id)
+            Prod.lst_Promocion_linea = lstPromLinea.FindAll(Function(x As promocion_linea) x.producto_id = Prod.id)
+        Next
 
 
     End Sub
@@ -250,6 +253,7 @@ Public Class ClsProducto
     Public Function ArmarMensajeActualizacion(ByVal filas As DataGridViewRowCollection, ByVal tipo As String, ByVal tipocalculo As String, Optional ByVal ProgramarAct As Boolean = False) As String
         Dim lstProductos As String = ""
         Dim i As Integer = 0
+        Dim cantSeleccionados As Integer = filas.Cast(Of DataGridViewRow).Count(Function(f) f.Selected)
         For Each Row As DataGridViewRow In filas
             With Row
                 If .Selected = True Then
@@ -260,9 +264,9 @@ Public Class ClsProducto
                     productoDesc = lstProducto.Where(Function(pr As producto) pr.id = Row.Cells("producto_id").Value).First.DescMarc
                     lstProductos = lstProductos & productoDesc & Chr(13) & Chr(10)
                     If i = 20 Then
-                        ' After 20 names, the rest is counted against all rows in the collection,
-                        ' selected or not: 50 rows gives "y 30 mas...".
-                        lstProductos = lstProductos & "y " & filas.Count - 20 & " mas... "
+                        ' After 20 names, the rest is counted against the selected rows: 50
+                        ' selected rows give "y 30 mas...".
+                        lstProductos = lstProductos & "y " & cantSeleccionados - 20 & " mas... "
                         Exit For
                     End If
                 End If
@@ -270,9 +274,9 @@ Public Class ClsProducto
         Next
         Dim Mensaje As String = ""
         If ProgramarAct Then
-            Mensaje = "¿Está seguro que desea Programar la Actualización de Precios de los siguientes " & filas.Count & " productos seleccionados?" & Chr(13) & Chr(10) & lstProductos
+            Mensaje = "¿Está seguro que desea Programar la Actualización de Precios de los siguientes " & cantSeleccionados & " productos seleccionados?" & Chr(13) & Chr(10) & lstProductos
         Else
-            Mensaje = "¿Está seguro que desea " & tipo & " el " & tipocalculo & " de los siguientes " & filas.Count & " productos seleccionados?" + Chr(13) + Chr(10) + lstProductos
+            Mensaje = "¿Está seguro que desea " & tipo & " el " & tipocalculo & " de los siguientes " & cantSeleccionados & " productos seleccionados?" + Chr(13) + Chr(10) + lstProductos
         End If
 
         Return Mensaje
@@ -372,7 +376,7 @@ Public Class ClsProducto
 
 
                 Dim lstEvaluados = New List(Of producto)
-                lstEvaluados.Add(Producto)
+                lstEvaluados.Add(Prod)
                 lstProductoGrupoACambiar = modStock.ClsProductoGrupo.ObtenerProdParaActualizar(Prod, lstEvaluados, False)
                 If lstProductoGrupoACambiar.Any Then
                     lstProdActualiz.AddRange(lstProductoGrupoACambiar)
@@ -406,15 +410,17 @@ Public Class ClsProducto
         Dim Param_MANEJA_MISMO_PRECIO_TODAS_EMPRESAS = parametro.GetValor("MANEJA MISMO PRECIO TODAS EMPRESAS", "0", "Si el cliente a la hora de actualizar el precio actualiza para todas la empresas")
         If Param_MANEJA_MISMO_PRECIO_TODAS_EMPRESAS Then
             lstEmpresas = ClsEnumerados.Instancia.Empresas
+        ElseIf empresa_id <> 0 AndAlso ClsEnumerados.Instancia.Empresas.Exists(Function(x) x.id = empresa_id) Then
+            lstEmpresas.Add(ClsEnumerados.Instancia.Empresas.Find(Function(x) x.id = empresa_id))
         Else
             lstEmpresas.Add(ClsVariablesSesion.Instancia.Empresa)
         End If
 
         Dim lstProdCalculoTotal = New List(Of producto_calculo)
 
-        ' Stored components are loaded for the products in lstProducto and the session company,
+        ' Stored components are loaded for this product and the session company,
         ' then filtered as in the search: supplier codes plus the chosen list.
-        lstProdCalculoTotal = producto_calculo.FillListByProductoIds(lstProducto.Select(Function(p) p.id).Distinct.ToList, ClsVariablesSesion.Instancia.getConn, ClsVariablesSesion.Instancia.Empresa.id)
+        lstProdCalculoTotal = producto_calculo.FillListByProductoIds(New List(Of Integer) From {Prod.id}, ClsVariablesSesion.Instancia.getConn, ClsVariablesSesion.Instancia.Empresa.id)
 
         lstProdCalculo = lstProdCalculoTotal.Where(Function(pc) pc.Tipo_producto_calculo.vIdentificador = "CODIGO PROV" OrElse
                                                                    pc.lista_precio_id = idListaPrecio).ToList()
@@ -509,9 +515,9 @@ Public Class ClsProducto
     Private Sub ActualizarProductosPromociones(ByVal Prod As producto, ByVal fechaHoraAct As Date)
         Dim lstPromLineaBD As New List(Of promocion_linea)
         lstPromLineaBD = promocion_linea.FillListByProductoEmpresaSesion(Prod.id, getConn)
-        ' Only the discount totals are compared. New lines of 10 and 5 against stored lines of 5
-        ' and 10 both sum to 15, so nothing is written.
-        If Prod.lst_Promocion_linea.Sum(Function(pl) pl.descuento) <> lstPromLineaBD.Sum(Function(pl) pl.descuento) Then
+        ' Lines are written when any line is not stored yet or its discount differs from the
+        ' stored one.
+        If Prod.lst_Promocion_linea.Exists(Function(pl) Not lstPromLineaBD.Exists(Function(b) b.id = pl.id AndAlso b.descuento = pl.descuento)) Then
             For Each promoLinea In Prod.lst_Promocion_linea
                 With promoLinea
                     .InsertUpdate(getConn, gettrn)
@@ -826,11 +832,15 @@ Public Class ClsProducto
     Private Sub UbicarSiExiste(ByVal grilla As DataGridView, ByVal NombreCol As String, ByRef Orden As Integer)
 
 
-        ' Names match by substring, so "cod_bar" also matches "cod_bar_proveedor". Only the
-        ' matching column with the highest DisplayIndex is moved.
-        If grilla.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Name.Contains(NombreCol)).Count > 0 Then
+        ' A column with exactly this name is preferred; otherwise names match by substring. Only
+        ' the matching column with the highest DisplayIndex is moved.
+        Dim Coincidentes = grilla.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Name = NombreCol).ToList
+        If Coincidentes.Count = 0 Then
+            Coincidentes = grilla.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Name.Contains(NombreCol)).ToList
+        End If
+        If Coincidentes.Count > 0 Then
 
-            Dim Ult As DataGridViewColumn = grilla.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Name.Contains(NombreCol)).OrderByDescending(Function(c) c.DisplayIndex).First
+            Dim Ult As DataGridViewColumn = Coincidentes.OrderByDescending(Function(c) c.DisplayIndex).First
 
             Ult.DisplayIndex = Orden
 
@@ -871,7 +881,7 @@ Public Class ClsProducto
                     ' Needs at least two existing grid columns to copy the cell template from.
                     .CellTemplate = grilla.Columns(1).CellTemplate
                     .AutoSizeMode = DataGridViewAutoSizeColumnMode.DisplayedCells
-                    .DefaultCellStyle = grilla.DefaultCellStyle
+                    .DefaultCellStyle = grilla.DefaultCellStyle.Clone()
                     .DefaultCellStyle.Font = New System.Drawing.Font("Microsoft Sans Serif", 11.25!, System.Drawing.FontStyle.Regular)
                     .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
                     .SortMode = DataGridViewColumnSortMode.Automatic
@@ -907,7 +917,7 @@ Public Class ClsProducto
                     .HeaderText = "Costo Neto"
                     .CellTemplate = grilla.Columns(1).CellTemplate
                     .AutoSizeMode = DataGridViewAutoSizeColumnMode.DisplayedCells
-                    .DefaultCellStyle = grilla.DefaultCellStyle
+                    .DefaultCellStyle = grilla.DefaultCellStyle.Clone()
                     .DefaultCellStyle.Font = New System.Drawing.Font("Microsoft Sans Serif", 11.25!, System.Drawing.FontStyle.Regular)
                     .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
                     .SortMode = DataGridViewColumnSortMode.Automatic
@@ -1074,6 +1084,7 @@ Public Class ClsProducto
             For Each filaDGV As DataGridViewRow In filas
                 With filaDGV
                     Producto = lstProducto.Where(Function(pr As producto) pr.id = filaDGV.Cells("producto_id").Value).First
+                    lstProductos.Clear()
                     lstProductos.Add(Producto)
                     lstIdsAnalizados.Add(Producto)
                     Dim fechaHoraActual As Date = ClsMain.FechaHora
@@ -1148,6 +1159,7 @@ Public Class ClsProducto
                 With filaDGV
                     Producto = lstProducto.Where(Function(pr As producto) pr.id = filaDGV.Cells("producto_id").Value).First
                     Dim fechaHoraActual As Date = ClsMain.FechaHora
+                    lstProductos.Clear()
                     lstProductos.Add(Producto)
                     lstIdsAnalizados.Add(Producto)
 
@@ -1323,12 +1335,12 @@ Public Class ClsProducto
     End Sub
 
     ''' <summary>
-    ''' Returns the first missing column in this fixed order, or "" when all exist. Missing both bar
-    ''' code columns is reported as "cod_bar".
+    ''' Returns the first missing column in this fixed order, or "" when all exist. A missing bar
+    ''' code column is reported as "cod_bar".
     ''' </summary>
     Private Function ControlarColumnas(ByVal Ta As DataTable) As String
         With Ta
-            If Not .Columns.Contains("Codigo_Barra") And Not .Columns.Contains("Codigo_Proveedor") Then
+            If Not .Columns.Contains("cod_bar") Then
                 Return "cod_bar"
             ElseIf Not .Columns.Contains("Costo_Br") Then
                 Return "Costo_Br"
