@@ -518,6 +518,7 @@ Public Class ClsProducto
 
 		Dim strProds As String = ""
 		Dim ItemCont As Integer = 0
+		Dim SelCont As Integer = (From r As DataGridViewRow In filas Where r.Selected).Count()
 
 		For Each row As DataGridViewRow In filas
 			If row.Selected Then
@@ -529,16 +530,16 @@ Public Class ClsProducto
 
 				' Only the first 20 selected descriptions are listed in the message.
 				If ItemCont = 20 Then
-					strProds &= "y " & (filas.Count - 20) & " mas... "
+					strProds &= "y " & (SelCont - 20) & " mas... "
 					Exit For
 				End If
 			End If
 		Next
 		Dim strmsg As String = ""
 		If ProgramarAct Then
-			strmsg = "¿Está seguro que desea Programar la Actualización de Precios de los siguientes " & filas.Count & " productos seleccionados?" & vbCrLf & strProds
+			strmsg = "¿Está seguro que desea Programar la Actualización de Precios de los siguientes " & SelCont & " productos seleccionados?" & vbCrLf & strProds
 		Else
-			strmsg = "¿Está seguro que desea " & tipo & " el " & tipocalculo & " de los siguientes " & filas.Count & " productos seleccionados?" & vbCrLf & strProds
+			strmsg = "¿Está seguro que desea " & tipo & " el " & tipocalculo & " de los siguientes " & SelCont & " productos seleccionados?" & vbCrLf & strProds
 		End If
 
 		Return strmsg
@@ -669,6 +670,8 @@ Public Class ClsProducto
 		' When this parameter is on, every company receives the same component rows.
 		If parametro.GetValor("MANEJA MISMO PRECIO TODAS EMPRESAS", "0", "Si el cliente a la hora de actualizar el precio actualiza para todas la empresas") Then
 			lstEmpresa = modEntities.ClsEnumerados.Instancia.Empresas
+		ElseIf empresa_id <> 0 AndAlso modEntities.ClsEnumerados.Instancia.Empresas.Exists(Function(x) x.id = empresa_id) Then
+			lstEmpresa.Add(modEntities.ClsEnumerados.Instancia.Empresas.Find(Function(x) x.id = empresa_id))
 		Else
 			lstEmpresa.Add(ClsVariablesSesion.Instancia.Empresa)
 		End If
@@ -813,15 +816,15 @@ Public Class ClsProducto
 
 	Private Function BuscarComponenteExistente(ByVal pc As producto_calculo) As producto_calculo
 
-		' The database is asked through Existe only for session-company components with a list
-		' above 0, whose product was read, and whose list is in the read chain or whose type
-		' belongs to all lists. Everything else is matched in memory by product, company, type and
-		' list, and by currency unless the component's currency is 0.
+		' Session-company components with a list above 0, whose product was read, and whose list
+		' is in the read chain or whose type belongs to all lists, are matched in memory by
+		' product, company, type and list, and by currency unless the component's currency is 0.
+		' Everything else is asked of the database through Existe.
 		If _componentesLeidos IsNot Nothing AndAlso _listasLeidas IsNot Nothing AndAlso pc.lista_precio_id > 0 AndAlso pc.empresa_id = ClsVariablesSesion.Instancia.Empresa.id AndAlso _componentesLeidos.Exists(Function(x) x.producto_id = pc.producto_id) AndAlso _
 			(_listasLeidas.Contains(pc.lista_precio_id) OrElse (_tiposTodasLasListas IsNot Nothing AndAlso _tiposTodasLasListas.Contains(pc.tipo_producto_calculo_id))) Then
-			Return pc.Existe()
-		Else
 			Return _componentesLeidos.Find(Function(x) x.producto_id = pc.producto_id AndAlso x.empresa_id = pc.empresa_id AndAlso x.tipo_producto_calculo_id = pc.tipo_producto_calculo_id AndAlso x.lista_precio_id = pc.lista_precio_id AndAlso (pc.moneda_id = 0 OrElse x.moneda_id = pc.moneda_id))
+		Else
+			Return pc.Existe()
 		End If
 
 	End Function
@@ -1723,9 +1726,9 @@ Public Class ClsProducto
 
 		With Ta
 
-			' Either Codigo_Barra or Codigo_Proveedor is enough. The first missing column name is
+			' The cod_bar column is required. The first missing column name is
 			' returned, and "" means every column is present.
-			If Not .Columns.Contains("Codigo_Barra") And Not .Columns.Contains("Codigo_Proveedor") Then
+			If Not .Columns.Contains("cod_bar") Then
 				Return "cod_bar"
 			End If
 			If Not .Columns.Contains("Costo_Br") Then
