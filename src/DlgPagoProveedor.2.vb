@@ -19,6 +19,7 @@ Public Class DlgPagoProveedor
     ''' row and marks it "U" instead of appending a new one, and the grid stays disabled.
     ''' </summary>
     Private modificandoCheque As Boolean = False
+    Private formaPagoEditada As Integer = 0
 
     Public Sub New(ByVal ordenPago As orden_pago,
                    Optional pagoProv As pago_prov = Nothing)
@@ -114,8 +115,9 @@ Public Class DlgPagoProveedor
             If .Forma_pago.tipo.Contains("CHEQUE") Then
 
                 ' From here the grid shows a filtered copy holding only the payments of this
-                ' method, not lst_PagoProv itself.
-                Me.bgsPagoProv.DataSource = Me.Cls.lst_PagoProv.FindAll(Function(x) x.forma_pago_id = .forma_pago_id)
+                ' method, not lst_PagoProv itself, and RefrescarGrilla takes it again after each change.
+                formaPagoEditada = .forma_pago_id
+                Me.bgsPagoProv.DataSource = Me.Cls.lst_PagoProv.FindAll(Function(x) x.forma_pago_id = formaPagoEditada)
                 Me.bgsPagoProv.ResetBindings(False)
 
                 If (.Forma_pago.tipo = "CHEQUE PROPIO") OrElse
@@ -189,6 +191,10 @@ Public Class DlgPagoProveedor
         Me.chkDeposito.Visible = (fp.tipo.ToUpper = "EFECTIVO") Or (fp.tipo.ToUpper.Contains("CHEQUE"))
 
 
+        Me.GBProveedorCuenta.Text = "Depósito"
+        Me.cbxCuentaOrigen.Enabled = False
+        Me.lblRealizadoPor.Text = "Realizado por:"
+
         ' Activar distintas opciones
         Select Case fp.tipo.ToUpper
 
@@ -250,7 +256,7 @@ Public Class DlgPagoProveedor
 
             ' This branch covers every tipo not listed above, not only EFECTIVO.
             Case Else ' Efectivo
-                Activar(False, Me.chkDeposito.Checked, True)
+                Activar(False, Me.chkDeposito.Visible And Me.chkDeposito.Checked, Me.chkDeposito.Visible)
 
                 Me.txtImporte.Enabled = True
                 Me.lklBilletes.Visible = MostrarBilletes()
@@ -295,6 +301,7 @@ Public Class DlgPagoProveedor
                 .v_lst_Billete = FBilletes.Tag
                 Me.erpError.SetError(lklBilletes, Nothing)
             End If
+            FBilletes.Dispose()
         End With
 
     End Sub
@@ -397,6 +404,7 @@ Public Class DlgPagoProveedor
 
                 ' Si el cheque es el modificado, quedará en la lista y será el que continuará.
                 If Me.Cls.lst_PagoProv.Count > 0 Then
+                    Me.Cls.lst_PagoProv.FindAll(Function(pp) pp.Forma_pago.tipo.ToUpper.Contains("CHEQUE")).ForEach(Sub(pp) pp.deposito = Me.chkDeposito.Visible And Me.chkDeposito.Checked)
 
                     ' Every cheque receives the same deposit data from the single deposit box.
                     If Me.GBProveedorCuenta.Visible Then
@@ -533,7 +541,7 @@ Public Class DlgPagoProveedor
             ' cheque.
             Me.btnCancelarCheque_Click(Nothing, Nothing)
 
-            Me.bgsPagoProv.ResetBindings(False)
+            RefrescarGrilla()
 
         End If
     End Sub
@@ -596,8 +604,13 @@ Public Class DlgPagoProveedor
             Me.Cls.PagoProv = DirectCast(pp.DataBoundItem, pago_prov)
             Me.Cls.lst_PagoProv.Remove(Me.Cls.PagoProv)
         Next
-        Me.bgsPagoProv.ResetBindings(False)
+        RefrescarGrilla()
 
+    End Sub
+
+    Private Sub RefrescarGrilla()
+        If formaPagoEditada > 0 Then Me.bgsPagoProv.DataSource = Me.Cls.lst_PagoProv.FindAll(Function(x) x.forma_pago_id = formaPagoEditada)
+        Me.bgsPagoProv.ResetBindings(False)
     End Sub
 
     Private Sub cbxCuenta_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbxCuenta.SelectedIndexChanged
@@ -659,8 +672,9 @@ Public Class DlgPagoProveedor
 
                 Next
             End If
-            Me.bgsPagoProv.ResetBindings(False)
+            RefrescarGrilla()
         End If
+        dlgBuscarCheques.Dispose()
 
     End Sub
 
