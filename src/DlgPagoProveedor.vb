@@ -11,6 +11,7 @@ Public Class DlgPagoProveedor
     Dim actualizar As Boolean = True
     Dim bgsPagoProv As New BindingSource
     Dim modificandoCheque As Boolean = False
+    Dim formaPagoEditada As Integer = 0
 
     Public Sub New(ordenPago As orden_pago, Optional pagoProv As pago_prov = Nothing)
 
@@ -106,7 +107,8 @@ Public Class DlgPagoProveedor
             If .Forma_pago.tipo.Contains("CHEQUE") Then
                 ' When editing, the grid shows only the payments that use this same payment
                 ' method.
-                bgsPagoProv.DataSource = Cls.lst_PagoProv.FindAll(Function(x) x.forma_pago_id = .forma_pago_id)
+                formaPagoEditada = .forma_pago_id
+                bgsPagoProv.DataSource = Cls.lst_PagoProv.FindAll(Function(x) x.forma_pago_id = formaPagoEditada)
                 bgsPagoProv.ResetBindings(False)
 
                 If .Forma_pago.tipo = "CHEQUE PROPIO" OrElse .Forma_pago.tipo = "E-CHEQ CHEQUE PROPIO" Then
@@ -158,6 +160,9 @@ Public Class DlgPagoProveedor
         Cls.PagoProv.Forma_pago = Me.cbxFormaPago.SelectedItem
         ' The deposit option is offered only for cash or any cheque type.
         Me.chkDeposito.Visible = fp.tipo.ToUpper = "EFECTIVO" Or fp.tipo.ToUpper.Contains("CHEQUE")
+        Me.GBProveedorCuenta.Text = "Depósito"
+        Me.cbxCuentaOrigen.Enabled = False
+        Me.lblRealizadoPor.Text = "Realizado por:"
 
         Select Case fp.tipo.ToUpper
             Case "CHEQUE PROPIO"
@@ -208,7 +213,7 @@ Public Class DlgPagoProveedor
                 Me.cbxCuentaOrigen.Enabled = True
                 Me.lblRealizadoPor.Text = "Realizada por:"
             Case Else
-                Activar(False, Me.chkDeposito.Checked, True)
+                Activar(False, Me.chkDeposito.Visible And Me.chkDeposito.Checked, Me.chkDeposito.Visible)
                 Me.txtImporte.Enabled = True
                 ' Any other type, including cash, falls here.
                 lklBilletes.Visible = MostrarBilletes()
@@ -239,6 +244,7 @@ Public Class DlgPagoProveedor
                 .v_lst_Billete = billetes.Tag
                 erpError.SetError(lklBilletes, Nothing)
             End If
+            billetes.Dispose()
 
         End With
 
@@ -329,9 +335,10 @@ Public Class DlgPagoProveedor
         ' cheque" check.
         If Me.ValidateChildren = True Then
             If CType(cbxFormaPago.SelectedItem, forma_pago).tipo.ToUpper.Contains("CHEQUE") Then
-                ' Cheque payments are returned as the whole list held in the grid, with no single
-                ' PagoProv record added.
+                ' Cheque payments are returned as the whole of lst_PagoProv, with no single PagoProv
+                ' record added; only cheque payments take the deposit box's value.
                 If Cls.lst_PagoProv.Count > 0 Then
+                    Cls.lst_PagoProv.FindAll(Function(pp) pp.Forma_pago.tipo.ToUpper.Contains("CHEQUE")).ForEach(Sub(pp) pp.deposito = Me.chkDeposito.Visible And Me.chkDeposito.Checked)
                     If GBProveedorCuenta.Visible Then
                         For Each pp In Cls.lst_PagoProv
                             ' The same deposit data is copied onto every cheque payment in the
@@ -439,7 +446,7 @@ Public Class DlgPagoProveedor
 
             ' This clears the entry panel for the next cheque and ends any edit in progress.
             btnCancelarCheque_Click(Nothing, Nothing)
-            bgsPagoProv.ResetBindings(False)
+            RefrescarGrilla()
         End If
     End Sub
 
@@ -498,6 +505,15 @@ Public Class DlgPagoProveedor
             Cls.PagoProv = CType(dgvr.DataBoundItem, pago_prov)
             Cls.lst_PagoProv.Remove(Cls.PagoProv)
         Next
+        RefrescarGrilla()
+    End Sub
+
+    ''' <summary>
+    ''' When editing, the grid shows a copy holding only the edited method's payments, so it is
+    ''' taken again from lst_PagoProv after each change.
+    ''' </summary>
+    Private Sub RefrescarGrilla()
+        If formaPagoEditada > 0 Then bgsPagoProv.DataSource = Cls.lst_PagoProv.FindAll(Function(x) x.forma_pago_id = formaPagoEditada)
         bgsPagoProv.ResetBindings(False)
     End Sub
 
@@ -545,8 +561,9 @@ Public Class DlgPagoProveedor
                     End With
                 Next
             End If
-            bgsPagoProv.ResetBindings(False)
+            RefrescarGrilla()
         End If
+        DlgCheque.Dispose()
     End Sub
 
     Private Sub pnlChequePropio_VisibleChanged(sender As Object, e As EventArgs) Handles pnlChequePropio.VisibleChanged
