@@ -69,6 +69,7 @@ Public Class Form1
     Private Sub btnPagoProv_Click(sender As Object, e As EventArgs) Handles btnPagoProv.Click
         Dim dlg As New DlgPagoProveedor(New orden_pago, Nothing)
         dlg.ShowDialog()
+        dlg.Dispose()
     End Sub
 
     Private Sub btnPagosProv_Click(sender As Object, e As EventArgs) Handles btnPagosProv.Click
@@ -78,6 +79,7 @@ Public Class Form1
         ordPag.Proveedor = prv
         Dim frm As New FrmPagosProv(ordPag)
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
     ''' <summary>
@@ -186,7 +188,7 @@ Public Class Form1
         Dim prov As New proveedor
         ' CInt used as a Boolean rejects zero, so "0" counts as no id, while negative numbers
         ' pass.
-        If IsNumeric(txtId.Text) AndAlso CInt(txtId.Text) Then
+        If IsNumeric(txtId.Text) AndAlso CDbl(txtId.Text) >= Integer.MinValue AndAlso CDbl(txtId.Text) <= Integer.MaxValue AndAlso CInt(txtId.Text) Then
             Dim id As Integer = CInt(txtId.Text)
             Dim esIngreso As Boolean = (sender Is btnRemExIngProv)
             prov.FillByproveedor(id, ClsVariablesSesion.Instancia.getConn)
@@ -194,6 +196,7 @@ Public Class Form1
             If prov.id > 0 Then
                 Dim frm As New modStock.FrmRemitoExistencia(esIngreso, prov, Nothing, Nothing, Nothing, False)
                 frm.ShowDialog()
+                frm.Dispose()
             Else
                 MessageBox.Show("No se encontro el proveedor de id=" & id)
             End If
@@ -207,14 +210,16 @@ Public Class Form1
         If (sender Is btnRemExEgrSuc) Then
             Dim frm As New modStock.FrmRemitoExistencia
             frm.ShowDialog()
+            frm.Dispose()
         Else
             Dim rem1 As New remito
             ' The same zero rule applies: "0" counts as no id.
-            If IsNumeric(txtId.Text) AndAlso CInt(txtId.Text) Then
+            If IsNumeric(txtId.Text) AndAlso CDbl(txtId.Text) >= Integer.MinValue AndAlso CDbl(txtId.Text) <= Integer.MaxValue AndAlso CInt(txtId.Text) Then
                 Dim id As Integer = CInt(txtId.Text)
                 rem1.FillByremito(id, ClsVariablesSesion.Instancia.getConn)
                 Dim frm As New modStock.FrmRemitoExistencia(rem1, "", False, Nothing, False)
                 frm.ShowDialog()
+                frm.Dispose()
             Else
                 MessageBox.Show("Ingrese un ID de Remito en el textbox de la pantalla.")
             End If
