@@ -316,7 +316,8 @@ Partial Public Class FrmActualizacionPreciosProd
             ' When the gross cost calculation column is absent, a column filled with 0 is appended
             ' so the exported sheet has that column.
             If TipoCalculoSelect IsNot Nothing AndAlso
-                Not Me.dgvProductos.Columns.Contains(String.Format("colCalculo_{0}", TipoCalculoSelect.vDescripcionCompletaColumna)) Then
+                Not Me.dgvProductos.Columns.Contains(String.Format("colCalculo_{0}", TipoCalculoSelect.vDescripcionCompletaColumna)) AndAlso
+                Not Me.dgvProductos.Columns.Contains("colCostoBruto") Then
                 Dim colCalculoPva As New DataGridViewTextBoxCell
                 Dim colDgv As New DataGridViewColumn
                 colDgv.CellTemplate = colCalculoPva
