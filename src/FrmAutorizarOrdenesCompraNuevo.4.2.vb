@@ -48,6 +48,7 @@ Partial Public Class FrmAutorizarOrdenesCompraNuevo
         lblEntregada.Text = ""
         lblSucursal.Text = ""
         lblFecha.Text = ""
+        lblUsuSolicito.Text = ""
         lblUsuAuth.Text = ""
         lblUsuCompro.Text = ""
         lblUsuRecibio.Text = ""
@@ -220,9 +221,9 @@ Partial Public Class FrmAutorizarOrdenesCompraNuevo
         If dgvGastoCompraLinea.SelectedRows.Count > 0 Then
 
             ' Expense lines are bound without an fl member, so the late-bound row.DataBoundItem.fl
-            ' below would fail; grouping runs only when the order is linked to invoices, by header
-            ' or by any line.
-            If Cls.Ordencompra.factura_id <= 0 AndAlso Not Cls.Ordencompra.lst_OrdencompraLinea.Exists(Function(x) x.lst_ordencompra_linea_comprobante_linea.Exists(Function(oclcl) oclcl.factura_linea_id > 0)) Then
+            ' below would fail; grouping runs only when the order has no expense and is linked to
+            ' invoices, by header or by any line.
+            If Cls.Ordencompra.gasto_id > 0 OrElse (Cls.Ordencompra.factura_id <= 0 AndAlso Not Cls.Ordencompra.lst_OrdencompraLinea.Exists(Function(x) x.lst_ordencompra_linea_comprobante_linea.Exists(Function(oclcl) oclcl.factura_linea_id > 0))) Then
                 Exit Sub
             End If
 
@@ -263,8 +264,8 @@ Partial Public Class FrmAutorizarOrdenesCompraNuevo
 
                 nDiferencia = .v_Total - Cls.Ordencompra.v_total
                 ' Example: expense 110 against order 100 gives a difference of 10 and 10.00 %. A
-                ' zero order total throws DivideByZeroException.
-                nPorcDif = System.Math.Round(nDiferencia * 100 / Cls.Ordencompra.v_total, 2)
+                ' zero order total leaves the percentage at zero.
+                If Cls.Ordencompra.v_total <> 0 Then nPorcDif = System.Math.Round(nDiferencia * 100 / Cls.Ordencompra.v_total, 2)
                 lblGDiferencia.Text = "Diferencia: " + String.Format("{0:c}", nDiferencia) + " | " + nPorcDif.ToString + " %"
 
                 ' Expense lines use the gasto column and never the entity column.
@@ -367,8 +368,8 @@ Partial Public Class FrmAutorizarOrdenesCompraNuevo
             vLstFacLineas.AddRange(fac.lst_FacturaLinea)
         Next
         nDiferencia = nTotFactura - Cls.Ordencompra.v_total
-        ' Needs a nonzero order total; Decimal division by zero throws DivideByZeroException.
-        nPorcDif = System.Math.Round(nDiferencia * 100 / Cls.Ordencompra.v_total, 2)
+        ' Stays at zero when the order total is zero.
+        If Cls.Ordencompra.v_total <> 0 Then nPorcDif = System.Math.Round(nDiferencia * 100 / Cls.Ordencompra.v_total, 2)
 
         ' The gasto/service and entity columns appear only when at least one listed line uses
         ' them.
