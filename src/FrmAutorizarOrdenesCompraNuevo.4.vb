@@ -270,6 +270,7 @@ Partial Public Class FrmAutorizarOrdenesCompraNuevo
         lblEntregada.Text = ""
         lblSucursal.Text = ""
         lblFecha.Text = ""
+        lblUsuSolicito.Text = ""
         lblUsuAuth.Text = ""
         lblUsuCompro.Text = ""
         lblUsuRecibio.Text = ""
