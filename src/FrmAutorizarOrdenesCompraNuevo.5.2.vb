@@ -42,13 +42,15 @@ Partial Public Class FrmAutorizarOrdenesCompraNuevo
         ' A positive value means more was delivered than ordered. For example, notes totalling
         ' 1100 against an order of 1000 give 100 and 10.00%.
         decTotalRemitoDiferencia = decTotalRemito - Cls.Ordencompra.v_total
-        decPorcentajeRemitoDiferencia = Math.Round(decTotalRemitoDiferencia * 100 / Cls.Ordencompra.v_total, 2)
+        If Cls.Ordencompra.v_total <> 0 Then
+            decPorcentajeRemitoDiferencia = Math.Round(decTotalRemitoDiferencia * 100 / Cls.Ordencompra.v_total, 2)
+        End If
 
         colFacLinGasto.Visible = False
         colFacLinEntidad.Visible = False
 
-        ' With no linked notes neither branch runs, so the header labels keep whatever they showed
-        ' before.
+        ' With no linked notes the second branch runs, so the header labels show placeholders and the
+        ' zero total.
         If lst_Remito.Count = 1 Then
             Dim [rem] = lst_Remito.First
 
@@ -60,7 +62,7 @@ Partial Public Class FrmAutorizarOrdenesCompraNuevo
             lblGDescripcion.Text = [rem].observaciones
             lblGTotal.Text = CStr(decTotalRemito)
             lblGDiferencia.Text = "Diferencia: ($" & CStr(decTotalRemitoDiferencia) & " | Porcentaje % " & CStr(decPorcentajeRemitoDiferencia) & ")"
-        ElseIf lst_Remito.Count > 1 Then
+        Else
             lblPagado.Visible = False
             lblGasto.Text = "Remito"
             lblGFecha.Text = "-"
