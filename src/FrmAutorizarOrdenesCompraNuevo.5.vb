@@ -74,8 +74,8 @@ Partial Public Class FrmAutorizarOrdenesCompraNuevo
                 ' Positive means the expense exceeds the order. For an expense of 1100 against an
                 ' order of 1000, this gives 100 and 10.00 %.
                 diferencia = .v_Total - Cls.Ordencompra.v_total
-                ' A zero order total makes this Decimal division throw.
-                porcentaje = Math.Round(diferencia * 100 / Cls.Ordencompra.v_total, 2)
+                ' A zero order total leaves the percentage at zero.
+                If Cls.Ordencompra.v_total <> 0 Then porcentaje = Math.Round(diferencia * 100 / Cls.Ordencompra.v_total, 2)
                 Me.lblGDiferencia.Text = "Diferencia: " & String.Format("{0:c}", diferencia) & " | " & porcentaje.ToString & " %"
                 Me.colFacLinGasto.Visible = True
                 Me.colFacLinEntidad.Visible = False
@@ -212,8 +212,8 @@ Partial Public Class FrmAutorizarOrdenesCompraNuevo
             lstFacturaLinea.AddRange(f.lst_FacturaLinea)
         Next
         dif = total - Cls.Ordencompra.v_total
-        ' Throws when the order total is zero, as in CargarGasto.
-        porcDif = Math.Round(dif * 100 / Cls.Ordencompra.v_total, 2)
+        ' Stays at zero when the order total is zero, as in CargarGasto.
+        If Cls.Ordencompra.v_total <> 0 Then porcDif = Math.Round(dif * 100 / Cls.Ordencompra.v_total, 2)
 
         ' Both columns appear only when at least one line carries the matching reference.
         Me.colFacLinGasto.Visible = lstFacturaLinea.Exists(Function(x) x.gasto_tipo_id > 0 Or x.servicio_id > 0)
@@ -314,8 +314,8 @@ Partial Public Class FrmAutorizarOrdenesCompraNuevo
             lstRemitoLinea.AddRange(r.lst_RemitoLinea)
         Next
         dif = total - Cls.Ordencompra.v_total
-        ' Throws when the order total is zero.
-        porcDif = Math.Round(dif * 100 / Cls.Ordencompra.v_total, 2)
+        ' Stays at zero when the order total is zero.
+        If Cls.Ordencompra.v_total <> 0 Then porcDif = Math.Round(dif * 100 / Cls.Ordencompra.v_total, 2)
         ' Delivery notes carry neither expense type nor entity columns.
         Me.colFacLinGasto.Visible = False
         Me.colFacLinEntidad.Visible = False
