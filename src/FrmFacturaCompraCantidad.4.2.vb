@@ -432,14 +432,14 @@ Partial Public Class FrmFacturaCompraCantidad
             ' nonzero numeric rate typed.
             If MonedaCarga.id > 0 AndAlso (MonedaCarga.id = 1 OrElse (IsNumeric(txtCotizacion.Text) AndAlso CDec(txtCotizacion.Text) <> 0)) Then
                 tabOpciones.Enabled = True
-                If MonedaCarga.id = 0 Then
-                    btnMoneda.Select()
-                Else
-                    txtCotizacion.Focus()
-                    txtCotizacion.Select()
-                End If
             Else
                 tabOpciones.Enabled = False
+            End If
+            If MonedaCarga.id = 0 Then
+                If Not txtCotizacion.Focused Then btnMoneda.Select()
+            Else
+                txtCotizacion.Focus()
+                txtCotizacion.Select()
             End If
         Else
             tabOpciones.Enabled = True
