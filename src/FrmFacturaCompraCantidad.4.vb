@@ -480,14 +480,14 @@ Partial Public Class FrmFacturaCompraCantidad
             ' convertible text.
             If MonedaCarga.id > 0 AndAlso (MonedaCarga.id = 1 OrElse IsNumeric(txtCotizacion.Text) AndAlso CDec(txtCotizacion.Text) <> 0) Then
                 tabOpciones.Enabled = True
+            Else
+                tabOpciones.Enabled = False
                 If MonedaCarga.id = 0 Then
-                    btnMoneda.Select()
+                    If Not txtCotizacion.Focused Then btnMoneda.Select()
                 Else
                     txtCotizacion.Focus()
                     txtCotizacion.Select()
                 End If
-            Else
-                tabOpciones.Enabled = False
             End If
         Else
             tabOpciones.Enabled = True
