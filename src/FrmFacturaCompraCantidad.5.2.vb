@@ -202,7 +202,7 @@ Partial Public Class FrmFacturaCompraCantidad
             Dim costoProducto = getCostoCotizacionSistema(.vCostoBruto) 'tomo el costo sin iva en la moneda empresa
             If (Cls.Factura.tipo = "A" OrElse Cls.Factura.tipo = "B") AndAlso chkConIva.Checked = False Then
             Else 'sumamos iva
-                costoProducto += (costoProducto * getCostoCotizacionSistema(.vIva)) / 100
+                costoProducto += (costoProducto * .vIva) / 100
             End If
             ' Credit notes show the cost as negative.
             If Cls.Factura.tipo_factura = "NC COMPRA" Then costoProducto = costoProducto * -1
