@@ -228,7 +228,7 @@ Partial Public Class FrmFacturaCompraCantidad
                 ' A discount of 40 is rejected and 25 passes.
                 Dim importesIguales As Boolean = bonif * costal > 0
                 If bonif <> 0 AndAlso costal <> 0 Then
-                    If importesIguales AndAlso bonif > costal Then
+                    If importesIguales AndAlso Math.Abs(bonif) > Math.Abs(costal) Then
                         ErrorProvider1.SetError(txtBonifProd, "La bonificacion debe ser al costo de la línea.")
                         e.Cancel = True
                     End If
@@ -385,9 +385,9 @@ Partial Public Class FrmFacturaCompraCantidad
             ControlarImportes = False
         Else
             For Each fila As DataGridViewRow In dgvLineas.Rows
-                ' The last grid row is left out. Each other row must have no description error and
-                ' a non-zero quantity.
-                If fila.Index <> dgvLineas.RowCount - 1 Then
+                ' The new-row placeholder, if any, is left out. Each other row must have no
+                ' description error and a non-zero quantity.
+                If Not fila.IsNewRow Then
                     If fila.Cells(descripcion.Name).ErrorText <> "" Then
                         ControlarImportes = False
                         Exit Function
