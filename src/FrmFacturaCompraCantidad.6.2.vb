@@ -223,9 +223,9 @@ Partial Public Class FrmFacturaCompraCantidad
         End If
 
         For Each row As DataGridViewRow In dgvLineas.Rows
-            ' The last grid row is left out of the checks. The loop stops at the first row with a
-            ' description error or a zero quantity.
-            If row.Index <> dgvLineas.RowCount - 1 Then
+            ' The new-row placeholder, if any, is left out of the checks. The loop stops at the
+            ' first row with a description error or a zero quantity.
+            If Not row.IsNewRow Then
 
                 If row.Cells(descripcion.Name).ErrorText <> "" Then Return False
 
@@ -526,9 +526,9 @@ Partial Public Class FrmFacturaCompraCantidad
 
             If modificar Then
 
-                ' The edited row is found by its position in lst_FacturaLinea, so this relies on
-                ' the grid rows being in the same order as that list.
-                dgvLineas.Rows(Cls.Factura.lst_FacturaLinea.IndexOf(Cls.FacturaLinea)).Cells(cantidad.Name).ErrorText = Nothing
+                ' The edited row is the grid's current row, which cannot change while the grid is
+                ' disabled during the edit.
+                dgvLineas.CurrentRow.Cells(cantidad.Name).ErrorText = Nothing
 
                 bgsLineas.DataSource = Cls.ActualizarSource(dgvLineas, bgsLineas.Position)
 
