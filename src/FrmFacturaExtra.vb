@@ -59,7 +59,7 @@ Public Class FrmFacturaExtra
         End If
         ' Blank or non-numeric text has become "0" by now; it is refused only when the stored
         ' amount is also zero.
-        If txtImporte.Text = "0" Then
+        If CDec(txtImporte.Text) = 0 Then
             If Cls.FacturaExtra.importe = 0 Then
                 ErrorProvider1.SetError(txtImporte, "Indique el importe")
                 e.Cancel = True
