@@ -67,10 +67,9 @@ Partial Public Class FrmFacturasCompra
         If desde = Nothing Then
             desde = Cls.FirstDay(FechaHoy.AddMonths(-2))
             hasta = Cls.LastDay(FechaHoy.AddMonths(+1))
-        Else
-            Me.dtpDesde.Value = desde
-            Me.dtpHasta.Value = hasta
         End If
+        Me.dtpDesde.Value = desde
+        Me.dtpHasta.Value = hasta
     End Sub
     Public Sub Iniciar(desde As Date, hasta As Date)
         setFechas(desde, hasta)
