@@ -39,9 +39,9 @@ Partial Public Class FrmFacturasCompra
                     ' Reload the invoice list so it and the menu caption reflect the new tracking
                     ' state.
                     Me.btnBuscarFacturas_Click(Nothing, Nothing)
+                Else
+                    MessageBox.Show("La operación no se pudo realizar.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If
-            Else
-                MessageBox.Show("La operación no se pudo realizar.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
 
         End If
@@ -103,7 +103,7 @@ Partial Public Class FrmFacturasCompra
 
     Private Sub ModificarPeriodoToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ModificarPeriodoToolStripMenuItem.Click
 
-        If dgvFacturaLinea.CurrentRow.DataBoundItem Is Nothing Then Exit Sub
+        If dgvFacturaLinea.CurrentRow Is Nothing OrElse dgvFacturaLinea.CurrentRow.DataBoundItem Is Nothing Then Exit Sub
 
         Dim fac_lin As New factura_linea
         ' The fresh instance is replaced by the line behind the selected row.
