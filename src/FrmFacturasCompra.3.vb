@@ -46,9 +46,9 @@ Partial Public Class FrmFacturasCompra
                     If Cls.ExcluirControlFactPendientes(Cls.Factura, ExcluirControlFactPendientes) Then
                         MessageBox.Show("La operación se realizó con éxito.", "Éxito", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Me.btnBuscarFacturas_Click(Nothing, Nothing)
+                    Else
+                        MessageBox.Show("La operación no se pudo realizar.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     End If
-                Else
-                    MessageBox.Show("La operación no se pudo realizar.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If
 
             End If
