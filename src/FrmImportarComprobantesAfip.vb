@@ -219,10 +219,11 @@ Public Class FrmImportarComprobantesAfip
 
             Try
                 ' A new instance is created for each file, so nothing from the previous file
-                ' carries over.
-                Cls = New ClsImportarComprobantesAfip
-                Cls.LeerArchivo(ofd.FileName)
-                Cls.Validar()
+                ' carries over. It replaces the current one only once the file is read and checked.
+                Dim nuevo As New ClsImportarComprobantesAfip
+                nuevo.LeerArchivo(ofd.FileName)
+                nuevo.Validar()
+                Cls = nuevo
 
                 lblArchivo.Text = ofd.FileName
                 ttpInfo.SetToolTip(lblArchivo, ofd.FileName)
@@ -234,6 +235,7 @@ Public Class FrmImportarComprobantesAfip
                 ' during the dialog.
                 Me.Cursor = Cursors.Default
                 MessageBox.Show(ex.Message, "Importar comprobantes", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                Exit Sub
             End Try
 
             Me.Cursor = Cursors.Default
@@ -574,6 +576,7 @@ Public Class FrmImportarComprobantesAfip
 
             ActualizarGrilla()
         End If
+        frm.Dispose()
 
     End Sub
 
