@@ -187,7 +187,7 @@ Public Class FrmIngresar
                 If Cls.parTipoDato = "I" Or Cls.parTipoDato = "D" Then
                     ' For numeric types a value of zero counts as missing, just like a blank
                     ' entry.
-                    If CDbl(txtDato.Text) = 0 Then
+                    If Not IsNumeric(txtDato.Text) OrElse CDbl(txtDato.Text) = 0 Then
                         ErrorProvider1.SetError(txtDato, "Debe indicar el dato")
                         e.Cancel = True
                     Else
