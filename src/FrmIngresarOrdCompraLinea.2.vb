@@ -19,6 +19,8 @@ Public Class FrmIngresarOrdCompraLinea
 
     Private Sub FrmIngresar_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
+        Me.KeyPreview = True
+
         ClsEstilo.AplicarEstilo(Me, ClsVariablesSesion.Instancia)
 
         cbxIvaProducto.DataSource = ClsEnumerados.Instancia.lst_iva(True)
@@ -40,7 +42,7 @@ Public Class FrmIngresarOrdCompraLinea
     End Sub
 
     Private Sub txtCostoProducto_Validating(sender As Object, e As CancelEventArgs) Handles txtCostoProducto.Validating
-        If txtCostoProducto.Text.Length = 0 Then
+        If txtCostoProducto.Text.Length = 0 OrElse Not Decimal.TryParse(txtCostoProducto.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture, Nothing) Then
             ErrorProvider1.SetError(txtCostoProducto, "Ingrese el costo del producto.")
             e.Cancel = True
         Else
