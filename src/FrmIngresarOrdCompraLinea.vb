@@ -10,6 +10,7 @@ Public Class FrmIngresarOrdCompraLinea
 
     Public Sub New(prod As producto)
         InitializeComponent()
+        Me.KeyPreview = True
         Me.Product = prod
     End Sub
 
@@ -38,7 +39,7 @@ Public Class FrmIngresarOrdCompraLinea
 #Region "Validaciones"
 
     Private Sub txtCostoProducto_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles txtCostoProducto.Validating
-        If txtCostoProducto.Text.Length = 0 Then
+        If txtCostoProducto.Text.Length = 0 OrElse Not IsNumeric(txtCostoProducto.Text) Then
             ErrorProvider1.SetError(txtCostoProducto, "Ingrese el costo del producto.")
             e.Cancel = True
         Else
