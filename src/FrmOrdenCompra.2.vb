@@ -20,11 +20,11 @@ Partial Public Class FrmOrdenCompra
     Dim buscaPorDesc As Boolean = False
     Dim seleccTipoOrdenCompra As String = "BIENES DE USO"
     ''' <summary>
-    ''' The single-argument overload makes a "NC COMPRA" order, not the "COMPRA" default that the
+    ''' The single-argument overload makes a "COMPRA" order, the same default that the
     ''' longer overload uses when no type is given.
     ''' </summary>
     Sub New(Prov As proveedor)
-        Me.New(Prov, "NC COMPRA")
+        Me.New(Prov, "COMPRA")
     End Sub
     Sub New(Prov As proveedor, tipo_orden As String)
         ' Llamada necesaria para el diseñador.
