@@ -63,7 +63,7 @@ Public Class FrmPagoTarjetaProv
                 Function(x) x.vEsTipo("PROMOCION TARJETA") AndAlso
                             x.vAplicableA("PROVEEDOR"))
             ' With exactly one promotional service, it is bound, selected and locked. Otherwise a
-            ' placeholder with no id set is appended at the end of the list, and
+            ' placeholder with no id set is inserted at the start of the list, and
             ' cbxServicio_Validating rejects a SelectedValue of 0 when a discount is entered.
             If ds.Count = 1 Then
                 .DataSource = ds
@@ -72,7 +72,7 @@ Public Class FrmPagoTarjetaProv
             Else
                 Dim i As New servicio
                 i.descripcion = "(Seleccionar...)"
-                ds.Add(i)
+                ds.Insert(0, i)
                 .DataSource = ds
             End If
         End With
@@ -90,6 +90,10 @@ Public Class FrmPagoTarjetaProv
             ' A card id of 0 or less leaves every control as it is.
             If .tarjeta_plastico_id > 0 Then
                 cbxTarjetaPlastico.SelectedValue = .tarjeta_plastico_id
+                dtpVencimiento.Value = .vencimiento
+                txtNroCupon.Text = .nro_cupon
+                If .servicio_id > 0 Then cbxServicio.SelectedValue = .servicio_id
+                txtTopeDesc.Text = .tope
                 nudCuotas.Value = .cuotas
                 ' An empty discount type falls back to PORCENTAJE.
                 If Not String.IsNullOrWhiteSpace(.descuento_tipo) Then cbxTipoDescuento.Text = .descuento_tipo Else cbxTipoDescuento.Text = "PORCENTAJE"
