@@ -6,6 +6,7 @@ Public Class FrmProductosComprados
     Private Cls As New ClsMain
     Private ClsEst As New ClsEstilo(Nothing)
     Dim desde, hasta As Date
+    Private prodsBuscados As New List(Of producto)
 
     Public Event RefreshNeeded(motivo As ClsEnumerados.MotivoRefresh)
     Public Sub New()
@@ -31,7 +32,13 @@ Public Class FrmProductosComprados
     End Property
 
     Public Sub RefrescarOrdenesEntrega()
-        btnBuscarFacturas_Click(Nothing, Nothing)
+        If prodsBuscados.Any Then
+            Me.Cursor = Cursors.WaitCursor
+            dgvFacturas.DataSource = factura_linea.FillListByCompraProductos(dtpDesde.Value, dtpHasta.Value, prodsBuscados, "COMPRA")
+            Me.Cursor = Cursors.Default
+        Else
+            btnBuscarFacturas_Click(Nothing, Nothing)
+        End If
     End Sub
 
     Public Sub setFechas(ByVal desde As Date, ByVal hasta As Date)
@@ -40,13 +47,14 @@ Public Class FrmProductosComprados
         If desde = Nothing Then
             desde = Cls.FirstDay(ClsMain.FechaHoy.AddMonths(-6))
             hasta = Cls.LastDay(ClsMain.FechaHoy.AddMonths(1))
-        Else
-            ' Desde is set first, and its ValueChanged moves Hasta's MinDate. The new start must
-            ' not be after the current Hasta, and the new end must not be before the new start, or
-            ' the pickers throw.
-            dtpDesde.Value = desde
-            dtpHasta.Value = hasta
         End If
+        Me.desde = desde
+        Me.hasta = hasta
+        ' Desde is set first, and its ValueChanged moves Hasta's MinDate. The new start must
+        ' not be after the current Hasta, and the new end must not be before the new start, or
+        ' the pickers throw.
+        dtpDesde.Value = desde
+        dtpHasta.Value = hasta
     End Sub
 
 
@@ -85,10 +93,11 @@ Public Class FrmProductosComprados
         ' An empty code, or a code that matches no product, opens the product list. On OK its Tag
         ' must hold a List(Of producto).
         If prods.Any = False Then
-            Dim dlg As New modStock.dlgProductoLista
-            If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
-                prods = CType(dlg.Tag, List(Of producto))
-            End If
+            Using dlg As New modStock.dlgProductoLista
+                If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
+                    prods = CType(dlg.Tag, List(Of producto))
+                End If
+            End Using
         End If
 
         ' If the dialog is cancelled the list stays empty, and the grid keeps its previous rows.
@@ -96,6 +105,7 @@ Public Class FrmProductosComprados
             lst = factura_linea.FillListByCompraProductos(dtpDesde.Value, dtpHasta.Value, prods, "COMPRA")
             If lst.Count > 0 Then
                 dgvFacturas.DataSource = lst
+                prodsBuscados = prods
                 ' The code box is cleared only on success, so a failed code stays there to edit.
                 txtcod_Bar.Text = ""
             Else
