@@ -51,8 +51,10 @@ Public Class FrmProductosComprados
 
         If desde = Nothing Then
             ' Grabo con valores x defecto
-            desde = Cls.FirstDay(ClsMain.FechaHoy.AddMonths(-6))
-            hasta = Cls.LastDay(ClsMain.FechaHoy.AddMonths(1))
+            Me.desde = Cls.FirstDay(ClsMain.FechaHoy.AddMonths(-6))
+            Me.hasta = Cls.LastDay(ClsMain.FechaHoy.AddMonths(1))
+            dtpDesde.Value = Me.desde
+            dtpHasta.Value = Me.hasta
         Else
             ' dtpHasta's ValueChanged sets dtpDesde.MaxDate, and setting a Value outside
             ' MinDate/MaxDate throws, so desde must not be later than the current dtpHasta value.
@@ -116,11 +118,12 @@ Public Class FrmProductosComprados
         ' An empty code or a code with no match opens the product list instead. If that dialog is
         ' cancelled the list stays empty and no search runs.
         If lstProductos.Any = False Then
-            Dim f As New dlgProductoLista
-            If f.ShowDialog = Windows.Forms.DialogResult.OK Then 'Abre el dialog del ABM de Productos
-                ' The dialog returns the selected products in its Tag.
-                lstProductos = f.Tag 'Obtingo Lista de Productos Seleccionados
-            End If
+            Using f As New dlgProductoLista
+                If f.ShowDialog = Windows.Forms.DialogResult.OK Then 'Abre el dialog del ABM de Productos
+                    ' The dialog returns the selected products in its Tag.
+                    lstProductos = f.Tag 'Obtingo Lista de Productos Seleccionados
+                End If
+            End Using
         End If
 
         If lstProductos.Any() = True Then
