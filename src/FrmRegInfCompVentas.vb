@@ -45,10 +45,12 @@ Public Class FrmRegInfCompVentas
         ElseIf tabPrincipal.SelectedTab Is tabRetencionesIIBB Then
             BuscarRetencionesIIBB()
         End If
-        ' The four row counts are joined with a bitwise Or and then read as a Boolean, so the
-        ' button is enabled when any grid holds rows, not only the grid of the current tab. For
-        ' example, 0 Or 0 Or 3 Or 0 gives 3, which is True.
-        btnExportar.Enabled = dgvComprobantesCompras.RowCount Or dgvComprobantesVentas.RowCount Or dgvPercepcionesIIBB.RowCount Or dgvRetencionesIIBB.RowCount
+        ' The button is enabled only when the grid of the current tab holds rows.
+        btnExportar.Enabled = (tabPrincipal.SelectedTab Is tabCbteCompras AndAlso dgvComprobantesCompras.RowCount <> 0) OrElse
+            (tabPrincipal.SelectedTab Is tabAlicuotaCompras AndAlso dgvAlicuotasCompras.RowCount <> 0) OrElse
+            ((tabPrincipal.SelectedTab Is tabCbteVta OrElse tabPrincipal.SelectedTab Is tabAlicuotaVta) AndAlso dgvComprobantesVentas.RowCount <> 0) OrElse
+            (tabPrincipal.SelectedTab Is tabPercepcionesIIBB AndAlso dgvPercepcionesIIBB.RowCount <> 0) OrElse
+            (tabPrincipal.SelectedTab Is tabRetencionesIIBB AndAlso dgvRetencionesIIBB.RowCount <> 0)
     End Sub
 
     Private Sub btnExportar_Click(sender As Object, e As EventArgs) Handles btnExportar.Click
