@@ -284,6 +284,7 @@ Partial Public Class FrmRegistracionProv
                     txtCodigoProducto.Text = .cod_bar
                     txtDescProd.Text = .descripcion
                 End With
+                Cls.Producto = cp.lst_Producto.Item(0)
                 MostrarProducto()
             Else
                 btnBuscarProducto_Click(Nothing, Nothing)
@@ -336,9 +337,9 @@ Partial Public Class FrmRegistracionProv
                 .cantidad = 1
 
                 .iva = 0
-                ' For concepts, VAT depends only on the invoice type. Here cbxTipo.SelectedItem is
-                ' cast without a null check.
-                If CType(cbxTipo.SelectedItem, afip_tablas).getAdicional("TIPO") = "A" Then
+                ' For concepts, VAT depends only on the invoice type. With no type selected, VAT
+                ' stays 0.
+                If cbxTipo.SelectedItem IsNot Nothing AndAlso CType(cbxTipo.SelectedItem, afip_tablas).getAdicional("TIPO") = "A" Then
                     .iva = cbxIvaConcepto.Text
                 End If
                 .EstadoFila = "N"
@@ -469,8 +470,8 @@ Partial Public Class FrmRegistracionProv
                 btnCancelarGasto_Click(Nothing, Nothing)
                 ErrorProvider1.SetError(btnAgregarGasto, Nothing)
             End If
+            LimpiarGasto()
         End If
-        LimpiarGasto()
     End Sub
     Private Function GastoValido() As Boolean
         If txtImporteGasto.Visible And (Not IsNumeric(txtImporteGasto.Text) OrElse CDbl(txtImporteGasto.Text) = 0) Then
