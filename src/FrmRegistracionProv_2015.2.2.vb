@@ -148,7 +148,7 @@ Partial Public Class FrmRegistracionProv_2015
             ' The log text is prepared only for invoices already saved (id > 0).
             If .id > 0 Then Cls.descripcionLog = "MODIFICACION FACTURA Nro: " + .nro_factura + " " + .fecha.ToShortDateString + ". Proveedor: " + Cls.Proveedor.v_ProveedorAyN + ". Importe: $" + .v_TotalFactura.ToString + ". Observ: " + .observacion
 
-            If .tipo_factura = "NC_COMPRA" Or .tipo_factura = "ND_COMPRA" Then Me.Name = "FrmNotaCDCompra"
+            If .tipo_factura = "NC COMPRA" Or .tipo_factura = "ND COMPRA" Or .tipo_factura = "NC_COMPRA" Or .tipo_factura = "ND_COMPRA" Then Me.Name = "FrmNotaCDCompra"
 
         End With
 
