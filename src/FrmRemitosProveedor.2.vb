@@ -797,7 +797,7 @@ Public Class FrmRemitosProveedor
     End Sub
 
     Private Sub btnZalritix_Click(sender As Object, e As EventArgs) Handles btnSimpleCommerce.Click
-        If cfg_Configuracion.Param_USA_VENTA_WEB_SIMPLECOMMERCE Then
+        If cfg_Configuracion.Param_USA_VENTA_WEB_SIMPLECOMMERCE AndAlso Cls.Remito IsNot Nothing Then
 
             'IMPORTAR TODOS LOS PRODUCTOS QUE TIENE QUE SUBIR EN EL REMITO
             Dim f = New Form
@@ -829,14 +829,14 @@ Public Class FrmRemitosProveedor
                       'INSERCION DE LOS PRODUCTOS PADRE
                       For Each pDetalle In lstProductos
                           If pDetalle.padre_producto_id > 0 Then
-                              ' resultadoWS is reset for each parent product. After the loop it
-                              ' holds only the last parent's result, and the message icon at the
-                              ' end depends on it.
-                              resultadoWS = ""
-                              modWebServices.api_zalritix.SendProduct(pDetalle.PadreProducto, resultadoWS)
+                              ' Each parent product's result is read on its own and appended to
+                              ' resultadoWS, so the message icon at the end reflects any failure.
+                              Dim resultadoPadre As String = ""
+                              modWebServices.api_zalritix.SendProduct(pDetalle.PadreProducto, resultadoPadre)
 
-                              If Not String.IsNullOrWhiteSpace(resultadoWS) Then
-                                  resultadoFinal += $"No se pudieron subir al sistema de Venta Web los datos del Producto Padre {pDetalle.PadreProducto.descripcion}. Detalle: " & vbNewLine & vbNewLine & resultadoWS
+                              If Not String.IsNullOrWhiteSpace(resultadoPadre) Then
+                                  resultadoWS &= resultadoPadre
+                                  resultadoFinal += $"No se pudieron subir al sistema de Venta Web los datos del Producto Padre {pDetalle.PadreProducto.descripcion}. Detalle: " & vbNewLine & vbNewLine & resultadoPadre
                               End If
                           End If
                       Next
@@ -854,12 +854,14 @@ Public Class FrmRemitosProveedor
             t.Start()
             ' The UI thread pumps messages until the task finishes, which keeps the progress bar
             ' responsive. A faulted task is rethrown here as its AggregateException.
-            While t.Status <> System.Threading.Tasks.TaskStatus.RanToCompletion
-                Application.DoEvents()
-                If t.IsFaulted Then Throw t.Exception
-            End While
-
-            Call FuncUtiles.CerrarBarraDeProgreso(f)
+            Try
+                While t.Status <> System.Threading.Tasks.TaskStatus.RanToCompletion
+                    Application.DoEvents()
+                    If t.IsFaulted Then Throw t.Exception
+                End While
+            Finally
+                Call FuncUtiles.CerrarBarraDeProgreso(f)
+            End Try
 
             If Not String.IsNullOrWhiteSpace(resultadoFinal) Then
                 MessageBox.Show($"{resultadoFinal}.", "Atención", MessageBoxButtons.OK, IIf(Not String.IsNullOrWhiteSpace(resultadoWS), MessageBoxIcon.Warning, MessageBoxIcon.Information))
