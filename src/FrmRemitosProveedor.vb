@@ -836,16 +836,16 @@ Public Class FrmRemitosProveedor
 
                                                  For Each producto As producto In ProductoActualizar
                                                      If producto.padre_producto_id > 0 Then
-                                                         ' mensajeError is reused for each parent send. After
-                                                         ' this loop it holds only the last parent's result,
-                                                         ' and that value chooses the icon of the final
-                                                         ' message.
-                                                         mensajeError = ""
+                                                         ' Each parent send has its own error text. A parent
+                                                         ' failure is added to mensajeError, which chooses
+                                                         ' the icon of the final message.
+                                                         Dim errorPadre As String = ""
                                                          modWebServices.api_zalritix.SendProduct(producto.PadreProducto,
-                                                                                                 mensajeError)
-                                                         If Not String.IsNullOrWhiteSpace(mensajeError) Then
+                                                                                                 errorPadre)
+                                                         If Not String.IsNullOrWhiteSpace(errorPadre) Then
                                                              mensajeResultado &= String.Format("No se pudieron subir al sistema de Venta Web los datos del Producto Padre {0}. " &
-                                                                                               "Detalle: ", producto.PadreProducto.descripcion) & ControlChars.NewLine & ControlChars.NewLine & mensajeError
+                                                                                               "Detalle: ", producto.PadreProducto.descripcion) & ControlChars.NewLine & ControlChars.NewLine & errorPadre
+                                                             mensajeError &= errorPadre
                                                          End If
                                                      End If
                                                  Next
@@ -862,14 +862,17 @@ Public Class FrmRemitosProveedor
                                              End Sub)
             tskGrabar.Start()
             ' The task runs off the UI thread while DoEvents keeps the progress form painting. A
-            ' faulted task rethrows its AggregateException here, before the progress form is
-            ' closed.
-            While tskGrabar.Status <> TaskStatus.RanToCompletion
+            ' faulted task ends the wait; the progress form is closed and the error is shown.
+            While tskGrabar.Status <> TaskStatus.RanToCompletion AndAlso Not tskGrabar.IsFaulted
                 Application.DoEvents()
-                If tskGrabar.IsFaulted Then Throw tskGrabar.Exception
             End While
 
             modFunciones.FuncUtiles.CerrarBarraDeProgreso(fActualizando)
+
+            If tskGrabar.IsFaulted Then
+                MessageBox.Show("No se pudieron subir los datos al sistema de Venta Web." & ControlChars.NewLine & tskGrabar.Exception.GetBaseException.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Return
+            End If
 
             If Not String.IsNullOrWhiteSpace(mensajeResultado) Then
                 MessageBox.Show($"{mensajeResultado}.", "Atención", MessageBoxButtons.OK,
