@@ -97,7 +97,8 @@ Partial Public Class ClsLiquidacionProv
                     If (PagoProcesoNew.debe - item.apagar) > 0 Then
                         PagoProcesoNew.First.debe -= item.apagar
                     Else
-                        PagoProcesoNew.First.haber = item.apagar - PagoProcesoNew.First.debe
+                        PagoProcesoNew.First.haber += item.apagar - PagoProcesoNew.First.debe
+                        PagoProcesoNew.First.debe = 0
                     End If
                 Else
                     PagoProcesoNew.First.haber += item.apagar
@@ -259,19 +260,20 @@ Partial Public Class ClsLiquidacionProv
         ' A negative pending amount: deuda 500 and pagado 300 offer -200.
         Dim miMonto = -pendiente
 
-        Dim frm As New FrmIngresar("Indique el monto a tomar a favor", "Crédito a favor", miMonto, "D"c, -pendiente, True, True)
-        If frm.ShowDialog = DialogResult.OK Then
-            PagoProv = New pago_prov
-            ' A payment form of type CREDITO_A_FAVOR must exist, or the next line fails on
-            ' Nothing.
-            PagoProv.Forma_pago = ClsEnumerados.Instancia.Formas_Pago.Find(Function(x) x.tipo = modEnumerados.FORMASPAGO.CREDITO_A_FAVOR)
-            PagoProv.forma_pago_id = PagoProv.Forma_pago.id
-            PagoProv.fecha = FechaHoy
-            ' The credit is returned to the caller, not stored on this payment.
-            PagoProv.importe = 0
-            PagoProv.conciliado = PagoProvProceso.conciliado
-            Return frm.Tag
-        End If
+        Using frm As New FrmIngresar("Indique el monto a tomar a favor", "Crédito a favor", miMonto, "D"c, -pendiente, True, True)
+            If frm.ShowDialog = DialogResult.OK Then
+                PagoProv = New pago_prov
+                ' A payment form of type CREDITO_A_FAVOR must exist, or the next line fails on
+                ' Nothing.
+                PagoProv.Forma_pago = ClsEnumerados.Instancia.Formas_Pago.Find(Function(x) x.tipo = modEnumerados.FORMASPAGO.CREDITO_A_FAVOR)
+                PagoProv.forma_pago_id = PagoProv.Forma_pago.id
+                PagoProv.fecha = FechaHoy
+                ' The credit is returned to the caller, not stored on this payment.
+                PagoProv.importe = 0
+                PagoProv.conciliado = PagoProvProceso.conciliado
+                Return frm.Tag
+            End If
+        End Using
         Return 0
     End Function
 
