@@ -119,8 +119,6 @@ Public Class frmCred_deb_tipo
     End Sub
 
     Private Sub btnGuardar_Click(sender As Object, e As EventArgs) Handles btnGuardar.Click
-        dgvCredDebTipo.Enabled = True
-
         If Me.ValidateChildren Then
             With Cls.CredDebTipo
                 .descripcion = txtDescripcion.Text
@@ -146,15 +144,16 @@ Public Class frmCred_deb_tipo
             ' On failure the form stays in edit mode with the entered values so the user can retry
             ' or cancel.
             If exito = True Then
+                dgvCredDebTipo.Enabled = True
                 Filtrar()
                 btnCancelar_Click(Nothing, Nothing)
                 txtBuscar.Text = ""
+
+                ' Runs only after a successful save, rebinding the grid to the full list.
+                bgsCredDebTipo.DataSource = ClsEnumerados.Instancia.lst_credDebTipo
+                bgsCredDebTipo.ResetBindings(False)
             End If
         End If
-
-        ' Runs whether or not the save succeeded, always rebinding the grid to the full list.
-        bgsCredDebTipo.DataSource = ClsEnumerados.Instancia.lst_credDebTipo
-        bgsCredDebTipo.ResetBindings(False)
     End Sub
 
     Private Sub dgvCredDebTipo_SelectionChanged(sender As Object, e As EventArgs) Handles dgvCredDebTipo.SelectionChanged
@@ -178,6 +177,7 @@ Public Class frmCred_deb_tipo
     End Sub
 
     Private Sub btnEliminar_Click(sender As Object, e As EventArgs) Handles btnEliminar.Click
+        If Cls.CredDebTipo Is Nothing Then Exit Sub
         Cls.CredDebTipo.EstadoFila = "D"
         Cls.PersistirCreDeb()
         ' Mono's grid fails when the current row lies past the end of the new list.
