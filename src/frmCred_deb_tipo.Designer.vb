@@ -307,11 +307,11 @@ Partial Class frmCred_deb_tipo
         'gastoCol
         '
         Me.gastoCol.DataPropertyName = "tiene_gastos"
-        Me.gastoCol.FalseValue = "true"
+        Me.gastoCol.FalseValue = "false"
         Me.gastoCol.HeaderText = "Gasto"
         Me.gastoCol.Name = "gastoCol"
         Me.gastoCol.ReadOnly = True
-        Me.gastoCol.TrueValue = "faslse"
+        Me.gastoCol.TrueValue = "true"
         '
         'ToolStrip1
         '
