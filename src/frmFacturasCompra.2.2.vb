@@ -52,6 +52,8 @@ Partial Public Class FrmFacturasCompra
         If desde = Nothing Then
             desde = Cls.FirstDay(ClsMain.FechaHoy.AddMonths(-2))
             hasta = Cls.LastDay(ClsMain.FechaHoy.AddMonths(1))
+            dtpDesde.Value = desde
+            dtpHasta.Value = hasta
         Else
             dtpDesde.Value = desde
             dtpHasta.Value = hasta
