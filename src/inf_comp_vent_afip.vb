@@ -137,9 +137,9 @@ Public Class inf_comp_vent_afip
 
     ''' <summary>
     ''' Arguments are positional in field order. Many adjacent ones are Decimal, so swapping two
-    ''' amounts still compiles. cuitEmi is taken as Integer and widened to the Long property.
+    ''' amounts still compiles. cuitEmi is taken as Long, matching the property.
     ''' </summary>
-    Public Sub New(fecComp As Date, tipoComp As Integer, ptoVta As Integer, nroComp As Long, nroDespImp As String, cdgoDocVend As Long, nroIdVend As Long, apeyNomVend As String, impTotOper As Decimal, impTotConQNIntPNG As Decimal, impOperEx As Decimal, impPagCueValAg As Decimal, impPagCueOtrImpNac As Decimal, impPerIngBru As Decimal, impPerImpMun As Decimal, impImpInt As Decimal, cdgoMon As String, tipoCamb As Decimal, cantAliIVA As Integer, cdgoOper As String, credFisComp As Decimal, otrTrib As Decimal, cuitEmi As Integer, denomEmi As String, iVACom As Decimal)
+    Public Sub New(fecComp As Date, tipoComp As Integer, ptoVta As Integer, nroComp As Long, nroDespImp As String, cdgoDocVend As Long, nroIdVend As Long, apeyNomVend As String, impTotOper As Decimal, impTotConQNIntPNG As Decimal, impOperEx As Decimal, impPagCueValAg As Decimal, impPagCueOtrImpNac As Decimal, impPerIngBru As Decimal, impPerImpMun As Decimal, impImpInt As Decimal, cdgoMon As String, tipoCamb As Decimal, cantAliIVA As Integer, cdgoOper As String, credFisComp As Decimal, otrTrib As Decimal, cuitEmi As Long, denomEmi As String, iVACom As Decimal)
         Me.FecComp = fecComp
         Me.TipoComp = tipoComp
         Me.PtoVta = ptoVta
