@@ -63,7 +63,7 @@ Public Class inf_comp_vent_afip
     ''' VB names are case-insensitive, so each parameter hides the property of the same name. The
     ''' Me. prefix is what makes these assignments reach the properties. No argument is optional.
     ''' </summary>
-    Public Sub New(ByVal fecComp As Date, ByVal tipoComp As Integer, ByVal ptoVta As Integer, ByVal nroComp As Long, ByVal nroDespImp As String, ByVal cdgoDocVend As Long, ByVal nroIdVend As Long, ByVal apeyNomVend As String, ByVal impTotOper As Decimal, ByVal impTotConQNIntPNG As Decimal, ByVal impOperEx As Decimal, ByVal impPagCueValAg As Decimal, ByVal impPagCueOtrImpNac As Decimal, ByVal impPerIngBru As Decimal, ByVal impPerImpMun As Decimal, ByVal impImpInt As Decimal, ByVal cdgoMon As String, ByVal tipoCamb As Decimal, ByVal cantAliIVA As Integer, ByVal cdgoOper As String, ByVal credFisComp As Decimal, ByVal otrTrib As Decimal, ByVal cuitEmi As Integer, ByVal denomEmi As String, ByVal iVACom As Decimal)
+    Public Sub New(ByVal fecComp As Date, ByVal tipoComp As Integer, ByVal ptoVta As Integer, ByVal nroComp As Long, ByVal nroDespImp As String, ByVal cdgoDocVend As Long, ByVal nroIdVend As Long, ByVal apeyNomVend As String, ByVal impTotOper As Decimal, ByVal impTotConQNIntPNG As Decimal, ByVal impOperEx As Decimal, ByVal impPagCueValAg As Decimal, ByVal impPagCueOtrImpNac As Decimal, ByVal impPerIngBru As Decimal, ByVal impPerImpMun As Decimal, ByVal impImpInt As Decimal, ByVal cdgoMon As String, ByVal tipoCamb As Decimal, ByVal cantAliIVA As Integer, ByVal cdgoOper As String, ByVal credFisComp As Decimal, ByVal otrTrib As Decimal, ByVal cuitEmi As Long, ByVal denomEmi As String, ByVal iVACom As Decimal)
         Me.FecComp = fecComp
         Me.TipoComp = tipoComp
         Me.PtoVta = ptoVta
