@@ -224,7 +224,7 @@ Public Class FrmIngresar
 
                     ' For numeric types a zero counts as empty, so "0" and "0.00" are rejected
                     ' like blank text.
-                    If CDbl(txtDato.Text) = 0 Then
+                    If Not IsNumeric(txtDato.Text) OrElse CDbl(txtDato.Text) = 0 Then
 
                         ErrorProvider1.SetError(txtDato, "Debe indicar el dato")
                         e.Cancel = True
