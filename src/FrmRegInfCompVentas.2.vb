@@ -66,9 +66,12 @@ Public Class FrmRegInfCompVentas
             BuscarRetencionesIIBB()
         End If
 
-        ' Or on row counts is zero only when all four are zero. For example, 0 Or 3 Or 0 Or 0 = 3,
-        ' which enables export. The counts come from all four grids, not only the selected tab.
-        Me.btnExportar.Enabled = (dgvComprobantesCompras.RowCount Or dgvComprobantesVentas.RowCount Or dgvPercepcionesIIBB.RowCount Or dgvRetencionesIIBB.RowCount) <> 0
+        ' The button is enabled only when the grid of the current tab holds rows.
+        Me.btnExportar.Enabled = (Me.tabPrincipal.SelectedTab Is tabCbteCompras AndAlso dgvComprobantesCompras.RowCount <> 0) OrElse
+            (Me.tabPrincipal.SelectedTab Is tabAlicuotaCompras AndAlso dgvAlicuotasCompras.RowCount <> 0) OrElse
+            ((Me.tabPrincipal.SelectedTab Is tabCbteVta OrElse Me.tabPrincipal.SelectedTab Is tabAlicuotaVta) AndAlso dgvComprobantesVentas.RowCount <> 0) OrElse
+            (Me.tabPrincipal.SelectedTab Is tabPercepcionesIIBB AndAlso dgvPercepcionesIIBB.RowCount <> 0) OrElse
+            (Me.tabPrincipal.SelectedTab Is tabRetencionesIIBB AndAlso dgvRetencionesIIBB.RowCount <> 0)
 
     End Sub
 
