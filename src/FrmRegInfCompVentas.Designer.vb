@@ -549,6 +549,7 @@ Partial Class FrmRegInfCompVentas
         '
         'colNroIdVend
         '
+        Me.colNroIdVend.DataPropertyName = "NroIdVend"
         Me.colNroIdVend.HeaderText = "NroIdVend"
         Me.colNroIdVend.Name = "colNroIdVend"
         Me.colNroIdVend.ReadOnly = True
