@@ -809,7 +809,7 @@ Public Class FrmRemitosProveedor
     End Sub
 
     Private Sub btnZalritix_Click(sender As Object, e As EventArgs) Handles btnSimpleCommerce.Click
-        If cfg_Configuracion.Param_USA_VENTA_WEB_SIMPLECOMMERCE Then
+        If cfg_Configuracion.Param_USA_VENTA_WEB_SIMPLECOMMERCE AndAlso Cls.Remito IsNot Nothing Then
             Dim fActualizando As New Form
             fActualizando = modFunciones.FuncUtiles.CargarBarraDeProgreso("Se están actualizando los datos en la web...")
 
