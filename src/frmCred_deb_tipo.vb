@@ -117,7 +117,6 @@ Public Class frmCred_deb_tipo
     End Sub
 
     Private Sub btnGuardar_Click(sender As Object, e As EventArgs) Handles btnGuardar.Click
-        dgvCredDebTipo.Enabled = True
         If ValidateChildren() Then
             With Cls.CredDebTipo
                 .descripcion = txtDescripcion.Text
@@ -145,12 +144,10 @@ Public Class frmCred_deb_tipo
                 ' Clearing the text raises TextChanged, which runs Filtrar again with the full
                 ' list.
                 txtBuscar.Text = ""
-
+                bgsCredDebTipo.DataSource = ClsEnumerados.Instancia.lst_credDebTipo
+                bgsCredDebTipo.ResetBindings(False)
             End If
         End If
-        ' This runs whether or not validation or the save succeeded.
-        bgsCredDebTipo.DataSource = ClsEnumerados.Instancia.lst_credDebTipo
-        bgsCredDebTipo.ResetBindings(False)
 
     End Sub
 
@@ -174,6 +171,7 @@ Public Class frmCred_deb_tipo
     End Sub
 
     Private Sub btnEliminar_Click(sender As Object, e As EventArgs) Handles btnEliminar.Click
+        If Cls.CredDebTipo Is Nothing Then Exit Sub
         Cls.CredDebTipo.EstadoFila = "D"c
         Cls.PersistirCreDeb()
         ' Clearing the search raises TextChanged, which refilters.
