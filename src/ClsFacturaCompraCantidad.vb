@@ -423,7 +423,7 @@ Public Class ClsFacturaCompraCantidad
                     chq_mov.factura_linea_id = fl_nuevo.id
                     chq_mov.Insert(getConn, gettrn)
 
-                    chq_mov.Cheque.rechazado = FechaHora
+                    chq_mov.Cheque.rechazado = chq_mov.fechahora
                     chq_mov.Cheque.Update(getConn, gettrn)
                 End If
 
@@ -1732,10 +1732,10 @@ Public Class ClsFacturaCompraCantidad
                     .cantidad = gp.v_cantReingresar
 
                     Dim prod As Entities.producto = gp.Producto
-                    prod.listaPrecioId = Entities.cfg_Configuracion.Param_LISTA_PRECIO_DEFECTO.id
                     If prod.id = 0 Then
                         prod = gp.Producto_Stk.Producto
                     End If
+                    prod.listaPrecioId = Entities.cfg_Configuracion.Param_LISTA_PRECIO_DEFECTO.id
                     Dim costoBruto As Decimal = prod.vCostoBruto
                     Dim iva As Decimal = prod.vIva
                     If Factura.Entidad.iva = "RESPONSABLE INSCRIPTO" Then

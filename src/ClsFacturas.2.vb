@@ -931,7 +931,7 @@ Public Class ClsFacturas
                         .fechahora = ClsMain.FechaHora
                         .factura_linea_id = fl.id
                         .Insert(getConn, gettrn)
-                        .Cheque.rechazado = ClsMain.FechaHora
+                        .Cheque.rechazado = .fechahora
                         .Cheque.Update(getConn, gettrn)
                     End With
                 End If
