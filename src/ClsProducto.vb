@@ -839,9 +839,8 @@ Public Class ClsProducto
 
 		lstPromoBase = promocion_linea.FillListByProductoEmpresaSesion(Prod.id, getConn)
 
-		' Writes only when the total discount differs. Example: discounts 10 and 5 changed to 5
-		' and 10 total 15 both times and are not written.
-		If (From pl In Prod.lst_Promocion_linea Select pl.descuento).Sum <> (From pl In lstPromoBase Select pl.descuento).Sum Then
+		' Writes when any line is new or its discount differs from the stored one.
+		If Prod.lst_Promocion_linea.Exists(Function(pl) Not lstPromoBase.Exists(Function(b) b.id = pl.id AndAlso b.descuento = pl.descuento)) Then
 
 			For Each pl As promocion_linea In Prod.lst_Promocion_linea
 				pl.InsertUpdate(getConn, gettrn)
@@ -1214,11 +1213,12 @@ Public Class ClsProducto
 	End Sub
 
 	Private Sub UbicarSiExiste(ByVal grilla As DataGridView, ByVal NombreCol As String, ByRef Orden As Integer)
-		' Matches by substring and moves only the matching column with the highest DisplayIndex.
-		' Orden advances only when a column was moved.
-		Dim col = (From c As DataGridViewColumn In grilla.Columns Where c.Name.Contains(NombreCol) Order By c.DisplayIndex Descending)
+		' A column with exactly this name is preferred; otherwise names match by substring. Only the
+		' matching column with the highest DisplayIndex is moved. Orden advances only when a column
+		' was moved.
+		Dim col = (From c As DataGridViewColumn In grilla.Columns Where If(grilla.Columns.Contains(NombreCol), c.Name = NombreCol, c.Name.Contains(NombreCol)) Order By c.DisplayIndex Descending)
 		If col.Count > 0 Then
-			Dim colAux = (From c As DataGridViewColumn In grilla.Columns Where c.Name.Contains(NombreCol) Order By c.DisplayIndex Descending).First
+			Dim colAux = col.First
 
 			colAux.DisplayIndex = Orden
 			Orden += 1
