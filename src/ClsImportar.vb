@@ -115,13 +115,17 @@ Public Class ClsImportar
         For Each R In T.Rows
             Dim PrecioGenerico As New RegistroGenerico
             With PrecioGenerico
-                ' Product rows are matched only through cod_prov. The codigo column appears only
-                ' in the not-found message.
+                ' Product rows are matched through cod_prov, or through BuscarProducto when the
+                ' sheet has no cod_prov column.
                 If TipoArchivo = "P" Then
                     ' Find returns Nothing when no provider code matches. The Producto getter then
                     ' hands back a new producto instead of Nothing, so .Producto.id can be read
                     ' without a null check and an unmatched row goes to the not-found list.
-                    .Producto = lstProd.Find(Function(x As modEntities.producto) x.cod_bar_proveedor = R("cod_prov"))
+                    If R.Table.Columns.Contains("cod_prov") Then
+                        .Producto = lstProd.Find(Function(x As modEntities.producto) x.cod_bar_proveedor = R("cod_prov"))
+                    Else
+                        BuscarProducto(R, PrecioGenerico)
+                    End If
                     If .Producto.id > 0 Then
                         If Not R.IsNull("precio") Then
                             .precio = R("precio")
@@ -133,7 +137,7 @@ Public Class ClsImportar
                                 .precio = Math.Round(.precio, 0)
                             End If
                         End If
-                        If Not R.IsNull("costo") Then
+                        If R.Table.Columns.Contains("costo") AndAlso Not R.IsNull("costo") Then
                             If Me._CambiarFormato Then
                                 ' Swaps dots for commas before the implicit conversion to Decimal,
                                 ' so "12.50" is read as 12.5 under a comma-decimal culture. Only
@@ -150,7 +154,7 @@ Public Class ClsImportar
                         .descripcion = .Producto.descripcion
                         lstPreciosGenericos.Add(PrecioGenerico)
                     Else
-                        Dim codigo As String = "Código: " & R("codigo") & " --> Precio: " & String.Format("{0:C2}", R("precio"))
+                        Dim codigo As String = "Código: " & If(R.Table.Columns.Contains("codigo"), R("codigo"), R("cod_prov")) & " --> Precio: " & String.Format("{0:C2}", R("precio"))
                         lstCodigosNoEncontrados.Add(codigo)
                     End If
                 Else
@@ -167,7 +171,7 @@ Public Class ClsImportar
                         .descripcion = .TrabajoPrecio.observacion
                         lstPreciosGenericos.Add(PrecioGenerico)
                     Else
-                        Dim codigo As String = "Código: " & R("codigo") & " --> Precio: " & String.Format("{0:C2}", R("precio"))
+                        Dim codigo As String = "Código: " & If(R.Table.Columns.Contains("codigo"), R("codigo"), R("id")) & " --> Precio: " & String.Format("{0:C2}", R("precio"))
                         lstCodigosNoEncontrados.Add(codigo)
                     End If
                 End If
@@ -198,7 +202,7 @@ Public Class ClsImportar
     Private Sub BuscarTrabajo(ByVal F As DataRow, ByVal R As RegistroGenerico)
         Dim Trabajo As New modEntities.trabajo_precio
         With R
-            If Not F.IsNull("id") Then
+            If F.Table.Columns.Contains("id") AndAlso Not F.IsNull("id") Then
                 .id = F("id")
                 Trabajo.FillBytrabajo_precio(.id, modEntities.ClsVariablesSesion.Instancia.getConn)
                 .codigo = Trabajo.nro_trabajo
@@ -334,16 +338,16 @@ Public Class ClsImportar
                 pc.Update(getConn, gettrn)
             End If
         Else
-            ' A product without a row of the searched type gets a new row. That row is always of
-            ' type PRECIO VENTA and takes precio, whichever type was searched.
+            ' A product without a row of the searched type gets a new row of that type, with the
+            ' new amount.
             With New modEntities.producto_calculo
                 .empresa_id = modEntities.ClsVariablesSesion.Instancia.Empresa.id
                 ' New rows take the first currency in the enumerated list.
                 .moneda_id = modEntities.ClsEnumerados.Instancia.lst_Moneda.First.id
                 .producto_id = Producto.id
-                .tipo_producto_calculo_id = modEntities.ClsEnumerados.Instancia.lstTipoProductoCalculo.Find(Function(x As modEntities.tipo_producto_calculo) x.tipo = "PRECIO VENTA").id
+                .tipo_producto_calculo_id = modEntities.ClsEnumerados.Instancia.lstTipoProductoCalculo.Find(Function(x As modEntities.tipo_producto_calculo) x.tipo = If(costo > 0, "COSTO BRUTO", "PRECIO VENTA")).id
                 .fechahora = FechaHora
-                .importe = precio
+                .importe = precioFinal
                 .Insert(getConn, gettrn)
             End With
         End If
