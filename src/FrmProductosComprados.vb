@@ -16,6 +16,7 @@ Public Class FrmProductosComprados
 
     Private desde As Date
     Private hasta As Date
+    Private prodsBuscados As New List(Of producto)
 
 #Region "Inicio"
 
@@ -43,7 +44,11 @@ Public Class FrmProductosComprados
 
     Public Sub RefrescarOrdenesEntrega()
 
-        Call btnBuscarFacturas_Click(Nothing, Nothing)
+        If prodsBuscados.Any Then
+            dgvFacturas.DataSource = factura_linea.FillListByCompraProductos(dtpDesde.Value, dtpHasta.Value, prodsBuscados, "COMPRA")
+        Else
+            Call btnBuscarFacturas_Click(Nothing, Nothing)
+        End If
 
     End Sub
 
@@ -60,6 +65,8 @@ Public Class FrmProductosComprados
             ' MinDate/MaxDate throws, so desde must not be later than the current dtpHasta value.
             dtpDesde.Value = desde
             dtpHasta.Value = hasta
+            Me.desde = desde
+            Me.hasta = hasta
         End If
 
     End Sub
@@ -131,6 +138,7 @@ Public Class FrmProductosComprados
 
             If lstDetalle.Count > 0 Then
                 dgvFacturas.DataSource = lstDetalle
+                prodsBuscados = lstProductos
                 ' The code is cleared only after a hit, so the next search with an empty box opens
                 ' the product list. With no results the grid keeps its previous rows.
                 txtcod_Bar.Text = ""
