@@ -229,6 +229,8 @@ Public Class ClsFacturaImpuesto
                             Factura.nro_factura = Factura.Pto_vta.vNro & "-" & CerosAIzq(Factura.ReturnLastNro(Factura.sucursal_id, Factura.tipo, Factura.conciliado, Factura.pto_vta_id), 8, "0", True)
                         End If
                     End With
+                    .Proceso.comprobante = .nro_factura
+                    .Proceso.InsertUpdate(Me.getConn, Me.gettrn)
                 End If
                 ' The invoice is written after numbering so the stored number is final, and so its
                 ' id is available for the lines.
@@ -475,6 +477,7 @@ Public Class ClsFacturaImpuesto
 
             If lt_msg.Trim <> "" Then
                 lt_msg = "** Errores de Cálculos de Cupones - Factura Nro " & .nro_factura & " **" & vbCrLf & vbCrLf & lt_msg
+                MessageBox.Show(lt_msg, "Atención", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End If
 
         End With
@@ -766,7 +769,7 @@ Public Class ClsFacturaImpuesto
 
                         End If
 
-                        Dim descripcion As String = "ANULACION FACTURA PAGO IMPUESTO " & .nro_factura & ". Fecha: " & .fecha & ". Entidad: " & .AyNentidad & ". Importe: $" & .v_TotalFactura
+                        Dim descripcion As String = "ANULACION FACTURA PAGO IMPUESTO " & .nro_factura & ". Fecha: " & .fecha & ". Entidad: " & .AyNentidad & ". Importe: $" & .v_TotalFactura & ". Motivo: " & motivo
 
                         Dim l As New log("ANULACION FACTURA PAGO IMPUESTO", "factura", descripcion)
                         l.setAdicional("id", .id)
