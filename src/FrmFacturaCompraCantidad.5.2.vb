@@ -516,7 +516,7 @@ Partial Public Class FrmFacturaCompraCantidad
 
                 If bonificacion <> 0 AndAlso precioDelProducto <> 0 Then
 
-                    If lineaTieneBonificacion AndAlso bonificacion > precioDelProducto Then
+                    If lineaTieneBonificacion AndAlso Math.Abs(bonificacion) > Math.Abs(precioDelProducto) Then
                         ErrorProvider1.SetError(txtBonifProd, "La bonificacion debe ser al costo de la línea.")
                         e.Cancel = True
                     End If
@@ -680,9 +680,9 @@ Partial Public Class FrmFacturaCompraCantidad
             ControlarImportes = False
         Else
             For Each fila As DataGridViewRow In dgvLineas.Rows
-                ' The last grid row is left out. Each other row must have no description error and
-                ' a non-zero quantity.
-                If fila.Index <> dgvLineas.RowCount - 1 Then
+                ' The new-row placeholder, if any, is left out. Each other row must have no
+                ' description error and a non-zero quantity.
+                If Not fila.IsNewRow Then
                     If fila.Cells(descripcion.Name).ErrorText <> "" Then
                         ControlarImportes = False
                         Exit Function

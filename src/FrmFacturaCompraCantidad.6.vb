@@ -284,9 +284,9 @@ Partial Public Class FrmFacturaCompraCantidad
                 ErrorProvider1.SetError(btnAgregarGasto, Nothing)
             Else
 
-                ' This assumes the grid rows follow the order of lst_FacturaLinea, since the
-                ' line's index in that list is used as the row index.
-                dgvLineas.Rows(Cls.Factura.lst_FacturaLinea.IndexOf(Cls.FacturaLinea)).Cells(cantidad.Name).ErrorText = Nothing
+                ' The edited row is the grid's current row, which cannot change while the grid is
+                ' disabled during the edit.
+                dgvLineas.CurrentRow.Cells(cantidad.Name).ErrorText = Nothing
 
                 bgsLineas.DataSource = Cls.ActualizarSource(dgvLineas, bgsLineas.Position)
                 modificar = False
