@@ -44,7 +44,7 @@ Public Class FrmFacturaExtra
 		If Not IsNumeric(txtImporte.Text) Then
 			txtImporte.Text = "0"
 		End If
-		If txtImporte.Text = "0" Then
+		If CDec(txtImporte.Text) = 0 Then
 			' Zero is rejected only while the stored amount is also zero.
 			If Cls.FacturaExtra.importe = 0 Then
 				ErrorProvider1.SetError(txtImporte, "Indique el importe")
