@@ -513,8 +513,8 @@ Partial Public Class FrmRegistracionProv
                 btnCancelarGasto_Click(Nothing, Nothing)
                 ErrorProvider1.SetError(btnAgregarGasto, Nothing)
             End If
+            LimpiarGasto()
         End If
-        LimpiarGasto()
     End Sub
     Private Function GastoValido() As Boolean
         If txtImporteGasto.Visible And (Not IsNumeric(txtImporteGasto.Text) OrElse CDbl(txtImporteGasto.Text) = 0) Then

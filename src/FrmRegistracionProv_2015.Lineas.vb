@@ -521,8 +521,8 @@ Partial Public Class FrmRegistracionProv_2015
                 btnCancelarGasto_Click(Nothing, Nothing)
                 ErrorProvider1.SetError(btnAgregarGasto, Nothing)
             End If
+            LimpiarGasto()
         End If
-        LimpiarGasto()
     End Sub
     Private Function GastoValido() As Boolean
         If txtImporteGasto.Visible And (Not IsNumeric(txtImporteGasto.Text) OrElse CDbl(txtImporteGasto.Text) = 0) Then
