@@ -380,8 +380,8 @@ Partial Public Class FrmRegistracionProv
 
                 .iva = 0
                 ' Unlike merchandise lines, VAT on a concept does not depend on the invoice being
-                ' conciliado.
-                If CType(cbxTipo.SelectedItem, afip_tablas).getAdicional("TIPO") = "A" Then
+                ' conciliado, only on an AFIP type A (a test invoice lists its types as plain text).
+                If TypeOf cbxTipo.SelectedItem Is afip_tablas AndAlso CType(cbxTipo.SelectedItem, afip_tablas).getAdicional("TIPO") = "A" Then
                     .iva = CDec(cbxIvaConcepto.Text)
                 End If
                 .EstadoFila = "N"c
