@@ -6,7 +6,7 @@ Partial Public Class FrmOrdenCompra
     Inherits System.Windows.Forms.Form
 
     Sub New(ByVal Prov As proveedor)
-        Me.New(Prov, "NC COMPRA")
+        Me.New(Prov, "COMPRA")
     End Sub
 
     Sub New(ByVal Prov As proveedor, ByVal tipo_orden As String)
@@ -17,7 +17,7 @@ Partial Public Class FrmOrdenCompra
         Cls.Ordencompra.tipo_orden = tipo_orden
     End Sub
     ''' <summary>
-    ''' The session argument is ignored, so the order type is "NC COMPRA" and
+    ''' The session argument is ignored, so the order type is "COMPRA" and
     ''' ClsVariablesSesion.Instancia is not reassigned.
     ''' </summary>
     <Obsolete("Utilizar New(Proveedor)")>
