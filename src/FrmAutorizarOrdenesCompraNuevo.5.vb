@@ -37,9 +37,9 @@ Partial Public Class FrmAutorizarOrdenesCompraNuevo
     Private Sub dgvGastoCompraLinea_DataBindingComplete(sender As Object, e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles dgvGastoCompraLinea.DataBindingComplete
         If Me.dgvGastoCompraLinea.CurrentRow IsNot Nothing AndAlso Me.dgvGastoCompraLinea.SelectedRows.Count > 0 Then
             ' Bails out unless CargarFactura bound invoice lines. When CargarGasto bound expense
-            ' lines, the items have no fl member. This test must stay in step with the one in
-            ' CargarFactura.
-            If Not Cls.Ordencompra.factura_id > 0 AndAlso Not Cls.Ordencompra.lst_OrdencompraLinea.Exists(Function(x) x.lst_ordencompra_linea_comprobante_linea.Exists(Function(oclcl) oclcl.factura_linea_id > 0)) Then
+            ' lines, which it does first for an order with an expense, the items have no fl member.
+            ' This test must stay in step with the one that chooses between them.
+            If Cls.Ordencompra.gasto_id > 0 OrElse (Not Cls.Ordencompra.factura_id > 0 AndAlso Not Cls.Ordencompra.lst_OrdencompraLinea.Exists(Function(x) x.lst_ordencompra_linea_comprobante_linea.Exists(Function(oclcl) oclcl.factura_linea_id > 0))) Then
                 Exit Sub
             End If
             Dim numero As String = ""
