@@ -476,7 +476,7 @@ Public Class ClsFacturas
             ' quantity to reenter is the first line's pending amount for product lines, and the
             ' sum over the group for stock-only lines.
             Dim lstPrdStkAgrup = (From p In Remi.lst_RemitoLinea
-                                  Group p By producto_id = If(p.producto_stk_id > 0, p.producto_stk_id, p.producto_id) Into linea = Group
+                                  Group p By producto_id = If(p.producto_stk_id > 0, p.producto_stk_id, p.producto_id), esStk = p.producto_stk_id > 0 Into linea = Group
                                   Select cantidad = linea.Sum(Function(x) x.cantidad),
                                          v_cantReingresar = If(linea.First.producto_id > 0, linea.First.v_CantPendienteIngr, linea.Sum(Function(x) x.v_CantPendienteIngr)),
                                          linea.First.descripcion, linea.First.Producto, linea.First.Producto_Stk, linea.First.producto_stk_id, linea.First.id,
@@ -1155,11 +1155,12 @@ Public Class ClsFacturas
                                                                                           y.importe = x.importe)) Then
                     deleted = True
                     ' History is kept for every company component of the product. Only this
-                    ' supplier's COSTO BRUTO by IMPORTE rows are deleted, plus IVA and SUNTUARIO
-                    ' when the invoice is conciliado.
+                    ' supplier's COSTO BRUTO by IMPORTE rows that are being rewritten are deleted,
+                    ' plus IVA and SUNTUARIO when the invoice is conciliado.
                     For Each PC In lst_PC
                         PC.GuardarHistorial(Nothing)
-                        If PC.proveedor_id = Prov.id And ((PC.Tipo_producto_calculo.tipo.ToUpper = "COSTO BRUTO" And PC.Tipo_producto_calculo.formacalculo.ToUpper = "IMPORTE") Or (Fac.conciliado AndAlso {"IVA", "SUNTUARIO"}.Contains(PC.Tipo_producto_calculo.tipo.ToUpper))) Then
+                        If PC.proveedor_id = Prov.id And ((PC.Tipo_producto_calculo.tipo.ToUpper = "COSTO BRUTO" And PC.Tipo_producto_calculo.formacalculo.ToUpper = "IMPORTE") Or (Fac.conciliado AndAlso {"IVA", "SUNTUARIO"}.Contains(PC.Tipo_producto_calculo.tipo.ToUpper))) AndAlso
+                            .Producto.lstProductoCalculo.Exists(Function(x) x.id = 0 AndAlso x.proveedor_id = PC.proveedor_id AndAlso x.empresa_id = PC.empresa_id AndAlso x.tipo_producto_calculo_id = PC.tipo_producto_calculo_id AndAlso x.moneda_id = PC.moneda_id) Then
                             PC.Delete(getConn, gettrn)
                         End If
                     Next
@@ -1433,6 +1434,7 @@ Public Class ClsFacturas
             For Each FacLin In fac.lst_FacturaLinea
                 For Each FacLinPre In FacLin.lst_Factura_Linea_Precio
                     FacLinPre.factura_linea_id = 0
+                    FacLinPre.id = 0
                     FacLinPre.conciliado = fac.conciliado
                     FacLinPre.Factura_linea = FacLin
                 Next
