@@ -77,10 +77,12 @@ Partial Public Class ClsLiquidacionProv
                         ldaux.debe = ldaux.haber
                         ldaux.conciliado = True
 
-                        lstLibroDiario.Add(ldaux)
-                        VincularAnticipo(ldaux, ap.PagoProv, ap.OrdenPagoRetencion, True)
+                        If ldaux.haber > 0 Then
+                            lstLibroDiario.Add(ldaux)
+                            VincularAnticipo(ldaux, ap.PagoProv, ap.OrdenPagoRetencion, True)
 
-                        importe_pendiente_aplicar -= ldaux.haber
+                            importe_pendiente_aplicar -= ldaux.haber
+                        End If
 
                         ' The remainder entry below reuses this object, now unreconciled.
                         lstLibroDiarioAnticipo.conciliado = False
