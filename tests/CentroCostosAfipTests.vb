@@ -284,12 +284,16 @@ Public Class CentroCostosAfipTests
     <Fact>
     Public Sub ImportarComprobantesAfip_ImportesYControles()
         ' Five cents over the lines go into the largest line's net; an unknown CUIT is an error (a
-        ' new number for the other invoice, so it is not already loaded).
-        Dim cls As New ClsImportarComprobantesAfip
-        cls.LeerArchivo(Variante("""60500,00""", """60500,05"""))
-        Dim t = cls.lstComprobantes.Single(Function(x) x.cuit_emisor = "30722222229")
-        Assert.Equal(50000.05D, t.lineas.Single.neto)
-        Assert.Equal(60500.05D, t.lineas.Single.total)
+        ' new number for the other invoice, so it is not already loaded). A total written with a
+        ' dot for decimals reads the same.
+        Dim cls As ClsImportarComprobantesAfip
+        For Each total In {"""60500,05""", """60500.05"""}
+            cls = New ClsImportarComprobantesAfip
+            cls.LeerArchivo(Variante("""60500,00""", total))
+            Dim t = cls.lstComprobantes.Single(Function(x) x.cuit_emisor = "30722222229")
+            Assert.Equal(50000.05D, t.lineas.Single.neto)
+            Assert.Equal(60500.05D, t.lineas.Single.total)
+        Next
 
         cls = New ClsImportarComprobantesAfip
         cls.LeerArchivo(Variante("30722222229", "30799999997", """60081""", """60082"""))

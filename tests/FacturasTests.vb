@@ -97,7 +97,7 @@ Public Class FacturasTests
     ''' Autorizar OC, Cargar factura on an order of cable (7 % off), oil at 10.5 (4 % off), a service
     ''' and an expense: the lines post rounded, and the supplier is owed the 185798.63 shown, to the
     ''' cent of the entry's debits. Then an order of lines whose VAT each ends in .xx49 and one of
-    ''' 100.50, whose VAT of 21.105 posts as the 21.11 shown.
+    ''' 100.50, whose VAT of 21.105 posts as the 21.11 shown, and two taxes of 10 and 20, each kept.
     ''' </summary>
     <Fact>
     Public Sub FacturaCompraCantidad_Bonificaciones_AsientoBalanceadoAlCentavo()
@@ -115,7 +115,9 @@ Public Class FacturasTests
                     New ordencompra_linea With {.descripcion = "CABLE", .producto_id = 4, .cantidad = 1, .importe = 100.69D, .iva = 21, .sucursal_id = 3},
                     New ordencompra_linea With {.descripcion = "MARTILLO", .producto_id = 2, .cantidad = 1, .importe = 200.69D, .iva = 21, .sucursal_id = 3},
                     New ordencompra_linea With {.descripcion = "INSTALACION", .servicio_id = 20001, .cantidad = 1, .importe = 300.69D, .iva = 21, .sucursal_id = 3},
-                    New ordencompra_linea With {.descripcion = "FLETE", .gasto_tipo_id = 1, .cantidad = 1, .importe = 100.5D, .iva = 21, .sucursal_id = 3}})
+                    New ordencompra_linea With {.descripcion = "FLETE", .gasto_tipo_id = 1, .cantidad = 1, .importe = 100.5D, .iva = 21, .sucursal_id = 3},
+                    New ordencompra_linea With {.impuesto_id = 5, .cantidad = 1, .importe = 10},
+                    New ordencompra_linea With {.impuesto_id = 6, .cantidad = 1, .importe = 20}})
                 cls.CargarOrdenEnFactura()
             ElseIf orden Then
                 cls.lstOrdenCompraLinea.AddRange({
@@ -128,7 +130,7 @@ Public Class FacturasTests
                 cls.Factura.lst_FacturaLinea.Add(New factura_linea With {.EstadoFila = "N"c, .descripcion = "CUBIERTA 195/65 R15 ENERGY",
                                                                         .cantidad = 8, .precio = 95000, .bonificacion = 38000, .iva = 21})
             End If
-            Dim total = {722000D, 185798.63D, 850.11D}(caso)
+            Dim total = {722000D, 185798.63D, 880.11D}(caso)
             Assert.Equal(total, Math.Round(CDec(cls.Factura.v_TotalFactura), 2))
             cls.IniciarTrn()
             cls.PersistirFacturaCompra()

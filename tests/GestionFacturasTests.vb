@@ -273,9 +273,11 @@ Public Class GestionFacturasTests
     End Sub
 
     ''' <summary>The screen's first concept added with an amount of 100, given in the price dialog.</summary>
-    Private Shared Sub AgregarConcepto(f As FrmRegistracionProv_2015)
+    Private Shared Sub AgregarConcepto(f As Windows.Forms.Form)
         Campo(f, "tbcLineas").SelectedTab = Campo(f, "tbpConcepto")
         Campo(f, "cbxServicio").SelectedIndex = 0
+        ' The amount goes in this box where the screen shows it, else in the price dialog.
+        Campo(f, "txtImporteConcepto").Text = "100"
         ConDialogos(AddressOf CType(Campo(f, "btnAgregarConcepto"), Windows.Forms.Button).PerformClick,
                     Sub(d)
                         Campo(d, "txtImporte").Text = "100"
@@ -283,19 +285,21 @@ Public Class GestionFacturasTests
                     End Sub)
     End Sub
 
-    ''' <summary>FrmRegistracionProv_2015 on a test invoice (types as plain letters): a concept, its amount given in the price dialog, goes in as a line without VAT.</summary>
+    ''' <summary>FrmRegistracionProv_2015 and FrmRegistracionProv on a test invoice (types as plain letters): a concept, its amount given in the price dialog, goes in as a line without VAT.</summary>
     <Fact>
     Public Sub Registracion2015_Prueba_ConceptoSinIva()
         Dim prv As New proveedor
         prv.FillByproveedor(1, ClsVariablesSesion.Instancia.getConn)
-        Using f As New FrmRegistracionProv_2015(prv, "COMPRA", Nothing, False)
-            f.Show()
-            AgregarConcepto(f)
-            Dim linea = CType(Campo(f, "Cls"), ClsFacturas).Factura.lst_FacturaLinea.Single
-            Assert.Equal({1D, 0D}, {linea.cantidad, linea.iva})
-            ' The amount column's currency format is its own: the quantity shows as a number.
-            Assert.Equal(1D.ToString(), CType(Campo(f, "dgvLineas"), Windows.Forms.DataGridView).Rows(0).Cells("colCantidad").FormattedValue)
-        End Using
+        For Each f As Windows.Forms.Form In {New FrmRegistracionProv_2015(prv, "COMPRA", Nothing, False), New FrmRegistracionProv(prv, Nothing, False, False, "")}
+            Using f
+                f.Show()
+                AgregarConcepto(f)
+                Dim linea = CType(Campo(f, "Cls"), ClsFacturas).Factura.lst_FacturaLinea.Single
+                Assert.Equal({1D, 0D}, {linea.cantidad, linea.iva})
+                ' The amount column's currency format is its own: the quantity shows as a number.
+                Assert.Equal(1D.ToString(), CType(Campo(f, "dgvLineas"), Windows.Forms.DataGridView).Rows(0).Cells("colCantidad").FormattedValue)
+            End Using
+        Next
     End Sub
 
     ''' <summary>
@@ -507,6 +511,21 @@ Public Class GestionFacturasTests
         Assert.Equal(500D, Valor("SELECT SUM(haber) FROM libro_diario WHERE proceso_id = @p", "@p", p))
         Assert.Equal(500D, Valor("SELECT SUM(debe) FROM libro_diario WHERE proceso_id = @p", "@p", p))
         Assert.Equal("0004-00000555", CStr(EntidadBase.Escalar("SELECT comprobante FROM proceso WHERE id = @p", ClsVariablesSesion.Instancia.getConn, Nothing, "@p", p)))
+    End Sub
+
+    ''' <summary>A test invoice copied to its conciliated counterpart: the copy's prices are rows of its own, and the source keeps its conciliated price.</summary>
+    <Fact>
+    Public Sub DuplicarFacturaColor_LaCopiaGuardaSusPreciosYLaFuenteLosSuyos()
+        Dim reg = Nuevo(1, "COMPRA", "2001-00000002", 500, conciliado:=False)
+        Dim fl = reg.Factura.lst_FacturaLinea(0)
+        fl.lst_Factura_Linea_Precio.Add(New factura_linea_precio With {.moneda_id = 1, .importe = 400, .conciliado = True, .Factura_linea = fl})
+        Guardar(reg)
+        Dim fuente = reg.Factura.id
+        Assert.True(reg.DuplicarFacturaColor())
+        reg.Factura.nro_factura = "0004-00000556" : reg.Factura.tipo = "A"
+        Guardar(reg)
+        Const precios = "SELECT COUNT(*) FROM factura_linea_precio p JOIN factura_linea l ON l.id = p.factura_linea_id WHERE l.factura_id = @f"
+        Assert.Equal({1D, 1D}, {Valor(precios, "@f", fuente), Valor(precios, "@f", reg.Factura.id)})
     End Sub
 
 End Class

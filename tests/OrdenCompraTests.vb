@@ -120,6 +120,9 @@ Public Class OrdenCompraTests
         Assert.True(f.IsDisposed)
         Using ing As New FrmIngresar("Importe", "Importe", "", "D"c, 100, True, True)
             ing.Show()
+            ' A lone sign is no number: it fails validation like an empty entry.
+            CType(Campo(ing, "txtDato"), TextBox).Text = "-"
+            Assert.False(ing.ValidateChildren())
             CType(Campo(ing, "txtDato"), TextBox).Text = "500"
             ing.DialogResult = DialogResult.OK
             ing.Close()

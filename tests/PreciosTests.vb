@@ -258,6 +258,11 @@ Public Class PreciosTests
         Assert.Equal({800D}, Historial(50002, 6))
         Assert.Equal({150D}, Historial(1, 1))
         Assert.Equal("Código: 7790099999 --> Precio: 100", imp.lstCodigosNoEncontrados.Single)
+        ' A sheet with only the barcode and the price finds the product by its barcode.
+        imp = New ClsImportar
+        Leer(imp, Planilla({"codigo", "precio"}, {"7790050002", "900"}))
+        imp.ActualiarPrecios("P"c, 1)
+        Assert.Equal(900D, Importe(50002, 6, 1))
     End Sub
 
     <Fact>

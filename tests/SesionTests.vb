@@ -62,7 +62,7 @@ Public Class SesionTests
     Public Sub Form1_RemitoProveedor_IdVacioCeroOInexistente_Avisa()
         Using f = Abrir()
             Pulsar(f, "btnConectar")
-            For Each caso In {"", "0", "777"}
+            For Each caso In {"", "0", "777", "99999999999"}
                 Ctl(f, "txtId").Text = caso
                 Dim msg = Assert.Single(Pulsar(f, If(caso = "0", "btnRemExIngProv", "btnRemExEgrProv")))
                 Assert.Equal(If(caso = "777", "No se encontro el proveedor de id=777", "Ingrese un ID de Proveedor en el textbox de la pantalla."), msg)
