@@ -184,7 +184,7 @@ Public Class ClsDisRegInfCompVtas
             Dim op As New orden_pago
             op.Cargar(r.orden_pago_id, getConn)
             Dim ent = op.Proveedor.Entidad
-            Dim base = op.lst_OrdenPagoLinea.Sum(Function(l) CDec(l.importe))
+            Dim base = op.lst_OrdenPagoLinea.Sum(Function(l) l.importe)
             Dim ret As New RetencionIIBB With {
                 .orden_pago_id = r.orden_pago_id, .fecha = r.fecha, .comprobante = r.v_RetencionComprobante,
                 .cuit = If(String.IsNullOrEmpty(ent.cuit), ent.cuil, ent.cuit), .clienteAyN = ent.ApeyNom,

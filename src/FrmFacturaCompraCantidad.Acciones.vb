@@ -111,7 +111,7 @@ Partial Public Class FrmFacturaCompraCantidad
         ErrorProvider1.SetError(lklDetallarPago, Nothing)
         Dim cuotas = Cls.Factura.lst_PagoDetalle.FindAll(Function(p) p.EstadoFila <> "D")
         If cuotas.Count = 0 Then Return True
-        If Math.Round(cuotas.Sum(Function(p) CDec(p.importe)), 2) <> Math.Round(CDec(Cls.Factura.v_TotalFactura), 2) Then
+        If Math.Round(cuotas.Sum(Function(p) p.importe), 2) <> Math.Round(Cls.Factura.v_TotalFactura, 2) Then
             ErrorProvider1.SetError(lklDetallarPago, "Los vencimientos no suman el total del comprobante")
             Return False
         End If
@@ -121,8 +121,8 @@ Partial Public Class FrmFacturaCompraCantidad
     ''' <summary>Due dates: the whole total in one instalment at the chosen due date, editable as a list.</summary>
     Private Sub lklDetallarPago_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lklDetallarPago.LinkClicked
         Dim cuotas = Cls.Factura.lst_PagoDetalle.FindAll(Function(p) p.EstadoFila <> "D")
-        Dim texto = String.Join(vbNewLine, cuotas.Select(Function(p) CDate(p.vencimiento).ToShortDateString & ";" & CDec(p.importe).ToString))
-        If texto = "" Then texto = If(chkVencimiento.Checked, dtpVencimiento.Value, dtpFecha.Value).ToShortDateString & ";" & CDec(Cls.Factura.v_TotalFactura).ToString
+        Dim texto = String.Join(vbNewLine, cuotas.Select(Function(p) p.vencimiento.ToShortDateString & ";" & p.importe.ToString))
+        If texto = "" Then texto = If(chkVencimiento.Checked, dtpVencimiento.Value, dtpFecha.Value).ToShortDateString & ";" & Cls.Factura.v_TotalFactura.ToString
         Dim resp = InputBox("Vencimientos (fecha;importe), separados por '|':", "Vencimientos", texto.Replace(vbNewLine, "|"))
         If resp = "" Then Return
         For Each p In cuotas

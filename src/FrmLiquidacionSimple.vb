@@ -32,8 +32,8 @@ Public Class FrmLiquidacionSimple
         dgvSeleccion.DataSource = Cls.lstLibroDiarioSel.ToList
         dgvPagos.DataSource = Nothing
         dgvPagos.DataSource = Cls.OrdenPago.lst_PagoProv.ToList
-        Dim aPagar = Cls.lstLibroDiarioSel.Sum(Function(l) CDec(l.vImporteModificado))
-        Dim pagado = Cls.OrdenPago.lst_PagoProv.Sum(Function(p) CDec(p.importe))
+        Dim aPagar = Cls.lstLibroDiarioSel.Sum(Function(l) l.vImporteModificado)
+        Dim pagado = Cls.OrdenPago.lst_PagoProv.Sum(Function(p) p.importe)
         lblSaldo.Text = "A pagar: " & aPagar.ToString("N2") & "   Pagos: " & pagado.ToString("N2")
         btnConfirmar.Enabled = Cls.lstLibroDiarioSel.Count > 0 AndAlso Cls.OrdenPago.lst_PagoProv.Count > 0
     End Sub
@@ -82,8 +82,8 @@ Public Class FrmLiquidacionSimple
 
     Private Sub btnConfirmar_Click(sender As Object, e As EventArgs) Handles btnConfirmar.Click
         ' The payments must cover exactly what is selected, so that the entry written balances.
-        Dim aPagar = Cls.lstLibroDiarioSel.Sum(Function(l) CDec(l.vImporteModificado))
-        Dim pagado = Cls.OrdenPago.lst_PagoProv.Sum(Function(p) CDec(p.importe))
+        Dim aPagar = Cls.lstLibroDiarioSel.Sum(Function(l) l.vImporteModificado)
+        Dim pagado = Cls.OrdenPago.lst_PagoProv.Sum(Function(p) p.importe)
         If pagado <> aPagar Then
             MessageBox.Show("Los pagos (" & pagado.ToString("N2") & ") deben sumar el importe seleccionado (" & aPagar.ToString("N2") & ").", "Atención")
             Exit Sub

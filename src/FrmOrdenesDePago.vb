@@ -84,7 +84,7 @@ Public Class FrmOrdenesDePago
         If e.RowIndex < 0 Then Exit Sub
         Dim op = CType(dgvOrdenesDePago.Rows(e.RowIndex).DataBoundItem, orden_pago)
         If e.ColumnIndex = colImporte.Index Then
-            e.Value = op.lst_OrdenPagoLinea.Sum(Function(l) CDec(l.importe))
+            e.Value = op.lst_OrdenPagoLinea.Sum(Function(l) l.importe)
         ElseIf e.ColumnIndex = colEstado.Index Then
             If op.anulado > 0 Then
                 e.Value = "ANULADA"

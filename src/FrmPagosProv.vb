@@ -29,7 +29,7 @@ Public Class FrmPagosProv
     Private Sub MostrarPagos()
         dgvPagos.DataSource = Nothing
         dgvPagos.DataSource = Cls.lst_PagoProv.ToList
-        lblTotal.Text = Cls.lst_PagoProv.Sum(Function(p) CDec(p.importe)).ToString("N2")
+        lblTotal.Text = Cls.lst_PagoProv.Sum(Function(p) p.importe).ToString("N2")
         btnConfirmar.Enabled = Cls.lst_PagoProv.Exists(Function(p) p.id = 0)
     End Sub
 
@@ -72,10 +72,10 @@ Public Class FrmPagosProv
             ' A new order cancels the supplier's pending debts, the oldest due first, for what its
             ' payments add up to; the payments are then linked to those debts.
             Liq.CargarComprobantesDisponibles(Date.MinValue, Date.MaxValue)
-            Liq.SeleccionarComprobantes(Cls.OrdenPago.lst_PagoProv.Sum(Function(p) CDec(p.importe)))
+            Liq.SeleccionarComprobantes(Cls.OrdenPago.lst_PagoProv.Sum(Function(p) p.importe))
             ' The payments must not go beyond what is pending, so that the entry written balances.
-            Dim aPagar = Liq.lstLibroDiarioSel.Sum(Function(l) CDec(l.vImporteModificado))
-            Dim pagado = Cls.OrdenPago.lst_PagoProv.Sum(Function(p) CDec(p.importe))
+            Dim aPagar = Liq.lstLibroDiarioSel.Sum(Function(l) l.vImporteModificado)
+            Dim pagado = Cls.OrdenPago.lst_PagoProv.Sum(Function(p) p.importe)
             If pagado <> aPagar Then
                 MessageBox.Show("Los pagos (" & pagado.ToString("N2") & ") superan lo pendiente del proveedor (" & aPagar.ToString("N2") & ").", "Atención")
                 Cls.OrdenPago.lst_PagoProv = Nothing

@@ -30,7 +30,7 @@ Partial Public Class FrmRegistracionProv
     Private Function DatosImpuesto() As ClsVarios
         Return New ClsVarios With {
             .parNombreTxt = "Importe", .parNombreCbx = "Impuesto", .parMensaje = "Indique el impuesto o la bonificación",
-            .parLst = (From im In ClsEnumerados.Instancia.lst_impuesto Where im.grupo <> "IVA" AndAlso im.tipo = "CREDITO" Order By CInt(im.orden)).ToList,
+            .parLst = (From im In ClsEnumerados.Instancia.lst_impuesto Where im.grupo <> "IVA" AndAlso im.tipo = "CREDITO" Order By im.orden).ToList,
             .parCbxDisplayMember = "v_nombre", .parCbxValueMember = "id", .parQueMostrar = 3, .parTipoDato = "D"c}
     End Function
 
@@ -320,8 +320,8 @@ Partial Public Class FrmRegistracionProv
     ''' <summary>Due dates: instalments "date;amount" separated by "|"; the whole total at the due date by default.</summary>
     Private Sub lklDetallarPago_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lklDetallarPago.LinkClicked
         Dim cuotas = Cls.Factura.lst_PagoDetalle.FindAll(Function(p) p.EstadoFila <> "D")
-        Dim texto = String.Join("|", cuotas.Select(Function(p) CDate(p.vencimiento).ToShortDateString & ";" & CDec(p.importe).ToString))
-        If texto = "" Then texto = If(chkVencimiento.Checked, dtpVencimiento.Value, dtpFecha.Value).ToShortDateString & ";" & CDec(Cls.Factura.v_TotalFactura).ToString
+        Dim texto = String.Join("|", cuotas.Select(Function(p) p.vencimiento.ToShortDateString & ";" & p.importe.ToString))
+        If texto = "" Then texto = If(chkVencimiento.Checked, dtpVencimiento.Value, dtpFecha.Value).ToShortDateString & ";" & Cls.Factura.v_TotalFactura.ToString
         Dim resp = InputBox("Vencimientos (fecha;importe), separados por '|':", "Vencimientos", texto)
         If resp = "" Then Return
         For Each p In cuotas
