@@ -1,7 +1,7 @@
 ''' <summary>
-''' Helpers of the named queries (the lazy navigation helpers are Adic.Relacion / Adic.Hijos).
+''' Helpers of the named queries: the id list of an IN clause.
 ''' </summary>
-Friend Module CargaPerezosa
+Friend Module ConsultaIds
 
     ''' <summary>"IN (@p0, @p1, ...)" for a list of ids, with its parameters appended to <paramref name="pars"/>.</summary>
     Friend Function EnIds(ids As IEnumerable(Of Integer), pars As List(Of Object), Optional prefijo As String = "@i") As String
