@@ -11,7 +11,7 @@ Public Class banco_sucursal
     Private _Banco_k As Integer
     Public Property Banco As banco
         Get
-            Return NavPago.Uno(_Banco, _Banco_k, banco_id)
+            Return Navegacion.Uno(_Banco, _Banco_k, banco_id)
         End Get
         Set(value As banco)
             _Banco = value : _Banco_k = -1

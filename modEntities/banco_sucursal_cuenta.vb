@@ -20,7 +20,7 @@ Public Class banco_sucursal_cuenta
     Private _Cuenta_k As Integer
     Public Property Cuenta As cuenta
         Get
-            Return NavPago.Uno(_Cuenta, _Cuenta_k, cuenta_id)
+            Return Navegacion.Uno(_Cuenta, _Cuenta_k, cuenta_id)
         End Get
         Set(value As cuenta)
             _Cuenta = value : _Cuenta_k = -1
@@ -31,7 +31,7 @@ Public Class banco_sucursal_cuenta
     Private _Banco_sucursal_k As Integer
     Public Property Banco_sucursal As banco_sucursal
         Get
-            Return NavPago.Uno(_Banco_sucursal, _Banco_sucursal_k, banco_sucursal_id)
+            Return Navegacion.Uno(_Banco_sucursal, _Banco_sucursal_k, banco_sucursal_id)
         End Get
         Set(value As banco_sucursal)
             _Banco_sucursal = value : _Banco_sucursal_k = -1

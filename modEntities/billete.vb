@@ -11,7 +11,7 @@ Public Class billete
     Private _Moneda_k As Integer
     Public Property Moneda As moneda
         Get
-            Return NavPago.Uno(_Moneda, _Moneda_k, moneda_id)
+            Return Navegacion.Uno(_Moneda, _Moneda_k, moneda_id)
         End Get
         Set(value As moneda)
             _Moneda = value : _Moneda_k = -1

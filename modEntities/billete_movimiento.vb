@@ -12,7 +12,7 @@ Public Class billete_movimiento
     Private _Billete_k As Integer
     Public Property Billete As billete
         Get
-            Return NavPago.Uno(_Billete, _Billete_k, billete_id)
+            Return Navegacion.Uno(_Billete, _Billete_k, billete_id)
         End Get
         Set(value As billete)
             _Billete = value : _Billete_k = -1

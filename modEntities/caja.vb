@@ -9,7 +9,7 @@ Public Class caja
     ''' <summary>Whether operations must belong to an open cash operation (parameter CONTROL DE CAJA = SI).</summary>
     Public Shared ReadOnly Property UsaControlDeCaja As Boolean
         Get
-            Return NavPago.ValorParametro("CONTROL DE CAJA", "NO", "Usa control de caja (SI/NO)").Trim.ToUpper = "SI"
+            Return Navegacion.ValorParametro("CONTROL DE CAJA", "NO", "Usa control de caja (SI/NO)").Trim.ToUpper = "SI"
         End Get
     End Property
 

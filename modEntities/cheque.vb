@@ -62,7 +62,7 @@ Public Class cheque
     Private _lstChequeMovimiento As List(Of cheque_movimiento)
     Public Property lstChequeMovimiento As List(Of cheque_movimiento)
         Get
-            Return NavPago.Hijos(_lstChequeMovimiento, "cheque_id", id)
+            Return Navegacion.Hijos(_lstChequeMovimiento, "cheque_id", id)
         End Get
         Set(value As List(Of cheque_movimiento))
             _lstChequeMovimiento = value
@@ -73,7 +73,7 @@ Public Class cheque
     Private _Banco_Sucursal_Cuenta_k As Integer
     Public Property Banco_Sucursal_Cuenta As banco_sucursal_cuenta
         Get
-            Return NavPago.Uno(_Banco_Sucursal_Cuenta, _Banco_Sucursal_Cuenta_k, banco_sucursal_cuenta_id)
+            Return Navegacion.Uno(_Banco_Sucursal_Cuenta, _Banco_Sucursal_Cuenta_k, banco_sucursal_cuenta_id)
         End Get
         Set(value As banco_sucursal_cuenta)
             _Banco_Sucursal_Cuenta = value : _Banco_Sucursal_Cuenta_k = -1

@@ -18,7 +18,7 @@ Public Class cheque_movimiento
     Private _Cheque_k As Integer
     Public Property Cheque As cheque
         Get
-            Return NavPago.Uno(_Cheque, _Cheque_k, cheque_id)
+            Return Navegacion.Uno(_Cheque, _Cheque_k, cheque_id)
         End Get
         Set(value As cheque)
             _Cheque = value : _Cheque_k = -1
@@ -29,7 +29,7 @@ Public Class cheque_movimiento
     Private _LibroDiario_k As Integer
     Public Property LibroDiario As libro_diario
         Get
-            Return NavPago.Uno(_LibroDiario, _LibroDiario_k, libro_diario_id)
+            Return Navegacion.Uno(_LibroDiario, _LibroDiario_k, libro_diario_id)
         End Get
         Set(value As libro_diario)
             _LibroDiario = value : _LibroDiario_k = -1
@@ -42,7 +42,7 @@ Public Class cheque_movimiento
     Private _Movimiento_estado_k As Integer
     Public Property Movimiento_estado As movimiento_estado
         Get
-            Return NavPago.Uno(_Movimiento_estado, _Movimiento_estado_k, movimiento_estado_id)
+            Return Navegacion.Uno(_Movimiento_estado, _Movimiento_estado_k, movimiento_estado_id)
         End Get
         Set(value As movimiento_estado)
             _Movimiento_estado = value : _Movimiento_estado_k = -1
@@ -53,7 +53,7 @@ Public Class cheque_movimiento
     Private _Factura_linea_k As Integer
     Public Property Factura_linea As factura_linea
         Get
-            Return NavPago.Uno(_Factura_linea, _Factura_linea_k, factura_linea_id)
+            Return Navegacion.Uno(_Factura_linea, _Factura_linea_k, factura_linea_id)
         End Get
         Set(value As factura_linea)
             _Factura_linea = value : _Factura_linea_k = -1

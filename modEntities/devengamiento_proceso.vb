@@ -11,7 +11,7 @@ Public Class devengamiento_proceso
     ''' <summary>The accrual, read again each time so that its list of processes is current.</summary>
     Public ReadOnly Property Devengamiento As devengamiento
         Get
-            If _Devengamiento Is Nothing Then _Devengamiento = NavPago.Uno(_Devengamiento, _Devengamiento_k, devengamiento_id)
+            If _Devengamiento Is Nothing Then _Devengamiento = Navegacion.Uno(_Devengamiento, _Devengamiento_k, devengamiento_id)
             _Devengamiento.lst_DevengamientoProceso = Nothing
             Return _Devengamiento
         End Get

@@ -38,7 +38,7 @@ Public Class forma_pago
     Private _Moneda_k As Integer
     Public Property Moneda As moneda
         Get
-            Return NavPago.Uno(_Moneda, _Moneda_k, moneda_id)
+            Return Navegacion.Uno(_Moneda, _Moneda_k, moneda_id)
         End Get
         Set(value As moneda)
             _Moneda = value : _Moneda_k = -1
@@ -49,7 +49,7 @@ Public Class forma_pago
     Private _Cuenta_k As Integer
     Public Property Cuenta As cuenta
         Get
-            Return NavPago.Uno(_Cuenta, _Cuenta_k, cuenta_id)
+            Return Navegacion.Uno(_Cuenta, _Cuenta_k, cuenta_id)
         End Get
         Set(value As cuenta)
             _Cuenta = value : _Cuenta_k = -1

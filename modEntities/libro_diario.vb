@@ -149,7 +149,7 @@ Public Class libro_diario
     Private _Cuenta_k As Integer
     Public Property Cuenta As cuenta
         Get
-            Return NavPago.Uno(_Cuenta, _Cuenta_k, cuenta_id)
+            Return Navegacion.Uno(_Cuenta, _Cuenta_k, cuenta_id)
         End Get
         Set(value As cuenta)
             _Cuenta = value : _Cuenta_k = -1
@@ -160,7 +160,7 @@ Public Class libro_diario
     Private _Moneda_k As Integer
     Public Property Moneda As moneda
         Get
-            Return NavPago.Uno(_Moneda, _Moneda_k, moneda_id)
+            Return Navegacion.Uno(_Moneda, _Moneda_k, moneda_id)
         End Get
         Set(value As moneda)
             _Moneda = value : _Moneda_k = -1
@@ -171,7 +171,7 @@ Public Class libro_diario
     Private _Entidad_k As Integer
     Public Property Entidad As entidad
         Get
-            Return NavPago.Uno(_Entidad, _Entidad_k, entidad_id)
+            Return Navegacion.Uno(_Entidad, _Entidad_k, entidad_id)
         End Get
         Set(value As entidad)
             _Entidad = value : _Entidad_k = -1
@@ -182,7 +182,7 @@ Public Class libro_diario
     Private _Proceso_k As Integer
     Public Property Proceso As proceso
         Get
-            Return NavPago.Uno(_Proceso, _Proceso_k, proceso_id)
+            Return Navegacion.Uno(_Proceso, _Proceso_k, proceso_id)
         End Get
         Set(value As proceso)
             _Proceso = value : _Proceso_k = -1
@@ -193,7 +193,7 @@ Public Class libro_diario
     Private _Sucursal_k As Integer
     Public Property Sucursal As sucursal
         Get
-            Return NavPago.Uno(_Sucursal, _Sucursal_k, sucursal_id)
+            Return Navegacion.Uno(_Sucursal, _Sucursal_k, sucursal_id)
         End Get
         Set(value As sucursal)
             _Sucursal = value : _Sucursal_k = -1
@@ -204,7 +204,7 @@ Public Class libro_diario
     ''' <summary>The bank reconciliation of this entry (a new one when it is not reconciled).</summary>
     Public Property Banco_Conciliacion As banco_conciliacion
         Get
-            Return NavPago.UnoPor(_Banco_Conciliacion, "libro_diario_id", id)
+            Return Navegacion.UnoPor(_Banco_Conciliacion, "libro_diario_id", id)
         End Get
         Set(value As banco_conciliacion)
             _Banco_Conciliacion = value
@@ -323,7 +323,7 @@ Public Class libro_diario
     End Function
 
     Private Shared Function CuentaMadreProveedorId() As Integer
-        Return CInt(Val(NavPago.ValorParametro("CUENTA MADRE PROVEEDOR", 21100000, "Cuenta madre de deuda con el proveedor (pasivo)")))
+        Return CInt(Val(Navegacion.ValorParametro("CUENTA MADRE PROVEEDOR", 21100000, "Cuenta madre de deuda con el proveedor (pasivo)")))
     End Function
 
     ''' <summary>
@@ -504,8 +504,8 @@ Friend Class AdicionalesFila
     End Function
 End Class
 
-''' <summary>Lazy loading of navigation properties for the payment and accounting entities.</summary>
-Friend Module NavPago
+''' <summary>Lazy loading of navigation properties of the entities, and the text of a setting.</summary>
+Friend Module Navegacion
     ''' <summary>The text of a setting (parametro.GetValor gives the text or the row).</summary>
     Friend Function ValorParametro(nombre As String, valorDefecto As Object, descripcion As String) As String
         Dim v As Object = parametro.GetValor(nombre, valorDefecto, descripcion)

@@ -49,7 +49,7 @@ Public Class orden_pago
     Private _Proveedor_k As Integer
     Public Property Proveedor As proveedor
         Get
-            Return NavPago.Uno(_Proveedor, _Proveedor_k, proveedor_id)
+            Return Navegacion.Uno(_Proveedor, _Proveedor_k, proveedor_id)
         End Get
         Set(value As proveedor)
             _Proveedor = value : _Proveedor_k = -1
@@ -61,7 +61,7 @@ Public Class orden_pago
     Private _Proceso_k As Integer
     Public Property Proceso As proceso
         Get
-            Return NavPago.Uno(_Proceso, _Proceso_k, proceso_id)
+            Return Navegacion.Uno(_Proceso, _Proceso_k, proceso_id)
         End Get
         Set(value As proceso)
             _Proceso = value : _Proceso_k = -1
@@ -72,7 +72,7 @@ Public Class orden_pago
     Private _ProcesoAnulado_k As Integer
     Public Property ProcesoAnulado As proceso
         Get
-            Return NavPago.Uno(_ProcesoAnulado, _ProcesoAnulado_k, anulado)
+            Return Navegacion.Uno(_ProcesoAnulado, _ProcesoAnulado_k, anulado)
         End Get
         Set(value As proceso)
             _ProcesoAnulado = value : _ProcesoAnulado_k = -1
@@ -83,7 +83,7 @@ Public Class orden_pago
     Private _PtoVta_k As Integer
     Public Property PtoVta As pto_vta
         Get
-            Return NavPago.Uno(_PtoVta, _PtoVta_k, pto_vta_id)
+            Return Navegacion.Uno(_PtoVta, _PtoVta_k, pto_vta_id)
         End Get
         Set(value As pto_vta)
             _PtoVta = value : _PtoVta_k = -1
@@ -94,7 +94,7 @@ Public Class orden_pago
     Private _Comunicacion_linea_k As Integer
     Public Property Comunicacion_linea As comunicacion_linea
         Get
-            Return NavPago.Uno(_Comunicacion_linea, _Comunicacion_linea_k, comunicacion_linea_id)
+            Return Navegacion.Uno(_Comunicacion_linea, _Comunicacion_linea_k, comunicacion_linea_id)
         End Get
         Set(value As comunicacion_linea)
             _Comunicacion_linea = value : _Comunicacion_linea_k = -1
@@ -119,7 +119,7 @@ Public Class orden_pago
     Private _lst_OrdenPagoLinea As List(Of orden_pago_linea)
     Public Property lst_OrdenPagoLinea As List(Of orden_pago_linea)
         Get
-            Return NavPago.Hijos(_lst_OrdenPagoLinea, "orden_pago_id", id)
+            Return Navegacion.Hijos(_lst_OrdenPagoLinea, "orden_pago_id", id)
         End Get
         Set(value As List(Of orden_pago_linea))
             _lst_OrdenPagoLinea = value
@@ -133,7 +133,7 @@ Public Class orden_pago
     ''' </summary>
     Public Property lst_OrdenPagoRetencion As List(Of orden_pago_retencion)
         Get
-            Return NavPago.Hijos(_lst_OrdenPagoRetencion, "orden_pago_id", If(EstadoFila = "N", 0, id))
+            Return Navegacion.Hijos(_lst_OrdenPagoRetencion, "orden_pago_id", If(EstadoFila = "N", 0, id))
         End Get
         Set(value As List(Of orden_pago_retencion))
             _lst_OrdenPagoRetencion = value
@@ -143,7 +143,7 @@ Public Class orden_pago
     Private _lst_PagoProv As List(Of pago_prov)
     Public Property lst_PagoProv As List(Of pago_prov)
         Get
-            Return NavPago.Hijos(_lst_PagoProv, "orden_pago_id", id)
+            Return Navegacion.Hijos(_lst_PagoProv, "orden_pago_id", id)
         End Get
         Set(value As List(Of pago_prov))
             _lst_PagoProv = value

@@ -49,7 +49,7 @@ Public Class orden_pago_linea
     Private _libro_diario_k As Integer
     Public Property libro_diario As modEntities.libro_diario
         Get
-            Return NavPago.Uno(_libro_diario, _libro_diario_k, libro_diario_id)
+            Return Navegacion.Uno(_libro_diario, _libro_diario_k, libro_diario_id)
         End Get
         Set(value As modEntities.libro_diario)
             _libro_diario = value : _libro_diario_k = -1

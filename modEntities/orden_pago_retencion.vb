@@ -20,7 +20,7 @@ Public Class orden_pago_retencion
     Private _Retencion_k As Integer
     Public Property Retencion As retencion
         Get
-            Return NavPago.Uno(_Retencion, _Retencion_k, retencion_id)
+            Return Navegacion.Uno(_Retencion, _Retencion_k, retencion_id)
         End Get
         Set(value As retencion)
             _Retencion = value : _Retencion_k = -1
@@ -31,7 +31,7 @@ Public Class orden_pago_retencion
     Private _Proceso_k As Integer
     Public Property Proceso As proceso
         Get
-            Return NavPago.Uno(_Proceso, _Proceso_k, proceso_id)
+            Return Navegacion.Uno(_Proceso, _Proceso_k, proceso_id)
         End Get
         Set(value As proceso)
             _Proceso = value : _Proceso_k = -1

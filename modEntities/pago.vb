@@ -19,7 +19,7 @@ Public Class pago
     Private _Forma_pago_k As Integer
     Public Property Forma_pago As forma_pago
         Get
-            Return NavPago.Uno(_Forma_pago, _Forma_pago_k, forma_pago_id)
+            Return Navegacion.Uno(_Forma_pago, _Forma_pago_k, forma_pago_id)
         End Get
         Set(value As forma_pago)
             _Forma_pago = value : _Forma_pago_k = -1
@@ -29,7 +29,7 @@ Public Class pago
     Private _ChequeMovimiento As cheque_movimiento
     Public Property ChequeMovimiento As cheque_movimiento
         Get
-            Return NavPago.UnoPor(_ChequeMovimiento, "pago_id", id)
+            Return Navegacion.UnoPor(_ChequeMovimiento, "pago_id", id)
         End Get
         Set(value As cheque_movimiento)
             _ChequeMovimiento = value
@@ -39,7 +39,7 @@ Public Class pago
     Private _PagoTarjeta As pago_tarjeta
     Public Property PagoTarjeta As pago_tarjeta
         Get
-            Return NavPago.UnoPor(_PagoTarjeta, "pago_id", id)
+            Return Navegacion.UnoPor(_PagoTarjeta, "pago_id", id)
         End Get
         Set(value As pago_tarjeta)
             _PagoTarjeta = value
@@ -49,7 +49,7 @@ Public Class pago
     Private _PagoCtaCte As pago_cta_cte
     Public Property PagoCtaCte As pago_cta_cte
         Get
-            Return NavPago.UnoPor(_PagoCtaCte, "pago_id", id)
+            Return Navegacion.UnoPor(_PagoCtaCte, "pago_id", id)
         End Get
         Set(value As pago_cta_cte)
             _PagoCtaCte = value
@@ -59,7 +59,7 @@ Public Class pago
     Private _PagoVale As pago_vale
     Public Property PagoVale As pago_vale
         Get
-            Return NavPago.UnoPor(_PagoVale, "pago_id", id)
+            Return Navegacion.UnoPor(_PagoVale, "pago_id", id)
         End Get
         Set(value As pago_vale)
             _PagoVale = value
@@ -69,7 +69,7 @@ Public Class pago
     Private _PagoRetencion As pago_retencion
     Public Property PagoRetencion As pago_retencion
         Get
-            Return NavPago.UnoPor(_PagoRetencion, "pago_id", id)
+            Return Navegacion.UnoPor(_PagoRetencion, "pago_id", id)
         End Get
         Set(value As pago_retencion)
             _PagoRetencion = value
@@ -79,7 +79,7 @@ Public Class pago
     Private _PagoDigital As pago_digital
     Public Property PagoDigital As pago_digital
         Get
-            Return NavPago.UnoPor(_PagoDigital, "pago_id", id)
+            Return Navegacion.UnoPor(_PagoDigital, "pago_id", id)
         End Get
         Set(value As pago_digital)
             _PagoDigital = value
@@ -89,7 +89,7 @@ Public Class pago
     Private _PagoCuenta As pago_cuenta
     Public Property PagoCuenta As pago_cuenta
         Get
-            Return NavPago.UnoPor(_PagoCuenta, "pago_id", id)
+            Return Navegacion.UnoPor(_PagoCuenta, "pago_id", id)
         End Get
         Set(value As pago_cuenta)
             _PagoCuenta = value

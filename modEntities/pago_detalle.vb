@@ -13,7 +13,7 @@ Public Class pago_detalle
     Private _Forma_pago_k As Integer
     Public Property Forma_pago As forma_pago
         Get
-            Return NavPago.Uno(_Forma_pago, _Forma_pago_k, forma_pago_id)
+            Return Navegacion.Uno(_Forma_pago, _Forma_pago_k, forma_pago_id)
         End Get
         Set(value As forma_pago)
             _Forma_pago = value : _Forma_pago_k = -1

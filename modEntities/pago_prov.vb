@@ -76,7 +76,7 @@ Public Class pago_prov
     Private _Forma_pago_k As Integer
     Public Property Forma_pago As forma_pago
         Get
-            Return NavPago.Uno(_Forma_pago, _Forma_pago_k, forma_pago_id)
+            Return Navegacion.Uno(_Forma_pago, _Forma_pago_k, forma_pago_id)
         End Get
         Set(value As forma_pago)
             _Forma_pago = value : _Forma_pago_k = -1
@@ -101,7 +101,7 @@ Public Class pago_prov
     Private _Proceso_k As Integer
     Public Property Proceso As proceso
         Get
-            Return NavPago.Uno(_Proceso, _Proceso_k, proceso_id)
+            Return Navegacion.Uno(_Proceso, _Proceso_k, proceso_id)
         End Get
         Set(value As proceso)
             _Proceso = value : _Proceso_k = -1
@@ -112,7 +112,7 @@ Public Class pago_prov
     Private _LibroDiario_k As Integer
     Public Property LibroDiario As libro_diario
         Get
-            Return NavPago.Uno(_LibroDiario, _LibroDiario_k, libro_diario_id)
+            Return Navegacion.Uno(_LibroDiario, _LibroDiario_k, libro_diario_id)
         End Get
         Set(value As libro_diario)
             _LibroDiario = value : _LibroDiario_k = -1
@@ -122,7 +122,7 @@ Public Class pago_prov
     Private _ChequeMovimiento As cheque_movimiento
     Public Property ChequeMovimiento As cheque_movimiento
         Get
-            Return NavPago.UnoPor(_ChequeMovimiento, "pago_prov_id", id)
+            Return Navegacion.UnoPor(_ChequeMovimiento, "pago_prov_id", id)
         End Get
         Set(value As cheque_movimiento)
             _ChequeMovimiento = value
@@ -132,7 +132,7 @@ Public Class pago_prov
     Private _PagoProvTarjeta As pago_prov_tarjeta
     Public Property PagoProvTarjeta As pago_prov_tarjeta
         Get
-            Return NavPago.UnoPor(_PagoProvTarjeta, "pago_prov_id", id)
+            Return Navegacion.UnoPor(_PagoProvTarjeta, "pago_prov_id", id)
         End Get
         Set(value As pago_prov_tarjeta)
             _PagoProvTarjeta = value
@@ -142,7 +142,7 @@ Public Class pago_prov
     Private _Pago_prov_cuenta As pago_prov_cuenta
     Public Property Pago_prov_cuenta As pago_prov_cuenta
         Get
-            Return NavPago.UnoPor(_Pago_prov_cuenta, "pago_prov_id", id)
+            Return Navegacion.UnoPor(_Pago_prov_cuenta, "pago_prov_id", id)
         End Get
         Set(value As pago_prov_cuenta)
             _Pago_prov_cuenta = value
@@ -152,7 +152,7 @@ Public Class pago_prov
     Private _lst_PagoProvProceso As List(Of pago_prov_proceso)
     Public Property lst_PagoProvProceso As List(Of pago_prov_proceso)
         Get
-            Return NavPago.Hijos(_lst_PagoProvProceso, "pago_prov_id", id)
+            Return Navegacion.Hijos(_lst_PagoProvProceso, "pago_prov_id", id)
         End Get
         Set(value As List(Of pago_prov_proceso))
             _lst_PagoProvProceso = value

@@ -17,7 +17,7 @@ Public Class pago_prov_cuenta
     Private _Banco_sucursal_cuenta_k As Integer
     Public Property Banco_sucursal_cuenta As banco_sucursal_cuenta
         Get
-            Return NavPago.Uno(_Banco_sucursal_cuenta, _Banco_sucursal_cuenta_k, banco_sucursal_cuenta_id)
+            Return Navegacion.Uno(_Banco_sucursal_cuenta, _Banco_sucursal_cuenta_k, banco_sucursal_cuenta_id)
         End Get
         Set(value As banco_sucursal_cuenta)
             _Banco_sucursal_cuenta = value : _Banco_sucursal_cuenta_k = -1

@@ -42,7 +42,7 @@ Public Class pago_prov_proceso
     Private _APagarMoneda_k As Integer
     Public Property APagarMoneda As moneda
         Get
-            Return NavPago.Uno(_APagarMoneda, _APagarMoneda_k, apagar_moneda_id)
+            Return Navegacion.Uno(_APagarMoneda, _APagarMoneda_k, apagar_moneda_id)
         End Get
         Set(value As moneda)
             _APagarMoneda = value : _APagarMoneda_k = -1
@@ -53,7 +53,7 @@ Public Class pago_prov_proceso
     Private _Pago_prov_k As Integer
     Public Property Pago_prov As pago_prov
         Get
-            Return NavPago.Uno(_Pago_prov, _Pago_prov_k, pago_prov_id)
+            Return Navegacion.Uno(_Pago_prov, _Pago_prov_k, pago_prov_id)
         End Get
         Set(value As pago_prov)
             _Pago_prov = value : _Pago_prov_k = -1
@@ -78,7 +78,7 @@ Public Class pago_prov_proceso
     Private _Proceso_k As Integer
     Public Property Proceso As proceso
         Get
-            Return NavPago.Uno(_Proceso, _Proceso_k, proceso_id)
+            Return Navegacion.Uno(_Proceso, _Proceso_k, proceso_id)
         End Get
         Set(value As proceso)
             _Proceso = value : _Proceso_k = -1
@@ -89,7 +89,7 @@ Public Class pago_prov_proceso
     Private _cuenta_k As Integer
     Public Property cuenta As modEntities.cuenta
         Get
-            Return NavPago.Uno(_cuenta, _cuenta_k, cuenta_id)
+            Return Navegacion.Uno(_cuenta, _cuenta_k, cuenta_id)
         End Get
         Set(value As modEntities.cuenta)
             _cuenta = value : _cuenta_k = -1

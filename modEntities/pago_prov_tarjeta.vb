@@ -80,7 +80,7 @@ Public Class pago_prov_tarjeta
     Private _PagoProv_k As Integer
     Public Property PagoProv As pago_prov
         Get
-            Return NavPago.Uno(_PagoProv, _PagoProv_k, pago_prov_id)
+            Return Navegacion.Uno(_PagoProv, _PagoProv_k, pago_prov_id)
         End Get
         Set(value As pago_prov)
             _PagoProv = value : _PagoProv_k = -1
@@ -91,7 +91,7 @@ Public Class pago_prov_tarjeta
     Private _TarjetaPlastico_k As Integer
     Public Property TarjetaPlastico As tarjeta_plastico
         Get
-            Return NavPago.Uno(_TarjetaPlastico, _TarjetaPlastico_k, tarjeta_plastico_id)
+            Return Navegacion.Uno(_TarjetaPlastico, _TarjetaPlastico_k, tarjeta_plastico_id)
         End Get
         Set(value As tarjeta_plastico)
             _TarjetaPlastico = value : _TarjetaPlastico_k = -1
@@ -102,7 +102,7 @@ Public Class pago_prov_tarjeta
     Private _Servicio_k As Integer
     Public Property Servicio As servicio
         Get
-            Return NavPago.Uno(_Servicio, _Servicio_k, servicio_id)
+            Return Navegacion.Uno(_Servicio, _Servicio_k, servicio_id)
         End Get
         Set(value As servicio)
             _Servicio = value : _Servicio_k = -1

@@ -25,7 +25,7 @@ Public Class pago_tarjeta
     Private _Lote__k As Integer
     Public Property Lote_ As modEntities.lote
         Get
-            Return NavPago.Uno(_Lote_, _Lote__k, lote_id)
+            Return Navegacion.Uno(_Lote_, _Lote__k, lote_id)
         End Get
         Set(value As modEntities.lote)
             _Lote_ = value : _Lote__k = -1
@@ -36,7 +36,7 @@ Public Class pago_tarjeta
     Private _Pago_Tarjeta_k As Integer
     Public Property Pago_Tarjeta As pago_tarjeta
         Get
-            Return NavPago.Uno(_Pago_Tarjeta, _Pago_Tarjeta_k, pago_tarjeta_id)
+            Return Navegacion.Uno(_Pago_Tarjeta, _Pago_Tarjeta_k, pago_tarjeta_id)
         End Get
         Set(value As pago_tarjeta)
             _Pago_Tarjeta = value : _Pago_Tarjeta_k = -1
@@ -46,7 +46,7 @@ Public Class pago_tarjeta
     Private _lst_MovimientoComprobante As List(Of movimiento_comprobante)
     Public Property lst_MovimientoComprobante As List(Of movimiento_comprobante)
         Get
-            Return NavPago.Hijos(_lst_MovimientoComprobante, "pago_tarjeta_id", id)
+            Return Navegacion.Hijos(_lst_MovimientoComprobante, "pago_tarjeta_id", id)
         End Get
         Set(value As List(Of movimiento_comprobante))
             _lst_MovimientoComprobante = value
@@ -56,7 +56,7 @@ Public Class pago_tarjeta
     Private _lst_TarjetaCuponGastos As List(Of tarjeta_cupon_gastos)
     Public Property lst_TarjetaCuponGastos As List(Of tarjeta_cupon_gastos)
         Get
-            Return NavPago.Hijos(_lst_TarjetaCuponGastos, "pago_tarjeta_id", id)
+            Return Navegacion.Hijos(_lst_TarjetaCuponGastos, "pago_tarjeta_id", id)
         End Get
         Set(value As List(Of tarjeta_cupon_gastos))
             _lst_TarjetaCuponGastos = value

@@ -8,7 +8,7 @@ Public Class pago_vale
     Private _lstPagoValeLinea As List(Of pago_vale_linea)
     Public Property lstPagoValeLinea As List(Of pago_vale_linea)
         Get
-            Return NavPago.Hijos(_lstPagoValeLinea, "pago_vale_id", id)
+            Return Navegacion.Hijos(_lstPagoValeLinea, "pago_vale_id", id)
         End Get
         Set(value As List(Of pago_vale_linea))
             _lstPagoValeLinea = value

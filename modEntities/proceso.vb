@@ -60,7 +60,7 @@ Public Class proceso
     Private _lst_libro_diario As List(Of libro_diario)
     Public Property lst_libro_diario As List(Of libro_diario)
         Get
-            Return NavPago.Hijos(_lst_libro_diario, "proceso_id", id)
+            Return Navegacion.Hijos(_lst_libro_diario, "proceso_id", id)
         End Get
         Set(value As List(Of libro_diario))
             _lst_libro_diario = value
@@ -79,7 +79,7 @@ Public Class proceso
     Private _lstBilleteMovimiento As List(Of billete_movimiento)
     Public Property lstBilleteMovimiento As List(Of billete_movimiento)
         Get
-            Return NavPago.Hijos(_lstBilleteMovimiento, "proceso_id", id)
+            Return Navegacion.Hijos(_lstBilleteMovimiento, "proceso_id", id)
         End Get
         Set(value As List(Of billete_movimiento))
             _lstBilleteMovimiento = value
@@ -89,7 +89,7 @@ Public Class proceso
     Private _lstPagoProvProceso As List(Of pago_prov_proceso)
     Public Property lstPagoProvProceso As List(Of pago_prov_proceso)
         Get
-            Return NavPago.Hijos(_lstPagoProvProceso, "proceso_id", id)
+            Return Navegacion.Hijos(_lstPagoProvProceso, "proceso_id", id)
         End Get
         Set(value As List(Of pago_prov_proceso))
             _lstPagoProvProceso = value
@@ -99,7 +99,7 @@ Public Class proceso
     Private _lstGasto As List(Of gasto)
     Public Property lstGasto As List(Of gasto)
         Get
-            Return NavPago.Hijos(_lstGasto, "proceso_id", id)
+            Return Navegacion.Hijos(_lstGasto, "proceso_id", id)
         End Get
         Set(value As List(Of gasto))
             _lstGasto = value
@@ -109,7 +109,7 @@ Public Class proceso
     Private _Factura As factura
     Public Property Factura As factura
         Get
-            Return NavPago.UnoPor(_Factura, "proceso_id", id)
+            Return Navegacion.UnoPor(_Factura, "proceso_id", id)
         End Get
         Set(value As factura)
             _Factura = value
@@ -119,7 +119,7 @@ Public Class proceso
     Private _Gasto As gasto
     Public Property Gasto As gasto
         Get
-            Return NavPago.UnoPor(_Gasto, "proceso_id", id)
+            Return Navegacion.UnoPor(_Gasto, "proceso_id", id)
         End Get
         Set(value As gasto)
             _Gasto = value

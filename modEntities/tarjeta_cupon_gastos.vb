@@ -11,7 +11,7 @@ Public Class tarjeta_cupon_gastos
     Private _Tarjeta_Percepcion_k As Integer
     Public Property Tarjeta_Percepcion As tarjeta_percepcion
         Get
-            Return NavPago.Uno(_Tarjeta_Percepcion, _Tarjeta_Percepcion_k, tarjeta_percepcion_id)
+            Return Navegacion.Uno(_Tarjeta_Percepcion, _Tarjeta_Percepcion_k, tarjeta_percepcion_id)
         End Get
         Set(value As tarjeta_percepcion)
             _Tarjeta_Percepcion = value : _Tarjeta_Percepcion_k = -1

@@ -22,7 +22,7 @@ Public Class tarjeta_plastico
     Private _BancoSucursalCuenta_k As Integer
     Public Property BancoSucursalCuenta As banco_sucursal_cuenta
         Get
-            Return NavPago.Uno(_BancoSucursalCuenta, _BancoSucursalCuenta_k, banco_sucursal_cuenta_id)
+            Return Navegacion.Uno(_BancoSucursalCuenta, _BancoSucursalCuenta_k, banco_sucursal_cuenta_id)
         End Get
         Set(value As banco_sucursal_cuenta)
             _BancoSucursalCuenta = value : _BancoSucursalCuenta_k = -1
