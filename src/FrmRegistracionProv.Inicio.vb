@@ -142,11 +142,11 @@ Partial Public Class FrmRegistracionProv
             lbaTitular.Text = .Entidad.AyN
             lbaCuentaCte.Text = "al " & Cls.LastDay & " " & .CuentaCte(Cls.LastDay)
         End With
-        Dim elb = Select_Elb(Cls.Factura.tipo_factura)
+        Dim tipoServicio = TipoServicioDe(Cls.Factura.tipo_factura)
         With cbxServicio
             .ValueMember = "id"
             .DisplayMember = "descripcion"
-            .DataSource = ClsEnumerados.Instancia.lstServicio.FindAll(Function(x) x.tipo.Contains(elb) And (x.aplicable.Contains("PROVEEDOR") Or x.aplicable.Contains("TITULAR")))
+            .DataSource = ClsEnumerados.Instancia.lstServicio.FindAll(Function(x) x.tipo.Contains(tipoServicio) And (x.aplicable.Contains("PROVEEDOR") Or x.aplicable.Contains("TITULAR")))
         End With
         With cbxGasto
             .ValueMember = "id"
@@ -195,7 +195,7 @@ Partial Public Class FrmRegistracionProv
         cbxTipo.Select()
     End Sub
 
-    Private Shared Function Select_Elb(tipoFactura As String) As String
+    Private Shared Function TipoServicioDe(tipoFactura As String) As String
         Select Case tipoFactura
             Case "COMPRA" : Return "FACTURA"
             Case "NC COMPRA" : Return "CREDITO"
