@@ -2,8 +2,7 @@ Imports modEntities
 Imports modEntidad
 
 ''' <summary>
-''' Members of FrmActualizacionPreciosProd that its other pieces call or that its controls need:
-''' calculate, apply (now or scheduled), cancel, price-list
+''' FrmActualizacionPreciosProd: calculate, apply (now or scheduled), cancel, price-list
 ''' change, previous price, wholesale-price labels, supplier filter and the cost groups.
 ''' </summary>
 Partial Public Class FrmActualizacionPreciosProd

@@ -1,7 +1,6 @@
-' FrmFacturaCompraCantidad: members that the form's other pieces call or that the designer's
-' events need: accept/cancel/partial save, the
-' discount/subtotal pair, the cost-update permission, the pending-remito notice, the imports from
-' a PDF and the small key/validation handlers.
+' FrmFacturaCompraCantidad: accept/cancel/partial save, the discount/subtotal pair, the
+' cost-update permission, the pending-remito notice, the imports from a PDF and the small
+' key/validation handlers.
 Imports System.IO
 Imports modEntities
 Imports modWebServices

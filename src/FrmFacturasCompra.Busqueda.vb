@@ -1,6 +1,5 @@
-' FrmFacturasCompra: members that the form's other pieces and FrmGestionBanco call: Load, the
-' search by dates/branch/number, the selected invoice and its
-' lines, the hot keys of the tab, and the account filter.
+' FrmFacturasCompra: Load, the search by dates/branch/number, the selected invoice and its lines,
+' the hot keys of the tab, and the account filter.
 Imports modEntities
 
 Partial Public Class FrmFacturasCompra

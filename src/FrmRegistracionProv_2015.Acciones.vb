@@ -1,6 +1,5 @@
-' FrmRegistracionProv_2015: members that Load and CargarControles (3.vb) call and the designer's
-' events need: the colour panels, the adaptation to a
-' conciliated/test voucher, filling the controls from the invoice, accept and cancel.
+' FrmRegistracionProv_2015: the colour panels, the adaptation to a conciliated/test voucher,
+' filling the controls from the invoice, accept and cancel.
 Imports modEntities
 
 Partial Public Class FrmRegistracionProv_2015
