@@ -299,9 +299,6 @@ INSERT INTO usuario_sucursal (id, usuario_id, sucursal_id) VALUES (20901, 20901,
 INSERT INTO material (id, descripcion, moneda_id) VALUES (1, 'DOLAR', 2);
 -- == end extras ==
 
--- == notas y gestion de facturas ==
--- == end notas y gestion de facturas ==
-
 -- == ordenes de compra ==
 -- Services for the order's concept tab; reorder points of products 1 and 2 (no stock, so both are
 -- below it) for FrmPuntoPedido; two orders of supplier 1: 20001 requested 40 days ago (expired,
@@ -547,6 +544,3 @@ INSERT INTO modelo (id, nombre, descripcion, marca_id) VALUES
  (20901, 'RANGER 2.2', 'Pick-up diésel 2.2', 20901), (20902, 'RANGER 3.2', 'Pick-up diésel 3.2', 20901), (20903, 'TORO 2.0', 'Pick-up diésel 2.0', 20902);
 INSERT INTO producto_modelo (id, producto_id, modelo_id) VALUES (20901, 3, 20901);
 -- == end centros de costo y afip ==
-
--- == inicio ==
--- == end inicio ==

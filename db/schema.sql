@@ -1190,8 +1190,6 @@ CREATE TABLE IF NOT EXISTS `usuario_sucursal` (
   `sucursal_id` INT NULL
 ) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
 
--- extra
-
 -- moneda.CotizarAFecha: the quotes of each currency over time (pesos per unit from fecha on).
 CREATE TABLE IF NOT EXISTS `moneda_cotizacion` (
   `id` INT NOT NULL AUTO_INCREMENT PRIMARY KEY,
@@ -1200,7 +1198,7 @@ CREATE TABLE IF NOT EXISTS `moneda_cotizacion` (
   `cotizacion` DECIMAL(20,6) NULL
 ) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
 
--- usuario: a user is an entity (Public Class usuario / Inherits entidad), which the generator skips:
+-- usuario: a user is an entity (usuario inherits entidad):
 -- the columns of entidad plus its own; clave is the password FrmAutorizar checks with the login.
 CREATE TABLE IF NOT EXISTS `usuario` (
   `id` INT NOT NULL AUTO_INCREMENT PRIMARY KEY,
