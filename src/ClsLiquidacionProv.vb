@@ -138,6 +138,7 @@ Partial Public Class ClsLiquidacionProv : Inherits ClsMain
                                 Function(a, b) New With {a.proceso_id, a.comprobante, a.cuenta_id, a.conciliado, a.reg_real, a.cuota, .Group = b}) _
             .Where(Function(a) a.Group.Sum(Function(x) x.v_Importe) > 0).OrderBy(Function(x) x.Group.First.vencimiento).ToList
 
+        ' A bare x as the loop variable would name the imported namespace MySql.Data.MySqlClient.X.
         For Each x_ In lst : Dim x = x_
             Dim imp As Decimal = x.Group.Sum(Function(z) z.v_Importe)
 
