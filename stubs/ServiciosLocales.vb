@@ -171,28 +171,28 @@ Namespace ServiciosLocales
                 Dim ml = rxLinea.Match(renglon)
                 If Not ml.Success Then Continue For
                 Dim valores = rxValor.Matches(ml.Groups(3).Value).Cast(Of Match)().ToList()
-                Dim nm = valores.Where(Function(x) x.Groups(2).Value = "").ToList()
-                Dim n = nm.Select(Function(x) ANumero(x.Groups(1).Value)).ToList()
+                Dim sinPorcentaje = valores.Where(Function(x) x.Groups(2).Value = "").ToList()
+                Dim numeros = sinPorcentaje.Select(Function(x) ANumero(x.Groups(1).Value)).ToList()
                 Dim pcts = valores.Where(Function(x) x.Groups(2).Value = "%").Select(Function(x) ANumero(x.Groups(1).Value)).ToList()
                 ' The line's amount is the last of its numbers that is quantity by unit price of two
                 ' before it, less a discount written "n %" on the line (to a cent a unit).
-                Dim c = (From s In Enumerable.Range(0, n.Count).Reverse() From i In Enumerable.Range(0, s) From j In Enumerable.Range(i + 1, s - i - 1)
+                Dim calce = (From s In Enumerable.Range(0, numeros.Count).Reverse() From i In Enumerable.Range(0, s) From j In Enumerable.Range(i + 1, s - i - 1)
                          From d In {0D}.Concat(pcts)
-                         Let cant = If(cantPrimero, n(i), n(j)), precio = If(cantPrimero, n(j), n(i))
-                         Where cant > 0 AndAlso precio > 0 AndAlso Math.Abs(cant * precio * (1D - d / 100D) - n(s)) <= Math.Max(0.02D, cant * 0.01D)
-                         Select New With {cant, precio, d, .subtotal = n(s), .desde = nm(i).Index}).FirstOrDefault()
-                If c Is Nothing Then Continue For
+                         Let cant = If(cantPrimero, numeros(i), numeros(j)), precio = If(cantPrimero, numeros(j), numeros(i))
+                         Where cant > 0 AndAlso precio > 0 AndAlso Math.Abs(cant * precio * (1D - d / 100D) - numeros(s)) <= Math.Max(0.02D, cant * 0.01D)
+                         Select New With {cant, precio, d, .subtotal = numeros(s), .desde = sinPorcentaje(i).Index}).FirstOrDefault()
+                If calce Is Nothing Then Continue For
                 ' A "n %" on the line that is an allowed VAT rate is the line's VAT.
-                Dim ivaLinea = pcts.FirstOrDefault(Function(x) x <> c.d AndAlso tiposIva.Contains(x))
+                Dim ivaLinea = pcts.FirstOrDefault(Function(x) x <> calce.d AndAlso tiposIva.Contains(x))
                 lineas.Add(New Dictionary(Of String, Object) From {
                     {"codigo", ml.Groups(1).Value},
-                    {"descripcion", (ml.Groups(2).Value & ml.Groups(3).Value.Substring(0, c.desde)).Trim().TrimEnd("$"c).Trim()},
-                    {"cantidad", c.cant.ToString(CultureInfo.InvariantCulture)},
-                    {"importe", c.precio.ToString(CultureInfo.InvariantCulture)},
-                    {"bonificacion", Math.Round(c.cant * c.precio * c.d / 100D, 2).ToString(CultureInfo.InvariantCulture)},
+                    {"descripcion", (ml.Groups(2).Value & ml.Groups(3).Value.Substring(0, calce.desde)).Trim().TrimEnd("$"c).Trim()},
+                    {"cantidad", calce.cant.ToString(CultureInfo.InvariantCulture)},
+                    {"importe", calce.precio.ToString(CultureInfo.InvariantCulture)},
+                    {"bonificacion", Math.Round(calce.cant * calce.precio * calce.d / 100D, 2).ToString(CultureInfo.InvariantCulture)},
                     {"tipo_bonificacion", "Importe"},
                     {"iva", If(ivaLinea > 0, ivaLinea.ToString(CultureInfo.InvariantCulture), Nothing)},
-                    {"subtotal", c.subtotal.ToString(CultureInfo.InvariantCulture)}})
+                    {"subtotal", calce.subtotal.ToString(CultureInfo.InvariantCulture)}})
             Next
             r("lineas") = lineas
 
