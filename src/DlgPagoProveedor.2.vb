@@ -408,9 +408,9 @@ Public Class DlgPagoProveedor
 
                     ' Every cheque receives the same deposit data from the single deposit box.
                     If Me.GBProveedorCuenta.Visible Then
-                        ' Todos los pagos serán débito de cuenta
+                        ' Todos los cheques serán débito de cuenta
                         Dim pp As pago_prov
-                        For Each pp In Me.Cls.lst_PagoProv
+                        For Each pp In Me.Cls.lst_PagoProv.FindAll(Function(x) x.Forma_pago.tipo.ToUpper.Contains("CHEQUE"))
                             AsociarDepositoAPago(pp)
                         Next
                     End If
@@ -697,7 +697,7 @@ Public Class DlgPagoProveedor
 
 
     Private Sub dgvPagoProvCheques_Validating(sender As Object, e As CancelEventArgs) Handles dgvPagoProvCheques.Validating
-        If Me.dgvPagoProvCheques.Visible AndAlso Me.Cls.lst_PagoProv.Count = 0 Then
+        If Me.dgvPagoProvCheques.Visible AndAlso Not Me.Cls.lst_PagoProv.Exists(Function(x) x.Forma_pago.tipo.ToUpper.Contains("CHEQUE")) Then
             ' The error is attached to whichever of Add or Buscar is visible.
             Me.erpError.SetError(IIf(Me.btnAgregarCheque.Visible, Me.btnAgregarCheque, Me.btnBuscarCheques), "Cargue al menos un cheque")
             e.Cancel = True

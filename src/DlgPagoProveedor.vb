@@ -340,7 +340,7 @@ Public Class DlgPagoProveedor
                 If Cls.lst_PagoProv.Count > 0 Then
                     Cls.lst_PagoProv.FindAll(Function(pp) pp.Forma_pago.tipo.ToUpper.Contains("CHEQUE")).ForEach(Sub(pp) pp.deposito = Me.chkDeposito.Visible And Me.chkDeposito.Checked)
                     If GBProveedorCuenta.Visible Then
-                        For Each pp In Cls.lst_PagoProv
+                        For Each pp In Cls.lst_PagoProv.FindAll(Function(x) x.Forma_pago.tipo.ToUpper.Contains("CHEQUE"))
                             ' The same deposit data is copied onto every cheque payment in the
                             ' list.
                             AsociarDepositoAPago(pp)
@@ -583,7 +583,7 @@ Public Class DlgPagoProveedor
     End Sub
 
     Private Sub dgvPagoProvCheques_Validating(sender As Object, e As CancelEventArgs) Handles dgvPagoProvCheques.Validating
-        If Me.dgvPagoProvCheques.Visible AndAlso Cls.lst_PagoProv.Count = 0 Then
+        If Me.dgvPagoProvCheques.Visible AndAlso Not Cls.lst_PagoProv.Exists(Function(x) x.Forma_pago.tipo.ToUpper.Contains("CHEQUE")) Then
             ' The error is shown on whichever of the two buttons is visible, and both are cleared
             ' once a cheque exists.
             erpError.SetError(IIf(Me.btnAgregarCheque.Visible, Me.btnAgregarCheque, Me.btnBuscarCheques), "Cargue al menos un cheque")

@@ -101,6 +101,31 @@ Public Class PagosTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Order 40001 already holds a transfer: with cheques the dialog still asks for a cheque, and the
+    ''' deposit box's data goes to the cheque alone, leaving the transfer's reference as it was.
+    ''' </summary>
+    <Fact>
+    Public Sub PagoProveedor_ChequeConOtroPagoEnLaOrden_PideElChequeYSoloEsteTomaElDeposito()
+        Dim op As New orden_pago
+        op.FillByorden_pago(40001, ClsVariablesSesion.Instancia.getConn)
+        Using dlg As New DlgPagoProveedor(ClsVariablesSesion.Instancia, op)
+            dlg.Show()
+            Dim forma = CType(dlg.Controls.Find("cbxFormaPago", True)(0), ComboBox)
+            forma.SelectedItem = forma.Items.Cast(Of forma_pago).First(Function(f) f.tipo = "CHEQUE PROPIO")
+            dlg.Controls.Find("txtImporte", True)(0).Text = "150"
+            CType(dlg.Controls.Find("chkDeposito", True)(0), CheckBox).Checked = True
+            dlg.Controls.Find("txtNroReferencia", True)(0).Text = "DEP-7"
+            Dim aceptar = CType(dlg.Controls.Find("btnAceptar", True)(0), Button)
+            aceptar.PerformClick()
+            Assert.Null(dlg.Tag)
+            CType(dlg.Controls.Find("btnAgregarCheque", True)(0), Button).PerformClick()
+            aceptar.PerformClick()
+            Dim pagos = CType(dlg.Tag, List(Of pago_prov))
+            Assert.Equal({"TRANSFERENCIA|TRF-0100", "CHEQUE PROPIO|DEP-7"}, pagos.Select(Function(p) p.Forma_pago.tipo & "|" & p.Pago_prov_cuenta.nro_referencia).ToArray)
+        End Using
+    End Sub
+
     ' ---- FrmPagosProv loads the payments of the order ----
 
     <Fact>
