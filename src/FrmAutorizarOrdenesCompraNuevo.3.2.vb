@@ -25,9 +25,10 @@ Partial Public Class FrmAutorizarOrdenesCompraNuevo
         Dim lstOrdenesCompra As List(Of ordencompra) = Cls.OrdenesCompraSeleccionadas(dgvOrdenesCompra.SelectedRows)
 
         'SI NO HAY PROVEEDOR CARGADO VALIDO ES PORQUE LA ORDEN DE COMPRA NO ES A PROVEEDOR POR LO TANTO CARGO EL PROVEEDOR DE LA O/C SELECCIONADA
-        If Cls.Proveedor.id = 0 AndAlso lstOrdenesCompra.Any Then Cls.Proveedor = lstOrdenesCompra.First.Proveedor
+        Dim miProveedor = Cls.Proveedor
+        If miProveedor.id = 0 AndAlso lstOrdenesCompra.Any Then miProveedor = lstOrdenesCompra.First.Proveedor
 
-        frm = New FrmFacturaCompraCantidad(lstOrdenesCompra, menuFacturar, Cls.Proveedor, ClsVariablesSesion.Instancia)
+        frm = New FrmFacturaCompraCantidad(lstOrdenesCompra, menuFacturar, miProveedor, ClsVariablesSesion.Instancia)
         frm = ClsPermisos.loadForm(frm, False)
         ' ShowDialog cannot show a form that has an MDI parent, so the parent set by loadForm is
         ' cleared first.
@@ -53,7 +54,7 @@ Partial Public Class FrmAutorizarOrdenesCompraNuevo
         Dim es_ok As Boolean = False
         Dim lstOrdenesCompra As List(Of ordencompra) = Cls.OrdenesCompraSeleccionadas(dgvOrdenesCompra.SelectedRows)
         Dim miProveedor As New proveedor
-        ' Unlike the invoice handler, this fallback goes into a local variable and leaves
+        ' As in the invoice handler, this fallback goes into a local variable and leaves
         ' Cls.Proveedor unchanged.
         If Cls.Proveedor.id = 0 AndAlso lstOrdenesCompra.Any Then
             miProveedor = lstOrdenesCompra.First.Proveedor
@@ -211,7 +212,7 @@ Partial Public Class FrmAutorizarOrdenesCompraNuevo
         End If
     End Sub
 
-    Private Sub CargaGastoPRUEBAToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles btnCargarFacturaPrueba.Click
+    Private Sub CargaGastoPRUEBAToolStripMenuItem_Click(sender As Object, e As EventArgs)
         If heredado Then Exit Sub
 
         If Not ControlVencida() Then

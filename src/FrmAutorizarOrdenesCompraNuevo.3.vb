@@ -99,12 +99,13 @@ Partial Public Class FrmAutorizarOrdenesCompraNuevo
         ' handler.
         Dim CompraTotal As Boolean = sender Is btnCargarFactura
         Dim osSeleccionadas = Cls.OrdenesCompraSeleccionadas(dgvOrdenesCompra.SelectedRows)
-        ' With no supplier filter (id 0), the first selected order's supplier is used. This also
-        ' overwrites Cls.Proveedor for later actions.
-        If Cls.Proveedor.id = 0 AndAlso osSeleccionadas.Any Then
-            Cls.Proveedor = osSeleccionadas.First.Proveedor
+        ' With no supplier filter (id 0), the first selected order's supplier is used. It is kept
+        ' in a local variable, so Cls.Proveedor stays unchanged.
+        Dim prov = Cls.Proveedor
+        If prov.id = 0 AndAlso osSeleccionadas.Any Then
+            prov = osSeleccionadas.First.Proveedor
         End If
-        Dim frm As Form = ClsPermisos.loadForm(New modCompras.FrmFacturaCompraCantidad(osSeleccionadas, CompraTotal, Cls.Proveedor, ClsVariablesSesion.Instancia), False)
+        Dim frm As Form = ClsPermisos.loadForm(New modCompras.FrmFacturaCompraCantidad(osSeleccionadas, CompraTotal, prov, ClsVariablesSesion.Instancia), False)
         ' A form shown with ShowDialog cannot be an MDI child, so the parent is cleared.
         frm.MdiParent = Nothing
         If (frm.ShowDialog() = DialogResult.OK) Then
@@ -123,7 +124,7 @@ Partial Public Class FrmAutorizarOrdenesCompraNuevo
         Dim RemitoExitoso As Boolean = False
         Dim osSeleccionadas = Cls.OrdenesCompraSeleccionadas(dgvOrdenesCompra.SelectedRows)
         Dim prov As New proveedor
-        ' Unlike invoicing, this keeps the supplier in a local variable and leaves Cls.Proveedor
+        ' As in invoicing, this keeps the supplier in a local variable and leaves Cls.Proveedor
         ' unchanged.
         If Cls.Proveedor.id = 0 AndAlso osSeleccionadas.Any Then
             prov = osSeleccionadas.First.Proveedor
