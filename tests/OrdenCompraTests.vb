@@ -186,6 +186,38 @@ Public Class OrdenCompraTests
         End Using
     End Sub
 
+    ''' <summary>With no supplier chosen, Cargar factura opens each order with its own supplier, one after another.</summary>
+    <Fact>
+    Public Sub AutorizarOrdenes_CargarFacturaAbreCadaOrdenConSuProveedor()
+        Escalar("INSERT INTO ordencompra (id, proveedor_id, sucursal_id, usuario_id, fecha, fecha_entrega, estado, tipo, tipo_orden, factura_id, gasto_id, usuario_auth_id, usuario_compra_id, usuario_recibe_id, observaciones, adicionales)" &
+                " VALUES (20004, 21, 3, 1, CURDATE(), CURDATE() + INTERVAL 30 DAY, 'APROBADO', 'BIENES DE CAMBIO', 'COMPRA', 0, 0, 1, 0, 0, '', '')")
+        Escalar("INSERT INTO ordencompra_linea (id, ordencompra_id, producto_id, servicio_id, gasto_tipo_id, impuesto_id, sucursal_id, entidad_id, descripcion, cantidad, importe, iva, bonif1, bonif2, bonif3, bonif4)" &
+                " VALUES (20004, 20004, 2, 0, 0, 0, 0, 0, 'MARTILLO CARPINTERO 500G', 2, 8000, 21, 0, 0, 0, 0)")
+        Try
+            Using f As New FrmAutorizarOrdenesCompraNuevo
+                f.Show()
+                Dim ordenes = CType(Campo(f, "dgvOrdenesCompra"), DataGridView)
+                Dim proveedores As New List(Of Integer)
+                For Each id In {20002, 20004}
+                    ordenes.CurrentCell = ordenes.Rows.Cast(Of DataGridViewRow).Single(Function(r) CType(r.DataBoundItem, ordencompra).id = id).Cells(0)
+                    ConDialogos(AddressOf CType(Campo(f, "btnCargarFactura"), ToolStripItem).PerformClick,
+                                Sub(d)
+                                    If TypeOf d Is FrmFacturaCompraCantidad Then
+                                        proveedores.Add(CType(d.GetType.GetField("Cls", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(d), ClsFacturaCompraCantidad).Proveedor.id)
+                                        d.Close()
+                                    Else
+                                        d.Controls.OfType(Of Button).First(Function(b) b.Text = "Yes").PerformClick()
+                                    End If
+                                End Sub)
+                Next
+                Assert.Equal({1, 21}, proveedores)
+            End Using
+        Finally
+            Escalar("DELETE FROM ordencompra_linea WHERE id = 20004")
+            Escalar("DELETE FROM ordencompra WHERE id = 20004")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub CargarFactura_OrdenConBonificacion_AceptarHabilitadoConElTotalYLosCostosDeLaOrden()
         ' Autorizar OC, Cargar factura: the invoice screen with order 20002 (a line with a 10 % bonus).
