@@ -931,7 +931,8 @@ Public Class FrmRemitosProveedor
 
             End If
 
-            If unRemito.ShowDialog = DialogResult.OK Then
+            ' The valued-remitos branch above opens no form, so unRemito stays Nothing there.
+            If unRemito IsNot Nothing AndAlso unRemito.ShowDialog = DialogResult.OK Then
                 Me.btnBuscarRemitos_Click(Nothing, Nothing)
                 RaiseEvent RefreshNeeded(1)
             End If

@@ -44,6 +44,29 @@ Public Class RemitosTests
         Assert.True(CBool(Sql("SELECT anulado FROM remito WHERE id = 30002").Rows(0)(0)))
     End Sub
 
+    ''' <summary>Seguir Cargando Remito on a partial remito, where the configuration values the remitos and opens no loading form, leaves the screen as it was.</summary>
+    <Fact>
+    Public Sub RemitosProveedor_SeguirCargandoConRemitosValorizados_NoAbreNada()
+        Dim prov As New proveedor
+        prov.FillByproveedor(1, ClsVariablesSesion.Instancia.getConn)
+        EntidadBase.Ejecutar("UPDATE remito SET adicionales = 'remito_parcial=1' WHERE id = 30001", ClsVariablesSesion.Instancia.getConn, Nothing)
+        Try
+            Using f As New FrmRemitosProveedor(prov, ClsVariablesSesion.Instancia) With {
+                .Cfg = New Cfg_RemitosProveedor With {.proyecto = Cfg_RemitosProveedor.cfg_proyecto.DISTRIBUIDORA_BELVITIX, .utilizaRemitosValorizados = Cfg_RemitosProveedor.cfg_utilizaRemitosValorizados.SI}}
+                f.Show()
+                Dim miembro = Function(n As String) f.GetType.GetProperty(n, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
+                Dim dgv = CType(miembro("dgvRemitos"), System.Windows.Forms.DataGridView)
+                dgv.CurrentCell = dgv.Rows.Cast(Of System.Windows.Forms.DataGridViewRow).Single(Function(r) CType(r.DataBoundItem, remito).id = 30001).Cells(0)
+                Dim seguir = CType(miembro("btnSeguirCargandoRemito"), System.Windows.Forms.ToolStripMenuItem)
+                Assert.True(seguir.Enabled)
+                seguir.PerformClick()
+                Assert.True(f.Visible)
+            End Using
+        Finally
+            EntidadBase.Ejecutar("UPDATE remito SET adicionales = '' WHERE id = 30001", ClsVariablesSesion.Instancia.getConn, Nothing)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub FacturarRemito_LlevaSusLineasPorProducto_YDejaDeEstarPendiente()
         Dim rem1 = Buscar(remito.EnumTipoRemito.INGRESO, "30001").lstRemitos.Single
