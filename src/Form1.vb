@@ -12,7 +12,13 @@ Public Class Form1
             txtHost.Text = .host
             txtDb.Text = .db
             txtUser.Text = .user
-            txtPass.Text = .pass
+            ' Conectar saves the password protected for this user; the setting's default is plain
+            ' text and is shown as it is.
+            Try
+                txtPass.Text = System.Text.Encoding.UTF8.GetString(System.Security.Cryptography.ProtectedData.Unprotect(Convert.FromBase64String(.pass), Nothing, System.Security.Cryptography.DataProtectionScope.CurrentUser))
+            Catch
+                txtPass.Text = .pass
+            End Try
             If .sucId <> "" Then txtSucId.Text = .sucId
             If .usuId <> "" Then txtUsuId.Text = .usuId
         End With
@@ -28,7 +34,7 @@ Public Class Form1
                 .host = txtHost.Text
                 .db = txtDb.Text
                 .user = txtUser.Text
-                .pass = txtPass.Text
+                .pass = Convert.ToBase64String(System.Security.Cryptography.ProtectedData.Protect(System.Text.Encoding.UTF8.GetBytes(txtPass.Text), Nothing, System.Security.Cryptography.DataProtectionScope.CurrentUser))
                 .usuId = txtUsuId.Text
                 .sucId = txtSucId.Text
                 .Save()
@@ -38,7 +44,7 @@ Public Class Form1
             ClsVariablesSesion.DbDomain = My.Settings.host
             ClsVariablesSesion.Db = My.Settings.db
             ClsVariablesSesion.DbUser = My.Settings.user
-            ClsVariablesSesion.DbPass = My.Settings.pass
+            ClsVariablesSesion.DbPass = txtPass.Text
 
             ' CInt throws on non-numeric ids. The Catch below reports that as a connection failure
             ' and leaves the action buttons disabled.

@@ -33,6 +33,12 @@ Public Class SesionTests
             Assert.True(Ctl(f, "gbxAcciones").Enabled)
             Assert.False(Ctl(f, "btnConectar").Enabled)
             Assert.Equal("Empresa Demo", ClsVariablesSesion.Instancia.Empresa.nombre)
+            ' The password is saved protected, and the next Form1 shows it again.
+            Dim ajustes = GetType(modCompras.Form1).Assembly.GetType("modCompras.My.MySettings").GetProperty("Default").GetValue(Nothing)
+            Assert.NotEqual("modcompras", CStr(ajustes.GetType.GetProperty("pass").GetValue(ajustes)))
+            Using otro As New modCompras.Form1
+                Assert.Equal("modcompras", Ctl(otro, "txtPass").Text)
+            End Using
             Dim conn = ClsVariablesSesion.Instancia.getConn
             Pulsar(f, "btnDesconectar")
             Assert.Equal(Data.ConnectionState.Closed, conn.State)
