@@ -268,7 +268,7 @@ Public Class ClsFacturaImpuesto
                     'Se carga el moneda_id. Esto se modificará cuando se aplique la multimoneda
                     If Linea.moneda_id = 0 Then Linea.moneda_id = 1
 
-                    Linea.Insert(Me.getConn, Me.gettrn)
+                    If Linea.EstadoFila = "D" Then Linea.Delete(Me.getConn, Me.gettrn) Else Linea.InsertUpdate(Me.getConn, Me.gettrn)
                 Next
 
             End With

@@ -236,15 +236,15 @@ Public Class ClsFacturaImpuesto
                 ' id is available for the lines.
                 .InsertUpdate(thisConn, thisTrn)
 
-                ' Lines are always inserted, whatever their EstadoFila. On a re-save of an
-                ' existing invoice, the caller must supply only the new lines.
+                ' Lines marked "D" are deleted; the others are inserted when new and updated when
+                ' they already exist, so a re-save of an existing invoice keeps one row per line.
                 For Each FacturaLinea As factura_linea In .lst_FacturaLinea
                     FacturaLinea.factura_id = .id
                     ' A line without a currency defaults to currency id 1.
                     If FacturaLinea.moneda_id = 0 Then
                         FacturaLinea.moneda_id = 1
                     End If
-                    FacturaLinea.Insert(Me.getConn, Me.gettrn)
+                    If FacturaLinea.EstadoFila = "D" Then FacturaLinea.Delete(Me.getConn, Me.gettrn) Else FacturaLinea.InsertUpdate(Me.getConn, Me.gettrn)
                 Next
 
             End With
