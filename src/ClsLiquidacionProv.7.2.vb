@@ -10,20 +10,20 @@ Partial Public Class ClsLiquidacionProv
     Inherits ClsMain
 
     Protected Sub PreservarAnticipos()
-        ' One "ANTICIPO A PROVEEDORES" process is created per group of unprocessed entries whose
-        ' account has a pending advance, and every advance on that account takes its id.
+        ' One "ANTICIPO A PROVEEDORES" process is created per group of unprocessed entries with a
+        ' pending advance booked on them, and each of those advances takes its id and account.
         If lstPagoProvProceso.Count > 0 Then
             'registramos los anticipos en el proceso
             For Each item In (From ld In lstLibroDiario
                                Group By ld.proceso_id, ld.reg_real, ld.conciliado, ld.comprobante, ld.cuenta_id Into Group
-                               Where Group.First.proceso_id = 0 And lstPagoProvProceso.Exists(Function(pg) pg.cuenta_id = Group.First.cuenta_id) _
+                               Where Group.First.proceso_id = 0 And lstPagoProvProceso.Exists(Function(pg) Group.Contains(pg.v_libroDiario)) _
                                Select proceso_id, reg_real, conciliado, comprobante, cuenta_id, Group).ToList
 
                 With item.Group.First
                     .Proceso = New proceso("ANTICIPO A PROVEEDORES", item.comprobante, .fechahora, "")
                     .proceso_id = .Proceso.Insert(getConn, gettrn)
 
-                    For Each pg In (From pag In lstPagoProvProceso Where pag.cuenta_id = .cuenta_id).ToList
+                    For Each pg In (From pag In lstPagoProvProceso Where item.Group.Contains(pag.v_libroDiario)).ToList
                         pg.proceso_id = .proceso_id
                         pg.Proceso = .Proceso
                         pg.cuenta_id = .cuenta_id

@@ -46,15 +46,14 @@ Partial Public Class ClsLiquidacionProv
             Dim lstLibroDiarioAgrupado = lstLibroDiario.
                 GroupBy(Function(ld) New With {Key ld.proceso_id, Key ld.reg_real, Key ld.conciliado, Key ld.comprobante, Key ld.cuenta_id},
                     Function(a, b) New With {a.proceso_id, a.reg_real, a.conciliado, a.comprobante, a.cuenta_id, .Group = b}).
-                Where(Function(a) a.Group.First.proceso_id = 0 And lstPagoProvProceso.Exists(Function(p) p.proceso_id = 0)).ToList
+                Where(Function(a) a.Group.First.proceso_id = 0 And lstPagoProvProceso.Exists(Function(p) p.proceso_id = 0 And a.Group.Contains(p.v_libroDiario))).ToList
 
             For Each ld In lstLibroDiarioAgrupado
                 Dim LD_Calc = ld.Group.First
                 LD_Calc.Proceso = New proceso("ANTICIPO A PROVEEDORES", ld.comprobante, LD_Calc.fechahora, "")
                 LD_Calc.proceso_id = LD_Calc.Proceso.Insert(getConn, gettrn)
-                ' This filter is evaluated again for each group. The first group's process takes
-                ' every pending advance, so later groups get a process with no advances.
-                For Each PPP In lstPagoProvProceso.Where(Function(p) p.proceso_id = 0).ToList
+                ' Each group's process takes the pending advances booked on the group's entries.
+                For Each PPP In lstPagoProvProceso.Where(Function(p) p.proceso_id = 0 And ld.Group.Contains(p.v_libroDiario)).ToList
                     PPP.proceso_id = LD_Calc.proceso_id
                     PPP.Proceso = LD_Calc.Proceso
                     PPP.cuenta_id = LD_Calc.cuenta_id
