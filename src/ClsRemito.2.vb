@@ -154,7 +154,7 @@ Public Class ClsRemito : Inherits ClsMain
             End If
             ' Every read queries the database again, so a value assigned through the setter is
             ' replaced on the next read.
-            _Remitos_pendientes_sucural = remito.FillListByParameters(False, ClsVariablesSesion.Instancia.Sucursal.id, 0, -1, "ambos", Date.MinValue, Date.MinValue, Nothing, False, False, 0, 0, Nothing, Nothing, False)
+            _Remitos_pendientes_sucural = remito.FillListByParameters(False, ClsVariablesSesion.Instancia.Sucursal.id, 0, -1, "si", Date.MinValue, Date.MinValue, Nothing, False, False, 0, 0, Nothing, Nothing, False)
             Return _Remitos_pendientes_sucural
         End Get
         Set(value As List(Of remito))
@@ -167,7 +167,7 @@ Public Class ClsRemito : Inherits ClsMain
             If _Remitos_confirmados_sucural Is Nothing Then
                 _Remitos_confirmados_sucural = New List(Of remito)
             End If
-            _Remitos_confirmados_sucural = remito.FillListByParameters(False, ClsVariablesSesion.Instancia.Sucursal.id, 0, -1, "ambos", Date.MinValue, Date.MinValue, Nothing, False, False, 0, 0, Nothing, Nothing, False)
+            _Remitos_confirmados_sucural = remito.FillListByParameters(False, ClsVariablesSesion.Instancia.Sucursal.id, 0, -1, "no", Date.MinValue, Date.MinValue, Nothing, False, False, 0, 0, Nothing, Nothing, False)
             Return _Remitos_confirmados_sucural
         End Get
         Set(value As List(Of remito))

@@ -186,7 +186,7 @@ Public Class ClsRemito
             ' Every read runs the query again and replaces the list, so a value assigned through
             ' the setter only lasts until the next read. The Nothing check above has no lasting
             ' effect.
-            _Remitos_pendientes_sucural = remito.FillListByParameters(False, ClsVariablesSesion.Instancia.Sucursal.id, 0, -1, "ambos")
+            _Remitos_pendientes_sucural = remito.FillListByParameters(False, ClsVariablesSesion.Instancia.Sucursal.id, 0, -1, "si")
             Return Me._Remitos_pendientes_sucural
         End Get
         Set(value As List(Of remito))
@@ -199,7 +199,7 @@ Public Class ClsRemito
             If _Remitos_confirmados_sucural Is Nothing Then _Remitos_confirmados_sucural = New List(Of remito)
             ' Every read runs the query again and replaces the list, so a value assigned through
             ' the setter only lasts until the next read.
-            _Remitos_confirmados_sucural = remito.FillListByParameters(False, ClsVariablesSesion.Instancia.Sucursal.id, 0, -1, "ambos")
+            _Remitos_confirmados_sucural = remito.FillListByParameters(False, ClsVariablesSesion.Instancia.Sucursal.id, 0, -1, "no")
             Return Me._Remitos_confirmados_sucural
         End Get
         Set(value As List(Of remito))
